@@ -1,0 +1,1 @@
+-- Rows the program needs to start (none yet beyond the schema).
