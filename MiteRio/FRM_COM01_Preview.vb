@@ -70,11 +70,13 @@ Public Class FRM_COM01_Preview
     ''' <summary>全頁を印刷する（プリンタが無い場合は頁ごとの PNG ファイルを出力）</summary>
     Public Sub PrintDirect()
         If PageCount = 0 Then Exit Sub
-        Dim ps As New PrinterSettings()
-        If m_PrinterNm <> "" Then ps.PrinterName = m_PrinterNm
-        If PrinterSettings.InstalledPrinters.Count > 0 AndAlso ps.IsValid Then
+        Dim installed As Boolean = False
+        For Each nm As String In PrinterSettings.InstalledPrinters
+            installed = installed OrElse m_PrinterNm = "" OrElse nm = m_PrinterNm
+        Next
+        If installed Then
             Using pd As New PrintDocument()
-                pd.PrinterSettings = ps
+                If m_PrinterNm <> "" Then pd.PrinterSettings.PrinterName = m_PrinterNm
                 pd.DocumentName = m_DocNm
                 m_PrintIdx = 0
                 AddHandler pd.PrintPage, AddressOf PrintPage

@@ -13,8 +13,8 @@ namespace FarPoint.Win
     public class ComplexBorderSide
     {
         public ComplexBorderSide(ComplexBorderSideStyle style, Color color) { Style = style; Color = color; }
-        public ComplexBorderSideStyle Style { get; }
-        public Color Color { get; }
+        internal readonly ComplexBorderSideStyle Style;
+        internal readonly Color Color;
     }
 
     /// <summary>A border of four sides; a side that is Nothing is not drawn.</summary>
@@ -22,10 +22,7 @@ namespace FarPoint.Win
     {
         public ComplexBorder(ComplexBorderSide left, ComplexBorderSide top, ComplexBorderSide right, ComplexBorderSide bottom)
         { Left = left; Top = top; Right = right; Bottom = bottom; }
-        public ComplexBorderSide Left { get; }
-        public ComplexBorderSide Top { get; }
-        public ComplexBorderSide Right { get; }
-        public ComplexBorderSide Bottom { get; }
+        internal readonly ComplexBorderSide Left, Top, Right, Bottom;
     }
 }
 
@@ -55,10 +52,7 @@ namespace FarPoint.Win.Spread.Model
     {
         public CellRange(int row, int column, int rowCount, int columnCount)
         { Row = row; Column = column; RowCount = rowCount; ColumnCount = columnCount; }
-        public int Row { get; }
-        public int Column { get; }
-        public int RowCount { get; }
-        public int ColumnCount { get; }
+        internal readonly int Row, Column, RowCount, ColumnCount;
     }
 
     /// <summary>The selection settings of a sheet (SheetView.Models.Selection).</summary>
