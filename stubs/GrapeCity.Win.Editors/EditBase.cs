@@ -45,8 +45,9 @@ namespace GrapeCity.Win.Editors
         internal readonly InnerBox Box = new InnerBox();
         internal ShortcutCollection Shortcuts;
         internal bool Dirty;               // the user typed since the value was last taken
-        bool quiet, entered, readOnly, modified;
-        string last = "";
+        internal bool Editing;             // the focus is inside: the value shows in its edit form
+        bool quiet, entered, relay, readOnly, modified;
+        string last = "", shown = "";
         ContentAlignment align = ContentAlignment.MiddleLeft;
         FlatStyleEx flat;
         BorderStyle border = BorderStyle.Fixed3D;
@@ -67,8 +68,8 @@ namespace GrapeCity.Win.Editors
             Box.KeyDown += (s, e) => { OnKeyDown(e); if (!e.Handled) KeyAction(e); };
             Box.KeyPress += (s, e) => OnKeyPress(e);
             Box.KeyUp += (s, e) => OnKeyUp(e);
-            Box.GotFocus += (s, e) => { if (Highlight) Box.SelectAll(); OnGotFocus(e); };
-            Box.LostFocus += (s, e) => OnLostFocus(e);
+            Box.GotFocus += (s, e) => { if (Highlight) Box.SelectAll(); relay = true; OnGotFocus(e); relay = false; };
+            Box.LostFocus += (s, e) => { relay = true; OnLostFocus(e); relay = false; };
             Box.TextChanged += (s, e) => BoxChanged();
             Box.MouseUp += (s, e) => { if (entered && Highlight && Box.SelectionLength == 0) Box.SelectAll(); entered = false; };
             Box.MouseWheel += (s, e) => { if (Spin.AllowSpin && Spin.SpinOnWheel && !ReadOnly) SpinBy(Math.Sign(e.Delta)); };
@@ -167,8 +168,9 @@ namespace GrapeCity.Win.Editors
         {
             quiet = true;
             try { Box.Text = s; } finally { quiet = false; }
+            if (Box.Focused) Box.SelectionStart = Box.TextLength;
             last = Box.Text;
-            OnTextChanged(EventArgs.Empty);
+            RaiseTextChanged();
         }
 
         void BoxChanged()
@@ -190,6 +192,15 @@ namespace GrapeCity.Win.Editors
             if (last == old) return;
             Modified = true;
             Dirty = true;
+            RaiseTextChanged();
+        }
+
+        /// <summary>TextChanged follows Text, not the edit area's switches between edit and display form.</summary>
+        void RaiseTextChanged()
+        {
+            string t = Text;
+            if (t == shown) return;
+            shown = t;
             OnTextChanged(EventArgs.Empty);
         }
 
@@ -202,17 +213,13 @@ namespace GrapeCity.Win.Editors
 
         internal bool RunShortcut(Keys keys) => Shortcuts != null && Shortcuts.Run(keys);
 
-        protected override void OnGotFocus(EventArgs e)
-        {
-            if (!Box.Focused) { Box.Focus(); return; }   // the edit area takes the focus and raises GotFocus
-            base.OnGotFocus(e);
-        }
-
-        protected override void OnLostFocus(EventArgs e) { if (!Box.Focused) base.OnLostFocus(e); }
+        // GotFocus and LostFocus are those of the edit area; focusing the editor focuses the edit area.
+        protected override void OnGotFocus(EventArgs e) { if (relay) base.OnGotFocus(e); else Box.Focus(); }
+        protected override void OnLostFocus(EventArgs e) { if (relay) base.OnLostFocus(e); }
 
         protected override void OnEnter(EventArgs e)
         {
-            entered = true;
+            entered = Editing = true;
             ShowValue();
             if (Highlight) Box.SelectAll();
             base.OnEnter(e);
@@ -221,7 +228,7 @@ namespace GrapeCity.Win.Editors
         protected override void OnLeave(EventArgs e)
         {
             Commit();
-            Dirty = false;
+            Dirty = Editing = false;
             ShowValue();
             base.OnLeave(e);
         }
@@ -268,7 +275,13 @@ namespace GrapeCity.Win.Editors
             if (content == null) return;
             popup = new ToolStripDropDown { Padding = Padding.Empty, AutoClose = true };
             popup.Items.Add(new ToolStripControlHost(content) { Margin = Padding.Empty, Padding = Padding.Empty, AutoSize = false, Size = content.Size });
-            popup.Closed += (s, a) => { popup = null; if (!IsDisposed) { Box.Focus(); ShowValue(); } };
+            popup.Closed += (s, a) =>
+            {
+                popup = null;
+                if (IsDisposed) return;
+                Box.Focus();
+                ShowValue();
+            };
             popup.Show(this, new Point(0, Height));
             content.Focus();
         }

@@ -66,7 +66,7 @@ namespace GrapeCity.Win.Editors
         bool InRange(DateTime? v) => v == null || (v >= MinDate && v <= MaxDate);
 
         internal override void ShowValue() =>
-            SetBox(value == null ? "" : Format(value.Value, ContainsFocus ? InputToks : DisplayToks, false, true));
+            SetBox(value == null ? "" : Format(value.Value, Editing ? InputToks : DisplayToks, false, true));
 
         internal override void Commit()
         {
@@ -162,12 +162,13 @@ namespace GrapeCity.Win.Editors
         internal override Control CreateDropDownContent()
         {
             var min = new DateTime(1753, 1, 1);
-            var cal = new MonthCalendar { MaxSelectionCount = 1 };
+            // Mono's MonthCalendar leaves the day numbers out at small font sizes.
+            var cal = new MonthCalendar { MaxSelectionCount = 1, Font = new Font(Font.FontFamily, Math.Max(Font.Size, 11f)) };
             cal.MinDate = MinDate < min ? min : MinDate;
             cal.MaxDate = MaxDate > new DateTime(9998, 12, 31) ? new DateTime(9998, 12, 31) : MaxDate;
             var cur = Value ?? DateTime.Today;
             if (cur >= cal.MinDate && cur <= cal.MaxDate) cal.SetDate(cur);
-            cal.Size = cal.PreferredSize.IsEmpty ? new Size(230, 160) : cal.PreferredSize;
+            cal.Size = cal.PreferredSize;
             cal.DateSelected += (s, e) =>
             {
                 Value = e.Start.Date + (Value?.TimeOfDay ?? TimeSpan.Zero);

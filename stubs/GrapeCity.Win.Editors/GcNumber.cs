@@ -71,7 +71,7 @@ namespace GrapeCity.Win.Editors
 
         bool InRange(decimal? v) => v == null || (v >= MinValue && v <= MaxValue);
 
-        internal override void ShowValue() => SetBox(value == null ? "" : Format(value.Value, !ContainsFocus));
+        internal override void ShowValue() => SetBox(value == null ? "" : Format(value.Value, !Editing));
 
         internal override void Commit()
         {

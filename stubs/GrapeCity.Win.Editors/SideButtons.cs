@@ -84,7 +84,13 @@ namespace GrapeCity.Win.Editors
             ControlPaint.DrawScrollButton(e.Graphics, new Rectangle(Point.Empty, ClientSize), kind, state);
         }
 
-        protected override void OnMouseDown(MouseEventArgs e) { pressed = true; Invalidate(); base.OnMouseDown(e); }
+        protected override void OnMouseDown(MouseEventArgs e)
+        {
+            pressed = true;
+            Invalidate();
+            if (button.Owner != null && !button.Owner.ContainsFocus) button.Owner.Focus();
+            base.OnMouseDown(e);
+        }
         protected override void OnMouseUp(MouseEventArgs e) { pressed = false; Invalidate(); base.OnMouseUp(e); }
     }
 }
