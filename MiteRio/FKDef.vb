@@ -20,4 +20,9 @@ Public Class FKDef
         Sisyagonyu = 2
     End Enum
 
+    ' 単品管理の検索条件
+    Public Enum genmFindTapinFl As Integer
+        All = -1
+    End Enum
+
 End Class

@@ -62,15 +62,15 @@ Public Class FRM_COM01_001
 
         Dim btns As Button() = New Button(11) {}
         For i As Integer = 0 To 11
-            btns(i) = New Button With {.Name = "btnF" & (i + 1), .Text = If(i = 11, "終了", ""), .Size = New Size(62, 26),
-                                       .Location = New Point(4 + i * 66 + (i \ 4) * 8, 16), .TabStop = False}
+            btns(i) = New Button With {.Name = "btnF" & (i + 1), .Text = If(i = 11, "終了", ""), .Size = New Size(60, 26),
+                                       .Location = New Point(4 + i * 64 + (i \ 4) * 6, 16), .TabStop = False}
             Me.pnlFoot.Controls.Add(btns(i))
         Next
         btnF1 = btns(0) : btnF2 = btns(1) : btnF3 = btns(2) : btnF4 = btns(3) : btnF5 = btns(4) : btnF6 = btns(5)
         btnF7 = btns(6) : btnF8 = btns(7) : btnF9 = btns(8) : btnF10 = btns(9) : btnF11 = btns(10) : btnF12 = btns(11)
         Dim lbls As Label() = New Label(11) {}
         For i As Integer = 0 To 11
-            lbls(i) = New Label With {.Name = "lblF" & (i + 1), .Text = "F" & (i + 1), .AutoSize = False, .Size = New Size(62, 14),
+            lbls(i) = New Label With {.Name = "lblF" & (i + 1), .Text = "F" & (i + 1), .AutoSize = False, .Size = New Size(60, 14),
                                       .TextAlign = ContentAlignment.MiddleCenter, .Location = New Point(btns(i).Left, 2)}
             Me.pnlFoot.Controls.Add(lbls(i))
         Next

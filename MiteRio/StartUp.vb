@@ -62,7 +62,7 @@ Public Module StartUp
     End Function
 
     ' PG の画面 (FRM_<PG>_001、または画面のクラス名そのもの) を MiteRio と MiteRio.CS から探す
-    Private Function FindForm(ByVal PI_PgId As String) As Type
+    Public Function FindForm(ByVal PI_PgId As String) As Type
         For Each t As Type In FormTypes()
             If String.Equals(t.Name, "FRM_" & PI_PgId & "_001", StringComparison.OrdinalIgnoreCase) _
                 OrElse String.Equals(t.Name, PI_PgId, StringComparison.OrdinalIgnoreCase) Then Return t

@@ -101,7 +101,8 @@ namespace GrapeCity.Win.Editors
         public int MaxLength { get; set; } = 32767;
         public LengthUnit MaxLengthUnit { get; set; }
 
-        public bool ReadOnly { get => readOnly; set { readOnly = value; Box.ReadOnly = value || LockedText; } }
+        public bool ReadOnly { get => readOnly; set { readOnly = value; Box.ReadOnly = value || LockedText; ReadOnlyChanged?.Invoke(this, EventArgs.Empty); } }
+        public event EventHandler ReadOnlyChanged;
 
         /// <summary>True once the user changed the text; code sets and clears it.</summary>
         public bool Modified { get => modified; set => modified = value; }
@@ -112,6 +113,9 @@ namespace GrapeCity.Win.Editors
         public DropDownSettings DropDown { get; } = new DropDownSettings();
         public SpinSettings Spin { get; } = new SpinSettings();
         public EditorCollection<SideButtonBase> SideButtons { get; } = new EditorCollection<SideButtonBase>();
+
+        /// <summary>True while the drop-down (list, calendar) is open.</summary>
+        public bool DroppedDown => popup != null && popup.Visible;
 
         public event EventHandler<DropDownOpeningEventArgs> DropDownOpening;
         public event EventHandler SideButtonClick;
