@@ -1,5 +1,7 @@
 Imports Npgsql
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' テストの準備: 起動処理 (StartUp.Init) で FK01 と gcnnMain を設定し、テスト用の行をパラメータ付きSQLで作る。
 ''' </summary>
