@@ -34,6 +34,11 @@ Public Class Com01
 
     ' SELECT を実行し PO_Ds に表を作る。行が無ければ表だけ作って Inv を返す。
     Public Function ExecuteAdapter(ByVal PI_Sql As String, ByRef PO_Ds As DataSet, ByVal PI_TableNm As String) As Com01Def.Com01Err
+        Return ExecuteAdapter(PI_Sql, PO_Ds, PI_TableNm, New Object() {})
+    End Function
+
+    ' 値をパラメータ @p0, @p1 ... で渡す形
+    Public Function ExecuteAdapter(ByVal PI_Sql As String, ByRef PO_Ds As DataSet, ByVal PI_TableNm As String, ByVal ParamArray PI_Values As Object()) As Com01Def.Com01Err
         Dim strSql As String = TSql.Rewrite(PI_Sql)
         Dim strTable As String = If(String.IsNullOrEmpty(PI_TableNm), "Table", PI_TableNm)
         Dim ds As DataSet = PO_Ds
@@ -50,24 +55,32 @@ Public Class Com01
                            If m.Success Then col.ColumnName = m.Value
                        Next
                        Return If(intCnt = 0 AndAlso dt.Rows.Count = 0, Com01Def.Com01Err.Inv, Com01Def.Com01Err.Success)
-                   End Function, strSql)
+                   End Function, strSql, PI_Values)
     End Function
 
     ' 更新系SQLを実行する。PO_Count に処理件数。
     Public Function RunSql(ByVal PI_Sql As String, Optional ByRef PO_Count As Integer = 0) As Com01Def.Com01Err
+        Return RunSql(PI_Sql, PO_Count, New Object() {})
+    End Function
+
+    ' 値をパラメータ @p0, @p1 ... で渡す形
+    Public Function RunSql(ByVal PI_Sql As String, ByRef PO_Count As Integer, ByVal ParamArray PI_Values As Object()) As Com01Def.Com01Err
         Dim intCnt As Integer = 0
         Dim rtn As Com01Def.Com01Err = Run(Function(cmd)
                                                intCnt = cmd.ExecuteNonQuery()
                                                Return Com01Def.Com01Err.Success
-                                           End Function, TSql.Rewrite(PI_Sql))
+                                           End Function, TSql.Rewrite(PI_Sql), PI_Values)
         PO_Count = intCnt
         Return rtn
     End Function
 
     ' トランザクション中は文ごとにセーブポイントを置き、エラーの文だけを取り消す (SQL Server と同じ動き)
-    Private Function Run(ByVal PI_Body As Func(Of NpgsqlCommand, Com01Def.Com01Err), ByVal PI_Sql As String) As Com01Def.Com01Err
+    Private Function Run(ByVal PI_Body As Func(Of NpgsqlCommand, Com01Def.Com01Err), ByVal PI_Sql As String, ByVal PI_Values As Object()) As Com01Def.Com01Err
         Try
             Using cmd As New NpgsqlCommand(PI_Sql, m_Cnn, m_Trn)
+                For i As Integer = 0 To PI_Values.Length - 1
+                    cmd.Parameters.AddWithValue("p" & i, If(PI_Values(i), DBNull.Value))
+                Next
                 If m_Trn Is Nothing Then Return PI_Body(cmd)
                 m_Trn.Save("com01")
                 Try
