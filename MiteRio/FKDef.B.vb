@@ -26,11 +26,6 @@ Partial Public Class FKDef
         Cash = 2
     End Enum
 
-    ' 締区分 (2:都度締)
-    Public Enum genmSimeType As Integer
-        Tudo = 2
-    End Enum
-
     ' 転送(転記)フラグ
     Public Enum genmTensoFl As Integer
         Mi = 0
