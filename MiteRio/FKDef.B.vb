@@ -3,29 +3,6 @@
 ''' </summary>
 Partial Public Class FKDef
 
-    ' 消費税処理区分 0:請求時外税 1:伝票外税 2:伝票内税 3:伝票明細外税 4:行外税 5:稼動明細外税
-    Public Enum genmTaxProcFl As Integer
-        SeiqSoto = 0
-        DenSoto = 1
-        DenUti = 2
-        DenMeisaiSoto = 3
-        GyoSoto = 4
-        KadoMeisaiSoto = 5
-    End Enum
-
-    ' 消費税端数区分 0:切捨 1:切上 2:四捨五入
-    Public Enum genmTaxHsuFl As Integer
-        Kirisute = 0
-        Kiriage = 1
-        Sisyagonyu = 2
-    End Enum
-
-    ' 現金掛区分
-    Public Enum genmGenKakeFl As Integer
-        Kake = 1
-        Cash = 2
-    End Enum
-
     ' 転送(転記)フラグ
     Public Enum genmTensoFl As Integer
         Mi = 0

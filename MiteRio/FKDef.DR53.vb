@@ -1,12 +1,6 @@
 ' 業務共通の区分 (検収・伝票の共通部分)
 Partial Public Class FKDef
 
-    ' 締種別 (得意先・伝票の SIME_TYPE)
-    Public Enum genmSimeType As Integer
-        Simebi = 1      '月締
-        Tudo = 2        '都度
-    End Enum
-
     ' 履歴テーブルのログ区分 LOG_FL (現在のデータは 0)
     Public Enum genmLogKbn As Integer
         Insert = 1      '新規
