@@ -28,7 +28,9 @@ Public Module StartUp
         End If
 
         Application.EnableVisualStyles()
-        Application.Run(CType(Activator.CreateInstance(typForm), Form))
+        Dim frm As Form = CType(Activator.CreateInstance(typForm), Form)
+        FK01.FK01_EntryActivePg(frm)
+        Application.Run(frm)
         Return 0
     End Function
 

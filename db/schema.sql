@@ -68,3 +68,22 @@ CREATE TABLE IF NOT EXISTS M54_TOKSK_HIN_TNK (
     CNTER integer NOT NULL DEFAULT 0,
     PRIMARY KEY (KAISYA_CD, TOKSK_CD, HIN_CD)
 );
+
+-- 担当者権限マスタ (KENGEN: 1 照会 + 2 追加 + 4 修正 + 8 削除)
+CREATE TABLE IF NOT EXISTS M30_KENGEN (
+    KAISYA_CD varchar(2) NOT NULL,
+    TAN_CD varchar(10) NOT NULL,
+    PG_ID varchar(10) NOT NULL,
+    KENGEN integer NOT NULL DEFAULT 0,
+    PRIMARY KEY (KAISYA_CD, TAN_CD, PG_ID)
+);
+
+-- 起動中プログラム (HWND: 表示中の画面、0 = 起動待ち)
+CREATE TABLE IF NOT EXISTS C14_ACTIVE_PG (
+    KAISYA_CD varchar(2) NOT NULL,
+    PG_ID varchar(10) NOT NULL,
+    TANID varchar(20) NOT NULL,
+    PG_NM varchar(40) NOT NULL DEFAULT '',
+    HWND bigint NOT NULL DEFAULT 0,
+    PRIMARY KEY (KAISYA_CD, PG_ID, TANID)
+);
