@@ -37,15 +37,6 @@ Partial Public Module FK01
         Return 0
     End Function
 
-    ' 画面 (ウィンドウハンドル) を前面に出す。0 = 正常、-255 = 画面が無い
-    Public Function FK01_FncToTopGamen(ByRef PI_hWnd As IntPtr, ByRef PO_ErrMsg As String) As Integer
-        Dim frm As Form = TryCast(Control.FromHandle(PI_hWnd), Form)
-        If frm Is Nothing Then Return -255
-        frm.Activate()
-        frm.BringToFront()
-        Return 0
-    End Function
-
     ' 運用設定 (C15_UNYO) の PI_PgId・PI_TanCd・PI_Key の値を読む (PO_Bikou1/2、PO_KeyNm も)。
     ' 0 = 取得、15 = 設定なし、-255 = エラー (PO_ErrMsg)
     Public Function FK01_GetUnyoInfoOne(ByVal PI_PgId As String, ByVal PI_TanCd As String, ByVal PI_Key As String, ByRef PO_Val As String, ByRef PO_ErrMsg As String,

@@ -664,3 +664,12 @@ CREATE TABLE IF NOT EXISTS M31_TOKSK_BNR (
     CNTER integer NOT NULL DEFAULT 0,
     PRIMARY KEY (KAISYA_CD, TOKSK_BNR_CD)
 );
+
+-- 担当者権限マスタ (許可区分 0:使用不可 1:照会のみ 2:追加・変更 3:追加・変更・削除、行が無ければ 3)
+CREATE TABLE IF NOT EXISTS M30_KENGEN (
+    KAISYA_CD varchar(2) NOT NULL,
+    TAN_CD varchar(10) NOT NULL,
+    PG_ID varchar(10) NOT NULL,
+    KYOKA_KBN integer NOT NULL DEFAULT 3,
+    PRIMARY KEY (KAISYA_CD, TAN_CD, PG_ID)
+);
