@@ -8,3 +8,9 @@ DO $$ BEGIN
     CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = tsql_concat);
 EXCEPTION WHEN duplicate_function THEN NULL;
 END $$;
+-- The legacy catalog views sysobjects (user tables: xtype 'U') and syscolumns, names in upper case as the program spells them.
+CREATE OR REPLACE VIEW sysobjects AS
+    SELECT c.oid::integer AS id, upper(c.relname) AS name, 'U'::text AS xtype
+    FROM pg_class c JOIN pg_namespace n ON n.oid = c.relnamespace WHERE c.relkind = 'r' AND n.nspname = current_schema();
+CREATE OR REPLACE VIEW syscolumns AS
+    SELECT a.attrelid::integer AS id, upper(a.attname) AS name FROM pg_attribute a WHERE a.attnum > 0 AND NOT a.attisdropped;
