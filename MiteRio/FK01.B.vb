@@ -5,6 +5,8 @@ Imports System.Globalization
 ''' </summary>
 Partial Public Module FK01
 
+    Public gstrKidoMode As String = ""          '起動引数のモード (即時修正)
+    Public gstrKidoDataNo As String = ""        '起動引数のデータNo
     Public gunyKESSAN_MD As String = "0331"     '運用設定 決算月日 (MMdd)
     Public gunyKAISI_YMD As String = ""         '運用設定 運用開始日 (yyyyMMdd)
 

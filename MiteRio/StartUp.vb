@@ -48,6 +48,8 @@ Public Module StartUp
         gstrInpMan = arg(1, "InpMan")
         gstrTanmatu = arg(2, "Tanmatu")
         gstrTanmatuName = arg(3, "TanmatuName")
+        gstrKidoMode = If(PI_Args.Length > 5, PI_Args(PI_Args.Length - 2), "")      '起動モード (… 0 即時修正 DataNo では "即時修正")
+        gstrKidoDataNo = If(PI_Args.Length > 5, PI_Args(PI_Args.Length - 1), "")
         gstrInpJigyou = ini("Default", "Jigyou")
         gstrExeDirNm = Path.GetFullPath(Path.Combine(strDir, ini("Folder", "Exe")))
         gstrXlsDirNm = Path.GetFullPath(Path.Combine(strDir, ini("Folder", "Xls")))

@@ -1975,6 +1975,10 @@ Module MDL_F70_001
                             strTable = "D55_SEIBI_HD"
                             strTableJpn = "整備完了ヘッダ"
                             strCol = "TAN_CD"
+                        Case 13
+                            strTable = "D57_SEIBIURI_HD"
+                            strTableJpn = "整備売上ヘッダ"
+                            strCol = "TAN_CD"
                         Case 14
                             strTable = "D71_NYUKN_HD"
                             strTableJpn = "入金ヘッダ"
