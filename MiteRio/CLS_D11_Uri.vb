@@ -226,6 +226,36 @@ Public Class CLS_D11_Uri
         Return C_NORMAL
     End Function
 
+    ' 受注 PI_JDataNo から作った売上伝票 (ヘッダ・明細) の一覧。C_NORMAL / C_ERROR (PO_ErrMsg)
+    Public Function GetDenpyoList_Jyu(ByVal PI_JDataNo As Integer, ByRef PO_List As List(Of gtypUriHd), ByRef PO_ErrMsg As String) As Integer
+        PO_ErrMsg = ""
+        PO_List = New List(Of gtypUriHd)
+        Dim ds As New DataSet
+        If m_Com01.ExecuteAdapter("SELECT DATA_NO FROM D11_URI_HD WHERE KAISYA_CD = @p0 AND JDATA_NO = @p1 ORDER BY DATA_NO", ds, "", gstrKaiCd, PI_JDataNo) < 0 Then
+            PO_ErrMsg = "売上データの読み込みに失敗しました。"
+            Return C_ERROR
+        End If
+        For Each dr As DataRow In ds.Tables(0).Rows
+            Dim hd As New gtypUriHd
+            If GetOneDenpyo(CInt(dr(0)), 0, hd, PO_ErrMsg) <> 0 Then Return C_ERROR
+            PO_List.Add(hd)
+        Next
+        Return C_NORMAL
+    End Function
+
+    ' 受注 PI_JDataNo から作った売上データ (回収予定も) と出荷データ (倉庫別商品の出庫も) を削除する。C_NORMAL / C_ERROR (PO_ErrMsg)
+    Public Function Delete_SyukkaUri_Jyu(ByVal PI_KaiCd As String, ByVal PI_JDataNo As Integer, ByRef PO_ErrMsg As String) As Integer
+        Dim strUri As String = "IN (SELECT DATA_NO FROM D11_URI_HD WHERE KAISYA_CD = @p0 AND JDATA_NO = @p1)"
+        For Each strSql As String In {"DELETE FROM R13_KAISYU_YOTEI WHERE KAISYA_CD = @p0 AND DATA_NO " & strUri,
+                                      "DELETE FROM D12_URI_BD WHERE KAISYA_CD = @p0 AND DATA_NO " & strUri,
+                                      "DELETE FROM D11_URI_HD WHERE KAISYA_CD = @p0 AND JDATA_NO = @p1",
+                                      "DELETE FROM R31_SOUKO_HIN WHERE KAISYA_CD = @p0 AND DENKU_CD = 'B10' AND DATA_NO IN (SELECT SYUKKA_DATA_NO FROM D08_SYUKKA WHERE KAISYA_CD = @p0 AND JDATA_NO = @p1)",
+                                      "DELETE FROM D08_SYUKKA WHERE KAISYA_CD = @p0 AND JDATA_NO = @p1"}
+            If RunResult(m_Com01.RunSql(strSql, 0, PI_KaiCd, PI_JDataNo), "売上・出荷データ", PO_ErrMsg) <> C_NORMAL Then Return C_ERROR
+        Next
+        Return C_NORMAL
+    End Function
+
     ' 更新系SQLの結果を C_NORMAL / C_ERROR にする
     Private Function RunResult(ByVal PI_Rtn As Com01Def.Com01Err, ByVal PI_TableJpn As String, ByRef PO_ErrMsg As String) As Integer
         PO_ErrMsg = ""

@@ -14,3 +14,6 @@ CREATE OR REPLACE VIEW sysobjects AS
     FROM pg_class c JOIN pg_namespace n ON n.oid = c.relnamespace WHERE c.relkind = 'r' AND n.nspname = current_schema();
 CREATE OR REPLACE VIEW syscolumns AS
     SELECT a.attrelid::integer AS id, upper(a.attname) AS name FROM pg_attribute a WHERE a.attnum > 0 AND NOT a.attisdropped;
+-- ISNULL(integer column, '') as SQL Server runs it: the result keeps the column's type, '' converts to 0.
+CREATE OR REPLACE FUNCTION isnull(integer, text) RETURNS integer
+    LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1, cast(coalesce(nullif($2, ''''), ''0'') AS integer))';
