@@ -27,7 +27,7 @@ Public Class FRM_D06_001
         pnl1.Controls.Add(New Label With {.Text = "受注データNo", .Location = New Point(10, 11), .AutoSize = True})
         pnl1.Controls.AddRange({txtJDataNo, lblHd, lstMeisai, lblUriDen})
         For Each s As String In {"行", "伝区", "商品コード", "品名", "品種分類", "数量", "単価", "金額", "出荷"}
-            lstMeisai.Columns.Add(s, If(s = "品名", 200, 80))
+            lstMeisai.Columns.Add(s, If(s = "品名", 200, If(s.Length <= 2, 50, 80)))
         Next
         btnF5.Text = "出荷" : btnF6.Text = "再出荷" : btnF9.Text = "出荷取消"
         AddHandler txtJDataNo.KeyDown, Sub(sender, e) If e.KeyCode = Keys.Enter Then SubOpen(txtJDataNo.Text)
@@ -82,7 +82,7 @@ Public Class FRM_D06_001
         With ds.Tables("HD").Rows(0)
             m_StartYmd = CStr(!START_YMD)
             lblHd.Text = "受注No " & CStr(!JYU_NO) & "　得意先 " & CStr(!TOKSK_CD) & " " & CStr(!TOKSK_NM1) & "　現場 " & CStr(!GENBA_NM1) & vbCrLf &
-                         "開始日 " & Com06_DayFmt(!START_YMD) & "　配達日 " & Com06_DayFmt(!HAIT_YMD) & "　税処理 " & CType(CInt(!TAX_PROC_FL), FKDef.genmTaxProcFl).ToString() &
+                         "開始日 " & Com06_DayFmt(!START_YMD) & "　配達日 " & Com06_DayFmt(!HAIT_YMD) & "　税処理 " & If(CInt(!TAX_PROC_FL) <= 5, {"請求時外税", "伝票外税", "伝票内税", "伝票明細外税", "行外税", "稼動明細外税"}(CInt(!TAX_PROC_FL)), "なし") &
                          "　" & If(CInt(!GENKAKE_FL) = FKDef.genmGenKakeFl.Cash, "現金", "掛") & "　" & If(CInt(!SYUKKA_ALL_FL) = 1, "全出荷済", "")
             If FncSetToksk(CStr(!TOKSK_CD), PO_ErrMsg) <> 0 Then Return -255
         End With

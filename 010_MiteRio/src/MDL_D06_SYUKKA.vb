@@ -284,16 +284,15 @@ Module MDL_D06_SYUKKA
 
             If g_UriAraikaeFl_Rental = True Then
 
-                ' Tables(1) and Tables(2) are addressed by the order in which the reads above
-                ' filled m_ds. Changing which reads run, or their order, changes what these
-                ' indexes point to.
+                ' Tables(1) is the rental read, which runs right after the first read. The
+                ' sales read is addressed by its name, because it is Tables(1) when rental is off.
                 If m_ds.Tables(1).Rows.Count > 0 Then
                     If MakeList_UriHd(m_ds.Tables(1), enmUriDenType.Rental, PO_ErrMsg) <> C_NORMAL Then Exit Function
                 End If
             End If
             If g_UriAraikaeFl_Hanbai = True Then
-                If m_ds.Tables(2).Rows.Count > 0 Then
-                    If MakeList_UriHd(m_ds.Tables(2), enmUriDenType.Hanbai, PO_ErrMsg) <> C_NORMAL Then Exit Function
+                If m_ds.Tables("Hanbai").Rows.Count > 0 Then
+                    If MakeList_UriHd(m_ds.Tables("Hanbai"), enmUriDenType.Hanbai, PO_ErrMsg) <> C_NORMAL Then Exit Function
                 End If
 
 
@@ -1928,6 +1927,9 @@ Module MDL_D06_SYUKKA
 
             BdTotal.Initialize()
 
+            '前回この処理で追加した伝票消費税行は作り直す
+            PO_UriData.Bd.RemoveAll(Function(b) b.JDATA_NO = 0 AndAlso (b.DENKU_CD = "961" OrElse b.DENKU_CD = "971"))
+
             aryTotalByZeirit(0).Initialize()
 
             NowTaxLine.Initialize()
@@ -2231,10 +2233,10 @@ Module MDL_D06_SYUKKA
                     intSyukkaDataNo = ReturnSyukkaDataNo(UriBd.JDATA_NO, UriBd.JMEI_SEQ)
                     ' Each sales line is tied to the shipment made from the same order line (same
                     ' JDATA_NO and JMEI_SEQ). 590 lines come from 490 order lines, which
-                    ' MakeList_Syukka skips, so they never have a shipment and get 0. Any other
-                    ' line with no match fails the whole write; a negative result counts as no
-                    ' match.
-                    If UriBd.DENKU_CD = "590" Then
+                    ' MakeList_Syukka skips, and slip tax lines (961, 971) come from no order
+                    ' line, so they never have a shipment and get 0. Any other line with no match
+                    ' fails the whole write; a negative result counts as no match.
+                    If UriBd.DENKU_CD = "590" OrElse UriBd.DENKU_CD = "961" OrElse UriBd.DENKU_CD = "971" Then
                         intSyukkaDataNo = 0
                     Else
                         If intSyukkaDataNo < 0 Then
