@@ -16,7 +16,7 @@ Partial Public Module FK01
     ' 運用設定 (C15_UNYO、PG_ID "C15") の値を FK01 の運用設定に読む (無いキーは初期値のまま)
     Public Function FK01_ReadSysUnyo(ByRef PO_ErrMsg As String) As Integer
         Dim strVal As String = "", s1 As String = "", s2 As String = "", s3 As String = ""
-        For Each strKey As String In {"KESSAN_MD", "KAISI_YMD", "SYUKKA_URI_YMD", "TAX_LAST_LINE_NO", "ZEI_CD", "HIN_BNR1", "HIN_BNR2"}
+        For Each strKey As String In {"KESSAN_MD", "KAISI_YMD", "SYUKKA_URI_YMD", "TAX_LAST_LINE_NO", "ZEI_CD", "HIN_BNR1", "HIN_BNR2", "INP_TAN_KBN", "USE_SOUKO"}
             Select Case FK01_GetUnyoInfoOne("C15", "", strKey, strVal, PO_ErrMsg, s1, s2, s3)
                 Case 0
                     Select Case strKey
@@ -27,6 +27,8 @@ Partial Public Module FK01
                         Case "ZEI_CD" : gunyZEI_CD = strVal
                         Case "HIN_BNR1" : gstrHIN_BNR1 = strVal
                         Case "HIN_BNR2" : gstrHIN_BNR2 = strVal
+                        Case "INP_TAN_KBN" : gunyINP_TAN_KBN = CType(CInt(Val(strVal)), FKDef.genmInpTanKbn)
+                        Case "USE_SOUKO" : gunyUSE_SOUKO = CType(CInt(Val(strVal)), FKDef.genmKyokaKbn)
                     End Select
                 Case 15
                 Case Else

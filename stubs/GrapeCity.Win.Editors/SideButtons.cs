@@ -19,10 +19,19 @@ namespace GrapeCity.Win.Editors
             set { visible = value; if (control != null) control.Visible = value != ButtonVisibility.NotShown; }
         }
 
+        bool enabled = true;
+        /// <summary>A disabled side button does not react to clicks.</summary>
+        public bool Enabled
+        {
+            get => enabled;
+            set { enabled = value; if (control != null) control.Enabled = value; }
+        }
+
         internal Control GetControl(EditBase owner)
         {
             Owner = owner;
-            return control ?? (control = Create());
+            if (control == null) { control = Create(); control.Enabled = enabled; }
+            return control;
         }
 
         internal abstract Control Create();
