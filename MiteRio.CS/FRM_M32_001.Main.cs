@@ -63,7 +63,7 @@ namespace MiteRio
             txtBikou, txtBikou2, txtBikou3, txtGotantou, txtTokskKbn1, txtIraininNm, txtJidoBankCd, txtJidoBankNm, txtJidoSitenCd, txtJidoSitenNm,
             txtJidoKozaNo, txtJidoMeigi, txtYayoiHjo, txtSeqskCd;
         private Ctl_ColorCheck chkOyaFl;
-        private Ctl_GcColorCombo cboNyukinGrpKbn, cboSimeType;
+        private Ctl_GcColorCombo cboNyukinGrpKbn, cboSimeType, cboTaxProcFl, cboGenkakeFl;
         private Ctl_GcColorNum txtYsn_t_gak, txtYsn_r_gak, txtTkaKakeRate, txtTkaKakeRateRent, txtTegataSite, txtHosyoNissu;
         private Label lblMntYmd, lblInpman, lblCnter, lblSeqskRm;
 
@@ -100,20 +100,20 @@ namespace MiteRio
             radSearchKm = new Ctl_ColorRadio { Text = "カナ", AutoSize = true };
             radSearchNm = new Ctl_ColorRadio { Text = "名称", AutoSize = true };
             cboItiranJigyou = new Ctl_GcColorCombo { DropDownStyle = ComboBoxStyle.DropDownList };
-            btnHyoji = new Button { Text = "表示", Size = new Size(70, 26) };
+            btnHyoji = new Button { Text = "表示" };
             btnHyoji.Click += (s, e) => FncShowItiran();
-            lblMode = new Label { TextAlign = ContentAlignment.MiddleCenter, BorderStyle = BorderStyle.FixedSingle };
+            lblMode = new Label { TextAlign = ContentAlignment.MiddleCenter, Dock = DockStyle.Right, Width = 120 };
+            pnlTitle.Controls.Add(lblMode);
             lblCurrentName = new Label { AutoSize = false };
-            Place(pnlTop, "検索", txtJoken, 8, 6, 200);
-            Place(pnlTop, null, radSearchCd, 258, 6, 70);
-            Place(pnlTop, null, radSearchKm, 328, 6, 60);
-            Place(pnlTop, null, radSearchNm, 388, 6, 60);
-            Place(pnlTop, "事業所", cboItiranJigyou, 460, 6, 140);
-            Place(pnlTop, null, btnHyoji, 660, 4, 70);
-            Place(pnlTop, null, lblMode, 1040, 6, 120);
+            Place(pnlTop, "検索", txtJoken, 8, 6, 200, 40);
+            Place(pnlTop, null, radSearchCd, 260, 6, 70);
+            Place(pnlTop, null, radSearchKm, 330, 6, 60);
+            Place(pnlTop, null, radSearchNm, 390, 6, 60);
+            Place(pnlTop, "事業所", cboItiranJigyou, 470, 6, 140, 50);
+            Place(pnlTop, null, btnHyoji, 680, 4, 70);
             Place(pnlTop, null, lblCurrentName, 8, 34, 800);
             spdMaster = new FarPoint.Win.Spread.FpSpread { Dock = DockStyle.Fill };
-            spdMaster.Sheets.Add(new SheetView());
+            spdMaster.Sheets.AddRange(new[] { new SheetView() });
             lblSetumei = new Label { Dock = DockStyle.Bottom, Height = 36, BorderStyle = BorderStyle.FixedSingle };
             Ani_ProgressRev1 = new Ani_ProgressRev { Size = new Size(120, 16), Location = new Point(880, 36), Visible = false };
             pnlTop.Controls.Add(Ani_ProgressRev1);
@@ -135,7 +135,7 @@ namespace MiteRio
             txtItiranDate = new Ctl_GcColorDate();
             txtItiranNum = new Ctl_GcColorNum();
             cboItiranCombo = new Ctl_GcColorCombo { DropDownStyle = ComboBoxStyle.DropDownList };
-            cboItiranCombo.SelectedIndexChanged += cboItiranCombo_SelectedIndexChanged;
+            cboItiranCombo.TextChanged += cboItiranCombo_SelectedIndexChanged;
             cboItiranKeisyoNm = new Ctl_GcColorCombo { MaxLength = 4 };
             cboItiranKeisyoNm.AddList("御中", "御中");
             cboItiranKeisyoNm.AddList("様", "様");
@@ -188,7 +188,10 @@ namespace MiteRio
             chkOyaFl = new Ctl_ColorCheck { Text = "請求先として使用", AutoSize = true };
             chkOyaFl.CheckedChanged += (s, e) => { txtSeqskCd.ReadOnly = chkOyaFl.Checked; if (chkOyaFl.Checked) { txtSeqskCd.Text = txtCd.Text; lblSeqskRm.Text = ""; } };
             cboSimeType = new Ctl_GcColorCombo { DropDownStyle = ComboBoxStyle.DropDownList };
-            foreach (var v in MDL_M32_Main.m_listSimeType) cboSimeType.AddList(v.NM, v.VAL);
+            cboTaxProcFl = new Ctl_GcColorCombo { DropDownStyle = ComboBoxStyle.DropDownList };
+            cboGenkakeFl = new Ctl_GcColorCombo { DropDownStyle = ComboBoxStyle.DropDownList };
+            foreach (var kv in KobetuCombos())
+                foreach (var v in kv.Value.lst) kv.Key.AddList(v.NM, v.VAL);
             cboNyukinGrpKbn = new Ctl_GcColorCombo { MaxLength = 10 };
             txtTegataSite = N(3, 999); txtYsn_t_gak = N(12, 999999999999m); txtYsn_r_gak = N(12, 999999999999m);
             txtHosyoNissu = N(2, 99); txtTkaKakeRate = N(3, 255); txtTkaKakeRateRent = N(3, 255);
@@ -198,7 +201,7 @@ namespace MiteRio
                 "ｺｰﾄﾞ", txtCd, "名称１", txtNm1, "名称２", txtNm2, "敬称", txtKeisyoNm, "略名", txtRm, "カナ", txtKm,
                 "郵便番号", txtPostNo, "住所１", txtAdr1, "住所２", txtAdr2, "電話番号", txtTelno, "FAX", txtFaxno, "メール", txtMail,
                 "URL", txtUrl, "先方担当者", txtGotantou, "", chkOyaFl, "請求先", txtSeqskCd, "", lblSeqskRm, "締切形式", cboSimeType,
-                "入金ｸﾞﾙｰﾌﾟ", cboNyukinGrpKbn, "手形ｻｲﾄ", txtTegataSite,
+                "税処理区分", cboTaxProcFl, "現掛区分", cboGenkakeFl, "入金ｸﾞﾙｰﾌﾟ", cboNyukinGrpKbn, "手形ｻｲﾄ", txtTegataSite,
                 "与信常備限度額", txtYsn_t_gak, "与信臨時限度額", txtYsn_r_gak, "保証日数", txtHosyoNissu,
                 "販売単価掛率", txtTkaKakeRate, "ﾚﾝﾀﾙ単価掛率", txtTkaKakeRateRent, "得意先区分1", txtTokskKbn1,
                 "備考", txtBikou, "備考2", txtBikou2, "備考3", txtBikou3, "弥生補助", txtYayoiHjo, "振込依頼人名", txtIraininNm,
@@ -207,8 +210,8 @@ namespace MiteRio
                 "更新日時", lblMntYmd, "入力担当者", lblInpman, "更新回数", lblCnter };
             for (int i = 0; i < items.Length; i += 2)
             {
-                int k = i / 2, col = k / 20;
-                Place(pnlKobetu, (string)items[i], (Control)items[i + 1], 10 + col * 580, 10 + (k % 20) * 28, 320);
+                int k = i / 2, col = k / 22;
+                Place(pnlKobetu, (string)items[i], (Control)items[i + 1], 10 + col * 390, 8 + (k % 22) * 26, 260);
             }
             pnl1.Controls.Add(pnlItiran);
             pnl1.Controls.Add(pnlKobetu);
@@ -216,12 +219,12 @@ namespace MiteRio
         }
 
         // 見出しラベル (PI_Label が null なら無し) と部品を置く
-        private static void Place(Control PI_Parent, string PI_Label, Control PI_Ctl, int x, int y, int w)
+        private static void Place(Control PI_Parent, string PI_Label, Control PI_Ctl, int x, int y, int w, int PI_LabelW = 110)
         {
             if (PI_Label != null)
             {
-                PI_Parent.Controls.Add(new Label { Text = PI_Label, Location = new Point(x, y + 3), Size = new Size(110, 20) });
-                x += 112;
+                PI_Parent.Controls.Add(new Label { Text = PI_Label, Location = new Point(x, y + 3), Size = new Size(PI_LabelW, 18) });
+                x += PI_LabelW + 2;
             }
             PI_Ctl.Location = new Point(x, y);
             PI_Ctl.Size = new Size(w, 22);
@@ -300,7 +303,7 @@ namespace MiteRio
             if (m_curEditor is GcComboBox cbo)
             {
                 if (PI_Col == 5 || PI_Col == 33) cbo.Text = strText;
-                else FK04.FK04_GetComboSelectIndex((Ctl_GcColorCombo)cbo, sv.Cells[PI_Row, PI_Col == 29 ? 28 : PI_Col - 1].Text, true, -1, 0);
+                else FK04.FK04_GetComboSelectIndex((Ctl_GcColorCombo)cbo, PI_Col == 29 ? CellInt(sv, PI_Row, 28).ToString() : sv.Cells[PI_Row, PI_Col - 1].Text, true, -1, 0);
             }
             else if (m_curEditor is GcNumber) m_curEditor.Text = strText.Replace(",", "");
             else if (m_curEditor is GcDateTime) m_curEditor.Text = strText.Replace("/", "").Trim();
@@ -317,11 +320,11 @@ namespace MiteRio
             if (m_curEditor != cboItiranCombo || m_curCol != 29 || cboItiranCombo.SelectedItem == null) return;
             SheetView sv = spdMaster.ActiveSheet;
             string strVal = Conversions.ToString(cboItiranCombo.SelectedItem.Tag);
-            if (sv.Cells[m_curRow, 28].Text == strVal) return;
+            if (CellInt(sv, m_curRow, 28).ToString() == strVal) return;
             sv.Cells[m_curRow, 28].Text = strVal;
             // 締日は都度なら 0、月締で 0 なら末日 (99)
             if (strVal == ((int)FKDef.genmSimeType.Tudo).ToString()) sv.Cells[m_curRow, 30].Value = 0;
-            else if (Conversions.ToInteger(sv.Cells[m_curRow, 30].Value) == 0) sv.Cells[m_curRow, 30].Value = 99;
+            else if (CellInt(sv, m_curRow, 30) == 0) sv.Cells[m_curRow, 30].Value = 99;
             sv.Cells[m_curRow, 29].Text = CreateSimeTypeString(m_curRow);
             sv.Cells[m_curRow, m_chgCol].Value = "1";
             sv.RowHeader.Rows[m_curRow].BackColor = FK01.gcolorChangeRow;
@@ -404,13 +407,21 @@ namespace MiteRio
         private string CreateSimeTypeString(int PI_Row)
         {
             SheetView sv = spdMaster.ActiveSheet;
-            string s = MstDef.GetValListNm(ref MDL_M32_Main.m_listSimeType, sv.Cells[PI_Row, 28].Text);
-            if (sv.Cells[PI_Row, 28].Text.Trim() == ((int)FKDef.genmSimeType.Tuki).ToString())
+            int intType = CellInt(sv, PI_Row, 28);
+            string s = MstDef.GetValListNm(ref MDL_M32_Main.m_listSimeType, intType);
+            if (intType == (int)FKDef.genmSimeType.Tuki)
             {
-                int intDay = Conversions.ToInteger(sv.Cells[PI_Row, 30].Value);
+                int intDay = CellInt(sv, PI_Row, 30);
                 s += intDay == 99 ? " 末日" : " " + intDay + "日";
             }
             return s;
+        }
+
+        // セルの数値 (区分の列は値が列挙型のこともある)
+        private static int CellInt(SheetView sv, int PI_Row, int PI_Col)
+        {
+            object v = sv.Cells[PI_Row, PI_Col].Value;
+            return v is Enum || v is bool ? Convert.ToInt32(v) : (int)Conversion.Val(sv.Cells[PI_Row, PI_Col].Text.Replace(",", ""));
         }
 
         // 最終請求締切日と請求書の発行状況
@@ -566,12 +577,18 @@ namespace MiteRio
             { txtJidoBankCd, "JIDO_BANK_CD" }, { txtJidoBankNm, "JIDO_BANK_NM" }, { txtJidoSitenCd, "JIDO_SITEN_CD" },
             { txtJidoSitenNm, "JIDO_SITEN_NM" }, { txtJidoKozaNo, "JIDO_KOZA_NO" }, { txtJidoMeigi, "JIDO_MEIGI" } };
 
+        // 個別のリストと得意先の項目
+        private Dictionary<Ctl_GcColorCombo, (string fld, List<MstDef.gtypValNm> lst)> KobetuCombos() => new Dictionary<Ctl_GcColorCombo, (string, List<MstDef.gtypValNm>)> {
+            { cboSimeType, ("SIME_TYPE", MDL_M32_Main.m_listSimeType) }, { cboTaxProcFl, ("TAX_PROC_FL", MDL_M32_Main.m_listTaxProcFl) },
+            { cboGenkakeFl, ("GENKAKE_FL", MDL_M32_Main.m_listGenkakeFl) } };
+
         private void SetKobetu(CLS_M32_Toksk.gtypToksk PI_Toksk)
         {
             foreach (var kv in KobetuFields())
                 kv.Key.Text = Conversions.ToString(typeof(CLS_M32_Toksk.gtypToksk).GetField(kv.Value).GetValue(PI_Toksk)).Trim();
             chkOyaFl.Checked = PI_Toksk.OYA_FL == FKDef.genmOyaFl.Oya;
-            FK04.FK04_GetComboSelectIndex(cboSimeType, ((int)PI_Toksk.SIME_TYPE).ToString(), true, -1, 0);
+            foreach (var kv in KobetuCombos())
+                FK04.FK04_GetComboSelectIndex(kv.Key, Convert.ToInt32(typeof(CLS_M32_Toksk.gtypToksk).GetField(kv.Value.fld).GetValue(PI_Toksk)).ToString(), true, -1, 0);
         }
 
         // 個別の入力を m_kobetu に入れる
@@ -584,12 +601,17 @@ namespace MiteRio
                 string s = kv.Key.Text.Trim();
                 fi.SetValue(obj, fi.FieldType == typeof(string) ? (object)s : Convert.ChangeType(s == "" ? "0" : s, fi.FieldType));
             }
+            var simeType = m_kobetu.SIME_TYPE;
+            foreach (var kv in KobetuCombos())
+            {
+                var fi = typeof(CLS_M32_Toksk.gtypToksk).GetField(kv.Value.fld);
+                fi.SetValue(obj, Enum.ToObject(fi.FieldType, Conversions.ToInteger(kv.Key.SelectedItem.Tag)));
+            }
             m_kobetu = (CLS_M32_Toksk.gtypToksk)obj;
+            // 締日は都度なら 0、月締に変えたら末日 (99)
+            if (simeType != m_kobetu.SIME_TYPE) m_kobetu.SIME_YMD1 = m_kobetu.SIME_TYPE == FKDef.genmSimeType.Tudo ? 0 : 99;
             m_kobetu.OYA_FL = chkOyaFl.Checked ? FKDef.genmOyaFl.Oya : FKDef.genmOyaFl.Ko;
             if (chkOyaFl.Checked) m_kobetu.SEQSK_CD = m_kobetu.CD;
-            var simeType = (FKDef.genmSimeType)Conversions.ToInteger(cboSimeType.SelectedItem.Tag);
-            if (simeType != m_kobetu.SIME_TYPE) m_kobetu.SIME_YMD1 = simeType == FKDef.genmSimeType.Tudo ? 0 : 99;
-            m_kobetu.SIME_TYPE = simeType;
             m_kobetu.INPMAN = FK01.gstrInpMan;
         }
 
@@ -685,9 +707,11 @@ namespace MiteRio
                 object v = sv.Cells[PI_Row, col].Value;
                 string s = (col == 72 || col == 74 ? sv.Cells[PI_Row, col].Text.Replace("/", "") : sv.Cells[PI_Row, col].Text).Trim();
                 if (fi.FieldType == typeof(string)) fi.SetValue(obj, s);
-                else if (v is bool b) fi.SetValue(obj, b ? 1 : 0);
-                else fi.SetValue(obj, fi.FieldType.IsEnum ? Enum.ToObject(fi.FieldType, Conversions.ToInteger("0" + s.Replace(",", "")))
-                                                        : Convert.ChangeType(Conversions.ToDecimal("0" + s.Replace(",", "")), fi.FieldType));
+                else
+                {
+                    decimal d = v is bool || v is Enum ? Convert.ToInt32(v) : bool.TryParse(s, out bool b) ? (b ? 1 : 0) : (decimal)Conversion.Val(s.Replace(",", ""));
+                    fi.SetValue(obj, fi.FieldType.IsEnum ? Enum.ToObject(fi.FieldType, (int)d) : Convert.ChangeType(d, fi.FieldType));
+                }
             }
             t = (CLS_M32_Toksk.gtypToksk)obj;
             t.INPMAN = FK01.gstrInpMan;
@@ -724,6 +748,7 @@ namespace MiteRio
                         m_kousinRow = r;
                         if (sv.Cells[r, m_trkCol].Text == "")
                         {
+                            // 新規行 (コードの無い最後の空行は除く)
                             if (!blnDel && t.CD != "") i = cls.FncInsert(ref t, false, ref strMsg);
                         }
                         else if (blnDel) i = cls.FncDelete(t.CD, false, ref strMsg);
