@@ -3,36 +3,6 @@
 ''' </summary>
 Partial Public Class FKDef
 
-    ' 締切形式 0:月締 2:都度請求
-    Public Enum genmSimeType As Integer
-        Tuki = 0
-        Tudo = 2
-    End Enum
-
-    ' 税処理区分 (得意先は 0/4/9、伝票はその他も)
-    Public Enum genmTaxProcFl As Integer
-        SeiqSoto = 0
-        DenSoto = 1
-        DenUti = 2
-        DenMeisaiSoto = 3
-        GyoSoto = 4
-        KadoMeisaiSoto = 5
-        Nasi = 9
-    End Enum
-
-    ' 税端数区分 0:切捨 1:切上 2:四捨五入
-    Public Enum genmTaxHsuFl As Integer
-        Kirisute = 0
-        Kiriage = 1
-        Sisyagonyu = 2
-    End Enum
-
-    ' 現掛区分 1:掛売上 2:現金売上
-    Public Enum genmGenKakeFl As Integer
-        Kake = 1
-        Cash = 2
-    End Enum
-
     ' 請求書種類 0:不要 1:標準
     Public Enum genmSekPrnFl As Integer
         Fuyo = 0
