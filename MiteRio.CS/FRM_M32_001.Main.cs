@@ -291,6 +291,7 @@ namespace MiteRio
             m_curCol = PI_Col;
             if (PI_Row < 0 || PI_Row >= sv.RowCount || PI_Col < 0) return;
             if (sv.ActiveRowIndex != PI_Row || sv.ActiveColumnIndex != PI_Col) sv.SetActiveCell(PI_Row, PI_Col);
+            spdMaster.ShowActiveCell(VerticalPosition.Nearest, HorizontalPosition.Nearest);
             SetEditor();
             if (m_curEditor == null) return;
             Rectangle rc = spdMaster.GetCellRectangle(0, 0, PI_Row, PI_Col);
