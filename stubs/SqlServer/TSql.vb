@@ -26,6 +26,12 @@ Public Module TSql
             s = s.Substring(0, m.Index) & strNew & s.Substring(intEnd)
             m = Regex.Match(s, "\bCONVERT\s*\(", RegexOptions.IgnoreCase)
         End While
+        ' UNION の一方の '' AS 別名 が、他方では日時の列 (～YMD AS 同じ別名) → SQL Server は '' を日時 1900/01/01 にする
+        If Regex.IsMatch(s, "\bUNION\b", RegexOptions.IgnoreCase) Then
+            Dim strAll As String = s
+            s = Regex.Replace(s, "''(\s+AS\s+(\w+))", Function(u) If(Regex.IsMatch(strAll, "\w*YMD\s+AS\s+" & u.Groups(2).Value & "\b", RegexOptions.IgnoreCase),
+                                                                   "'1900/01/01 00:00:00'" & u.Groups(1).Value, u.Value), RegexOptions.IgnoreCase)
+        End If
         Return s
     End Function
 
