@@ -1,5 +1,5 @@
 ''' <summary>
-''' 得意先登録 (M32) と得意先マスタインポート (F01) が読む運用設定・画面色。
+''' 得意先登録 (M32)・得意先マスタインポート (F01)・商品登録 (M52) が読む運用設定・画面色。
 ''' </summary>
 Partial Public Module FK01
 
@@ -14,6 +14,42 @@ Partial Public Module FK01
         USE = 1
     End Enum
     Public gunyFB_HIKI_NYUKIN_OPTION As EN_FB_HIKI_NYUKIN_OPTION = EN_FB_HIKI_NYUKIN_OPTION.NO_USE
+
+    Public gunyGENKA_HOU As FKDef.genmGenkaHou = FKDef.genmGenkaHou.HyojunGenka    '販売原価計算法の初期値
+    Public gunyTANA_HOU As FKDef.genmTanaHou = FKDef.genmTanaHou.HyojunGenka      '棚卸評価法の初期値
+    Public gunyKAZEI_URI_CD As String = ""      '課税区分 (売上) の初期値
+    Public gunyKAZEI_SIR_CD As String = ""      '課税区分 (仕入) の初期値
+    Public gstrHIN_BNR1 As String = "商品分類１"  '商品分類の名称
+    Public gstrHIN_BNR2 As String = "商品分類２"
+    Public gstrHIN_BNR3 As String = "商品分類３"
+
+    ' 運用設定 (C15_UNYO、PG_ID "C15") のマスタ登録に使う値を読む (無いキーは初期値のまま)。0:正常 -255:エラー
+    Public Function FK01_ReadUnyo_Mst(ByRef PO_ErrMsg As String) As Integer
+        Dim strVal As String = "", s1 As String = "", s2 As String = "", s3 As String = ""
+        For Each strKey As String In {"KAIKEI_SOFT", "FB_HIKI_NYUKIN_OPTION", "ZEI_KEISAN_TOKSK", "HOSYO_SEQ_KBN_INI", "GENKA_HOU", "TANA_HOU",
+                                      "KAZEI_URI_CD", "KAZEI_SIR_CD", "HIN_BNR1", "HIN_BNR2", "HIN_BNR3"}
+            Select Case FK01_GetUnyoInfoOne("C15", "", strKey, strVal, PO_ErrMsg, s1, s2, s3)
+                Case 0
+                    Select Case strKey
+                        Case "KAIKEI_SOFT" : gunyKAIKEI_SOFT = CType(CInt(Val(strVal)), FKDef.genmKaikeiSoft)
+                        Case "FB_HIKI_NYUKIN_OPTION" : gunyFB_HIKI_NYUKIN_OPTION = CType(CInt(Val(strVal)), EN_FB_HIKI_NYUKIN_OPTION)
+                        Case "ZEI_KEISAN_TOKSK" : gunyZEI_KEISAN_TOKSK = CType(CInt(Val(strVal)), FKDef.genmZeiKeisan)
+                        Case "HOSYO_SEQ_KBN_INI" : gunyHOSYO_SEQ_KBN_INI = CType(CInt(Val(strVal)), FKDef.genmHosyoSeqFl)
+                        Case "GENKA_HOU" : gunyGENKA_HOU = CType(CInt(Val(strVal)), FKDef.genmGenkaHou)
+                        Case "TANA_HOU" : gunyTANA_HOU = CType(CInt(Val(strVal)), FKDef.genmTanaHou)
+                        Case "KAZEI_URI_CD" : gunyKAZEI_URI_CD = strVal.Trim
+                        Case "KAZEI_SIR_CD" : gunyKAZEI_SIR_CD = strVal.Trim
+                        Case "HIN_BNR1" : gstrHIN_BNR1 = strVal
+                        Case "HIN_BNR2" : gstrHIN_BNR2 = strVal
+                        Case "HIN_BNR3" : gstrHIN_BNR3 = strVal
+                    End Select
+                Case 15
+                Case Else
+                    Return -255
+            End Select
+        Next
+        Return 0
+    End Function
 
     Public gcolorChangeRow As Color = Color.Yellow                      '変更した行の行見出し
     Public gcolorModeNew As Color = Color.FromArgb(255, 192, 192)       'モード表示「新規」

@@ -645,19 +645,19 @@ public partial class FRM_M52_001 : FRM_COM01_001
 		{
 			ShowSetumei(0, 77);
 		}
-		else if (sender == txtUriTnk1_NukiHi)
+		else if (sender == txtUriTnk1_NukiKihon)
 		{
 			ShowSetumei(0, 78);
 		}
-		else if (sender == txtUriTnk2_NukiHi)
+		else if (sender == txtUriTnk2_NukiKihon)
 		{
 			ShowSetumei(0, 79);
 		}
-		else if (sender == txtUriTnk3_NukiHi)
+		else if (sender == txtUriTnk3_NukiKihon)
 		{
 			ShowSetumei(0, 80);
 		}
-		else if (sender == txtUriTnk4_NukiHi)
+		else if (sender == txtUriTnk4_NukiKihon)
 		{
 			ShowSetumei(0, 81);
 		}
