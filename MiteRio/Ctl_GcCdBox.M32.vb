@@ -1,5 +1,5 @@
 ' コードボックス: 得意先登録 (M32)・商品登録 (M52)・補助分類登録 (M21) が使う参照画面の選択イベント、名称、
-' 得意先分類・請求先・回収方法・口座・仕入先・商品分類１のマスタ引き
+' 得意先分類・請求先・回収方法・口座・仕入先・商品分類１・２のマスタ引き
 Partial Public Class Ctl_GcCdBox
 
     ' 参照画面で選んだとき (sender はこのボックス、Cd は選んだコード)
@@ -56,6 +56,12 @@ Partial Public Class Ctl_GcCdBox
 
     Private Function FncMst_HinBnr1(ByVal PI_Sansyo As Boolean, ByRef PO_Rm As String, ByRef PO_Nm1 As String, ByRef PO_Nm2 As String) As Integer
         Return FncMstCdNmRm(gstrHIN_BNR1, "SELECT HIN_BNR_CD, HIN_BNR_NM, HIN_BNR_NM AS RM FROM M51_HIN_BNR WHERE KAISYA_CD = @p0 AND HIN_BNR_KBN = '1'", "HIN_BNR_CD", PI_Sansyo, PO_Rm, PO_Nm1)
+    End Function
+
+    ' 商品分類２ (orgHinBnrCd1Text の分類１の下)
+    Private Function FncMst_HinBnr2(ByVal PI_Sansyo As Boolean, ByRef PO_Rm As String, ByRef PO_Nm1 As String, ByRef PO_Nm2 As String) As Integer
+        Return FncMstCdNmRm(gstrHIN_BNR2, "SELECT HIN_BNR_CD, HIN_BNR_NM, HIN_BNR_NM AS RM FROM M51_HIN_BNR WHERE KAISYA_CD = @p0 AND HIN_BNR_KBN = '2' AND HIN_BNR_CD1 = @p1",
+                            "HIN_BNR_CD", PI_Sansyo, PO_Rm, PO_Nm1, CType(orgHinBnrCd1Text, Control).Text.Trim)
     End Function
 
     Private Function FncMst_Sirsk(ByVal PI_Sansyo As Boolean, ByRef PO_Rm As String, ByRef PO_Nm1 As String, ByRef PO_Nm2 As String) As Integer

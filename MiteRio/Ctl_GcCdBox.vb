@@ -12,6 +12,7 @@ Partial Public Class Ctl_GcCdBox
         Buka
         Hin
         HinBnr1
+        HinBnr2
         TokskBnr
         Seqsk
         Kaisyu

@@ -310,7 +310,6 @@ namespace MiteRio
 			try
 			{
 				// The loop stops at RowCount - 2, so the last grid row is never validated.
-				// FncErrCheckHaihen runs to RowCount - 1 and does check it.
 				for (int intIndex = 0; intIndex <= this.m_sht.RowCount - 2; intIndex++)
 				{
 					blnChk = false;
@@ -849,9 +848,8 @@ namespace MiteRio
 			
 			try
 			{
-				// This loop covers every row up to RowCount - 1, including the last one, unlike
-				// the other category checks.
-				for (int intIndex = 0; intIndex <= this.m_sht.RowCount - 1; intIndex++)
+				// The last row is the blank entry row, as in the other category checks.
+				for (int intIndex = 0; intIndex <= this.m_sht.RowCount - 2; intIndex++)
 				{
 					blnChk = false;
 					blnDataOnly = false;
