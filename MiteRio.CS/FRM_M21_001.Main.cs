@@ -20,7 +20,7 @@ namespace MiteRio
 
         // 一覧出力のテンプレート・マクロと作業ファイル
         private const string C_LST_FMT_FILENM = "\\FkHb_ListFmtMst.xlsm";
-        private const string C_LST_EXP_MACRO_NM = ExcelApplication.C_LIST_EXPORT;
+        private const string C_LST_EXP_MACRO_NM = "ListExport";
         private const string C_WK_TXTFILE_NM = "\\M21_ListFmt.txt";
         private const string C_WK_EXP_TXTFILE_NM = "\\M21_ListData.txt";
 

@@ -51,6 +51,11 @@ Partial Public Module FK01
         Return 0
     End Function
 
+    ' 削除の権限 (FK01_GetKengen の権限のビット 8)
+    Public Function FK01_Kengen_CanDel(ByVal PI_Kengen As Integer) As Boolean
+        Return (PI_Kengen And 8) <> 0
+    End Function
+
     Public gcolorChangeRow As Color = Color.Yellow                      '変更した行の行見出し
     Public gcolorModeNew As Color = Color.FromArgb(255, 192, 192)       'モード表示「新規」
 

@@ -685,12 +685,12 @@ CREATE TABLE IF NOT EXISTS M23_KAISYU (
     PRIMARY KEY (KAISYA_CD, KAISYU_CD, GYO_NO)
 );
 
--- 権限マスタ (許可区分 0:使用不可 1:照会のみ 2:追加・変更 3:追加・変更・削除)
+-- 担当者権限マスタ (KENGEN: 1 照会 + 2 追加 + 4 修正 + 8 削除)
 CREATE TABLE IF NOT EXISTS M30_KENGEN (
     KAISYA_CD varchar(2) NOT NULL,
-    TAN_CD varchar(4) NOT NULL,
+    TAN_CD varchar(10) NOT NULL,
     PG_ID varchar(10) NOT NULL,
-    KYOKA_KBN integer NOT NULL DEFAULT 3,
+    KENGEN integer NOT NULL DEFAULT 0,
     PRIMARY KEY (KAISYA_CD, TAN_CD, PG_ID)
 );
 

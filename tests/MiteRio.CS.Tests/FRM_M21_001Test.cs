@@ -176,7 +176,7 @@ namespace MiteRio.CS.Tests
             File.Delete(strFile);
             var args = new object[] { strWk, strFile, strMsg };
             Assert.Equal(0, (int)Call("MakeExcelWkTxt", args));
-            Assert.Equal(0, Com08.COM08_RunMacro(FK01.gstrXlsDirNm, "\\FkHb_ListFmtMst.xlsm", ExcelApplication.C_LIST_EXPORT, strFile, ref strMsg, strWk));
+            Assert.Equal(0, Com08.COM08_RunMacro(FK01.gstrXlsDirNm, "\\FkHb_ListFmtMst.xlsm", "ListExport", strFile, ref strMsg, strWk));
             using (var wb = new XLWorkbook(strFile))
             {
                 var ws = wb.Worksheet(1);

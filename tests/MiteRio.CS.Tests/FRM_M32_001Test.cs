@@ -20,6 +20,7 @@ namespace MiteRio.CS.Tests
         public FRM_M32_001Test()
         {
             Db.Start();
+            Db.Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KENGEN) VALUES (@p0, @p1, 'M32', 15) ON CONFLICT (KAISYA_CD, TAN_CD, PG_ID) DO UPDATE SET KENGEN = 15", FK01.gstrKaiCd, FK01.gstrInpMan);
             Db.Exec("DELETE FROM M32_TOKSK WHERE TOKSK_CD LIKE 'T20%'");
             Db.Exec("INSERT INTO M20_JIGYOUSYO (KAISYA_CD, JIGYOU_CD, JIGYOU_RM) VALUES (@p0, @p1, '本社'), (@p0, 'T2', '支店') ON CONFLICT DO NOTHING", FK01.gstrKaiCd, FK01.gstrInpJigyou);
             Db.Exec("INSERT INTO M29_TANTO (KAISYA_CD, TAN_CD, TAN_NM, TAN_RM) VALUES (@p0, 'T20', '営業二郎', '二郎') ON CONFLICT DO NOTHING", FK01.gstrKaiCd);

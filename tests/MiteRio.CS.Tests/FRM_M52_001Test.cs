@@ -19,6 +19,7 @@ namespace MiteRio.CS.Tests
         public FRM_M52_001Test()
         {
             Db.Start();
+            Db.Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KENGEN) VALUES (@p0, @p1, 'M52', 15) ON CONFLICT (KAISYA_CD, TAN_CD, PG_ID) DO UPDATE SET KENGEN = 15", FK01.gstrKaiCd, FK01.gstrInpMan);
             Db.Exec("DELETE FROM M52_HIN WHERE HIN_CD LIKE 'T21%'");
             Db.Exec("INSERT INTO M20_JIGYOUSYO (KAISYA_CD, JIGYOU_CD, JIGYOU_RM) VALUES (@p0, 'T5', '商品支店') ON CONFLICT DO NOTHING", FK01.gstrKaiCd);
             Db.Exec("INSERT INTO M62_HIN_SYU (KAISYA_CD, HIN_SYU_CD, HIN_SYU_NM) VALUES (@p0, '01', '販売') ON CONFLICT DO NOTHING", FK01.gstrKaiCd);

@@ -8,6 +8,7 @@ Public Class MDL_F01_TokskTest
 
     Public Sub New()
         Db.Start()
+        Db.Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KENGEN) VALUES (@p0, @p1, 'M32', 15) ON CONFLICT (KAISYA_CD, TAN_CD, PG_ID) DO UPDATE SET KENGEN = 15", gstrKaiCd, gstrInpMan)
         Db.Exec("DELETE FROM M32_TOKSK WHERE TOKSK_CD LIKE 'T15%'")
         Db.Exec("INSERT INTO M20_JIGYOUSYO (KAISYA_CD, JIGYOU_CD, JIGYOU_RM) VALUES (@p0, 'T1', '取込') ON CONFLICT DO NOTHING", gstrKaiCd)
         Db.Exec("INSERT INTO M29_TANTO (KAISYA_CD, TAN_CD, TAN_RM) VALUES (@p0, 'T15', '取込') ON CONFLICT DO NOTHING", gstrKaiCd)
