@@ -87,9 +87,9 @@ Public Class FRM_F70_001
             Return -255
         End If
         intRtn = -255
-        m_frmSyori = New FRM_COM09_001(Me, True, {m_TaisyoNm(taisyo) & "コードを変更しています"})
+        MDL_F70_001.m_frmSyori = New FRM_COM09_001(Me, True, {m_TaisyoNm(taisyo) & "コードを変更しています"})
         Try
-            m_frmSyori.SetBarValue(intCnt, 0, 0)
+            MDL_F70_001.m_frmSyori.SetBarValue(intCnt, 0, 0)
             Select Case taisyo
                 Case MDL_F70_001.enmTaisyo.TokskCd : intRtn = ChangeTokskCd(PO_ErrMsg)
                 Case MDL_F70_001.enmTaisyo.GenbaCd : intRtn = ChangeGenbaCd(PO_ErrMsg)
@@ -107,8 +107,8 @@ Public Class FRM_F70_001
             End Select
         Finally
             If intRtn = 0 Then gcnnMain.Commit() Else gcnnMain.RollBack()
-            m_frmSyori.Close()
-            m_frmSyori = Nothing
+            MDL_F70_001.m_frmSyori.Close()
+            MDL_F70_001.m_frmSyori = Nothing
         End Try
         If intRtn = 0 Then PO_ErrMsg = intCnt & "件の" & m_TaisyoNm(taisyo) & "コードを変更しました。"
         Return intRtn
