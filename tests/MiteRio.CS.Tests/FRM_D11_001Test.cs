@@ -26,6 +26,7 @@ namespace MiteRio.CS.Tests
                     "(@p0, 11901, 1, 1, '510', '011H1', '足場板', 10, 300, 3000, 10, 3000, 300, 0, 500, 500, 50, 10), " +
                     "(@p0, 11901, 2, 2, '510', '011H2', 'ネット', 2, 1250, 2500, 10, 2500, 250, 0, 0, 0, 0, 0), " +
                     "(@p0, 11901, 3, 999, '961', 'ZEI', '消費税', 0, 0, 0, 0, 0, 0, 600, 0, 0, 0, 0)", kai);
+            Db.Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KENGEN) VALUES (@p0, @p1, 'D11', 15) ON CONFLICT (KAISYA_CD, TAN_CD, PG_ID) DO UPDATE SET KENGEN = 15", kai, FK01.gstrInpMan);
             Db.Exec("INSERT INTO C10_SAIBAN (KAISYA_CD, SAIBAN_KBN, DEN_NO) VALUES (@p0, '5', 500) ON CONFLICT (KAISYA_CD, SAIBAN_KBN) DO UPDATE SET DEN_NO = 500, SAIBANHOU = 0", kai);
         }
 
@@ -83,7 +84,7 @@ namespace MiteRio.CS.Tests
         [Fact]
         public void ViewOnlyAndDeleteModesLockEditing()
         {
-            Db.Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@p0, @p1, 'D11', 1)", kai, FK01.gstrInpMan);
+            Db.Exec("UPDATE M30_KENGEN SET KENGEN = 1 WHERE KAISYA_CD = @p0 AND TAN_CD = @p1 AND PG_ID = 'D11'", kai, FK01.gstrInpMan);
             using (var frm = Open())
             {
                 EnterDenNo(frm, "11901");
