@@ -68,3 +68,64 @@ CREATE TABLE IF NOT EXISTS M54_TOKSK_HIN_TNK (
     CNTER integer NOT NULL DEFAULT 0,
     PRIMARY KEY (KAISYA_CD, TOKSK_CD, HIN_CD)
 );
+
+-- 仕入先別商品印刷マスタ (仕入先の品番・品名)
+CREATE TABLE IF NOT EXISTS M10_SIRSK_HIN_INSATU (
+    KAISYA_CD varchar(2) NOT NULL,
+    SIRSK_CD varchar(14) NOT NULL,
+    HIN_CD varchar(14) NOT NULL,
+    OUTHIN_CD varchar(30) NOT NULL DEFAULT '',
+    HIN_NM varchar(60) NOT NULL DEFAULT '',
+    PRIMARY KEY (KAISYA_CD, SIRSK_CD, HIN_CD)
+);
+
+-- 発注ヘッダ (HTU_STATE 1:見積依頼 2:注文。日付は 'yyyyMMdd'、CHG_YMD は 'yyyy/MM/dd HH:mm:ss')
+CREATE TABLE IF NOT EXISTS D21_HTU_HD (
+    KAISYA_CD varchar(2) NOT NULL,
+    HDATA_NO integer NOT NULL,
+    HTU_NO varchar(10) NOT NULL DEFAULT '',
+    HTU_STATE integer NOT NULL DEFAULT 1,
+    DEN_YMD varchar(8) NOT NULL DEFAULT '',
+    SIRSK_CD varchar(14) NOT NULL DEFAULT '',
+    SIRSK_NM1 varchar(60) NOT NULL DEFAULT '',
+    SIRSK_NM2 varchar(60) NOT NULL DEFAULT '',
+    GOTANTOU varchar(40) NOT NULL DEFAULT '',
+    POST_NO varchar(10) NOT NULL DEFAULT '',
+    NOUNYU_CD varchar(10) NOT NULL DEFAULT '',
+    NOUNYU_NM1 varchar(60) NOT NULL DEFAULT '',
+    NOUNYU_NM2 varchar(60) NOT NULL DEFAULT '',
+    ADR1 varchar(60) NOT NULL DEFAULT '',
+    ADR2 varchar(60) NOT NULL DEFAULT '',
+    TELNO varchar(20) NOT NULL DEFAULT '',
+    NOUKI_YMD varchar(8) NOT NULL DEFAULT '',
+    TAN_CD varchar(4) NOT NULL DEFAULT '',
+    INPMAN varchar(10) NOT NULL DEFAULT '',
+    JIGYOU_CD varchar(2) NOT NULL DEFAULT '',
+    BUKA_CD varchar(4) NOT NULL DEFAULT '',
+    TEKI_NM varchar(100) NOT NULL DEFAULT '',
+    TAX_PROC_FL integer NOT NULL DEFAULT 0,
+    DENHA_FL integer NOT NULL DEFAULT 0,
+    CHECK_FL integer NOT NULL DEFAULT 0,
+    CHG_YMD varchar(19) NOT NULL DEFAULT '',
+    CNTER integer NOT NULL DEFAULT 0,
+    PRIMARY KEY (KAISYA_CD, HDATA_NO)
+);
+
+-- 発注明細 (DENKU_CD は数値で比べられる伝票区分)
+CREATE TABLE IF NOT EXISTS D22_HTU_BD (
+    KAISYA_CD varchar(2) NOT NULL,
+    HDATA_NO integer NOT NULL,
+    LINE_NO integer NOT NULL,
+    DENKU_CD integer NOT NULL DEFAULT 0,
+    HIN_CD varchar(14) NOT NULL DEFAULT '',
+    HIN_NM1 varchar(60) NOT NULL DEFAULT '',
+    SUR numeric(13,3) NOT NULL DEFAULT 0,
+    TANI_NM varchar(10) NOT NULL DEFAULT '',
+    TANKA numeric(13,2) NOT NULL DEFAULT 0,
+    KIN numeric(13,0) NOT NULL DEFAULT 0,
+    IKKATUZEI numeric(13,0) NOT NULL DEFAULT 0,
+    BIKOU varchar(100) NOT NULL DEFAULT '',
+    NOUKI_YMD varchar(8) NOT NULL DEFAULT '',
+    CHECK_MK integer NOT NULL DEFAULT 0,
+    PRIMARY KEY (KAISYA_CD, HDATA_NO, LINE_NO)
+);
