@@ -7,6 +7,7 @@ Partial Public Module FK01
 
     Public gunyKESSAN_MD As String = "0331"     '運用設定 決算月日 (MMdd)
     Public gunyKAISI_YMD As String = ""         '運用設定 運用開始日 (yyyyMMdd)
+    Public gunyTAX_LAST_LINE_NO As Integer = 999 '運用設定 消費税行の行No (伝票の最終行)
 
     ' 締日チェック用引数 (得意先・仕入先の締区分、締日 (1～27、99:末日、0:都度)、決算月日、回収方法コード)
     Public Structure gtypSimeYmdChkArgs

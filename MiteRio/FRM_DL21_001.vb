@@ -26,12 +26,12 @@ Public Class FRM_DL21_001
             Me.ClientSize = New Size(990, 740)
             btnF1.Text = "検索" : btnF10.Text = "発行"
 
-            Dim pnlTyohyo As New Panel With {.Location = New Point(88, 4), .Size = New Size(230, 24)}
-            Dim pnlHakko As New Panel With {.Location = New Point(408, 4), .Size = New Size(260, 24)}
+            Dim pnlTyohyo As New Panel With {.Location = New Point(88, 4), .Size = New Size(200, 24)}
+            Dim pnlHakko As New Panel With {.Location = New Point(408, 4), .Size = New Size(290, 24)}
             pnl1.Controls.Add(New Label With {.Text = "帳票", .Location = New Point(8, 8), .AutoSize = True})
             pnl1.Controls.Add(New Label With {.Text = "発行区分", .Location = New Point(328, 8), .AutoSize = True})
-            radChumon = Radio(pnlTyohyo, "注文書", 0) : radIrai = Radio(pnlTyohyo, "見積依頼書", 90)
-            radHakkoAll = Radio(pnlHakko, "全て", 0) : radHakkoYet = Radio(pnlHakko, "未発行", 70) : radHakkoAlready = Radio(pnlHakko, "発行済", 150)
+            radChumon = Radio(pnlTyohyo, "注文書", 0) : radIrai = Radio(pnlTyohyo, "見積依頼書", 1)
+            radHakkoAll = Radio(pnlHakko, "全て", 0) : radHakkoYet = Radio(pnlHakko, "未発行", 1) : radHakkoAlready = Radio(pnlHakko, "発行済", 2)
             pnl1.Controls.AddRange({pnlTyohyo, pnlHakko})
 
             txtHDataNo = Put(New Ctl_GcColorText, "データNo", 0, 1)
@@ -78,8 +78,8 @@ Public Class FRM_DL21_001
         End Try
     End Sub
 
-    Private Function Radio(ByVal PI_Pnl As Panel, ByVal PI_Text As String, ByVal PI_X As Integer) As Ctl_ColorRadio
-        Dim rad As New Ctl_ColorRadio With {.Text = PI_Text, .Location = New Point(PI_X, 2), .AutoSize = True}
+    Private Function Radio(ByVal PI_Pnl As Panel, ByVal PI_Text As String, ByVal PI_Idx As Integer) As Ctl_ColorRadio
+        Dim rad As New Ctl_ColorRadio With {.Text = PI_Text, .Location = New Point(PI_Idx * 95, 2), .Size = New Size(92, 20)}
         PI_Pnl.Controls.Add(rad)
         Return rad
     End Function
