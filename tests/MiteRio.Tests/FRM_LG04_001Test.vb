@@ -5,6 +5,7 @@ Imports ClosedXML.Excel
 Imports FarPoint.Win.Spread
 
 Public Class FRM_LG04_001Test
+    Implements IDisposable
 
     Private Shared ReadOnly m_Today As Date = Date.Today
 
@@ -44,8 +45,13 @@ Public Class FRM_LG04_001Test
         Db.Exec("INSERT INTO D13_HENKYAK (KAISYA_CD, SYUKKA_DATA_NO, HENK_YMD, HENK_SUR) VALUES (@p0, 1701, @p1, 1)", gstrKaiCd, Ymd(-1))
     End Sub
 
+    Public Sub Dispose() Implements IDisposable.Dispose
+        gstrPgID = "TEST"
+        FK01_ReadPgNm("")
+    End Sub
+
     Private Shared Function Fld(Of T)(ByVal o As Object, ByVal name As String) As T
-        Return CType(o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(o), T)
+        Return CType(o.GetType().GetProperty(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).GetValue(o), T)  'WithEvents
     End Function
 
     ' 処理を実行し、出た MessageBox の文言を集めて閉じる (Mono の MessageBoxForm)
@@ -132,7 +138,7 @@ Public Class FRM_LG04_001Test
     <Fact>
     Public Sub EmptyPeriodSaysSoAndShowsNoChart()
         Using frm = NewForm()
-            Assert.Equal({"集計結果は０件でした。"}, Search(frm, 40, 50))
+            Assert.Equal({"集計結果は０件でした。"}, Search(frm, -60, -50))
             Assert.False(Fld(Of Panel)(frm, "pnl2").Visible)
             Assert.False(frm.btnF10.Enabled)
         End Using
