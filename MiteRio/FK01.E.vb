@@ -1,6 +1,6 @@
 ''' <summary>
 ''' 担当者権限 (M30_KENGEN) と起動中プログラム一覧 (C14_ACTIVE_PG) の共通関数。
-''' 権限 KENGEN はビットの和: 1 照会、2 追加、4 修正、8 削除。行が無ければ権限無し (0)。
+''' 権限 KENGEN はビットの和: 1 照会、2 追加、4 修正、8 削除。担当者とプログラムの行が無ければすべて可 (15)。
 ''' </summary>
 Partial Public Module FK01
 
@@ -8,10 +8,10 @@ Partial Public Module FK01
     Private Const C_KENGEN_ADD As Integer = 2
     Private Const C_KENGEN_EDIT As Integer = 4
 
-    ' 担当者のプログラム権限を取得する。0 = 正常 (行が無ければ PO_Kengen = 0)、-255 = エラー
+    ' 担当者のプログラム権限を取得する。0 = 正常 (行が無ければ PO_Kengen = 15)、-255 = エラー
     Public Function FK01_GetKengen(ByVal PI_PgId As String, ByVal PI_TanCd As String, ByRef PO_Kengen As Integer, ByRef PO_ErrMsg As String) As Integer
         Dim ds As New DataSet
-        PO_Kengen = 0
+        PO_Kengen = 15
         PO_ErrMsg = ""
         Dim rtn As Com01Def.Com01Err = gcnnMain.ExecuteAdapter("SELECT KENGEN FROM M30_KENGEN WHERE KAISYA_CD = @p0 AND TAN_CD = @p1 AND PG_ID = @p2", ds, "", gstrKaiCd, PI_TanCd, PI_PgId)
         If rtn < 0 Then
@@ -85,6 +85,17 @@ Partial Public Module FK01
         Dim rtn As Com01Def.Com01Err = gcnnMain.RunSql("UPDATE C14_ACTIVE_PG SET PG_NM = @p3, HWND = @p4 WHERE KAISYA_CD = @p0 AND PG_ID = @p1 AND TANID = @p2", intCnt, gstrKaiCd, gstrPgID, gstrTanmatu, gstrPgNm, PI_hWnd)
         If rtn = Com01Def.Com01Err.Success AndAlso intCnt = 0 Then gcnnMain.RunSql("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, PG_ID, TANID, PG_NM, HWND) VALUES (@p0, @p1, @p2, @p3, @p4)", 0, gstrKaiCd, gstrPgID, gstrTanmatu, gstrPgNm, PI_hWnd)
     End Sub
+
+    ' この端末・会社で PI_PgId のウィンドウハンドルを記録する (画面が自分を登録する)。0 = 正常、-255 = エラー (PO_ErrMsg)
+    Public Function FK01_UpdateActivePG(ByVal PI_PgId As String, ByVal PI_hWnd As IntPtr, ByRef PO_ErrMsg As String) As Integer
+        Dim intCnt As Integer = 0
+        Dim vals As Object() = {gstrKaiCd, PI_PgId, gstrTanmatu, PI_hWnd.ToInt64()}
+        PO_ErrMsg = ""
+        If gcnnMain.RunSql("UPDATE C14_ACTIVE_PG SET HWND = @p3 WHERE KAISYA_CD = @p0 AND PG_ID = @p1 AND TANID = @p2", intCnt, vals) = Com01Def.Com01Err.Success _
+            AndAlso (intCnt > 0 OrElse gcnnMain.RunSql("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, PG_ID, TANID, HWND) VALUES (@p0, @p1, @p2, @p3)", intCnt, vals) = Com01Def.Com01Err.Success) Then Return 0
+        PO_ErrMsg = "起動PGテーブルの更新に失敗しました。"
+        Return -255
+    End Function
 
     ' PI_hWnd の画面をこのプログラムの中で最前面にする。0 = 正常
     Public Function FK01_FncToTopGamen(ByRef PI_hWnd As IntPtr, ByRef PO_ErrMsg As String) As Integer
