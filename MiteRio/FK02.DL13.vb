@@ -142,7 +142,7 @@ Partial Public Module FK02
 
     ' 行の列を同じ名前の構造体のフィールドに入れる (NULL は "" / 0)
     Friend Sub SetRec(Of T As Structure)(ByVal PI_Dr As DataRow, ByRef PO_Rec As T)
-        Dim obj As Object = PO_Rec
+        Dim obj As ValueType = PO_Rec       'Object で持つと VB が値型の箱をコピーする
         For Each fld As Reflection.FieldInfo In GetType(T).GetFields()
             If Not PI_Dr.Table.Columns.Contains(fld.Name) Then Continue For
             Dim v As Object = PI_Dr(fld.Name)
