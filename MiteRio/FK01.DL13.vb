@@ -37,6 +37,16 @@ Partial Public Module FK01
         Return 0
     End Function
 
+    ' 画面の Load から: 起動中PG (C14_ACTIVE_PG、起動時に StartUp が載せる) の PI_PgId の行に画面のウィンドウハンドルを入れる。
+    ' 0 = 正常、-255 = エラー (PO_ErrMsg)
+    Public Function FK01_UpdateActivePG(ByVal PI_PgId As String, ByVal PI_hWnd As IntPtr, ByRef PO_ErrMsg As String) As Integer
+        PO_ErrMsg = ""
+        If gcnnMain.RunSql("UPDATE C14_ACTIVE_PG SET HWND = @p3 WHERE KAISYA_CD = @p0 AND PG_ID = @p1 AND TANID = @p2", 0,
+                           gstrKaiCd, PI_PgId, gstrTanmatu, PI_hWnd.ToInt64()) = Com01Def.Com01Err.Success Then Return 0
+        PO_ErrMsg = "起動PGテーブルの更新に失敗しました。"
+        Return -255
+    End Function
+
     ' 運用設定 (C15_UNYO) の PI_PgId・PI_TanCd・PI_Key の値を読む (PO_Bikou1/2、PO_KeyNm も)。
     ' 0 = 取得、15 = 設定なし、-255 = エラー (PO_ErrMsg)
     Public Function FK01_GetUnyoInfoOne(ByVal PI_PgId As String, ByVal PI_TanCd As String, ByVal PI_Key As String, ByRef PO_Val As String, ByRef PO_ErrMsg As String,

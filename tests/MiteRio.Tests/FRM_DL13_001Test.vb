@@ -27,7 +27,7 @@ Public Class FRM_DL13_001Test
         Db.Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM, NOUHIN_PRIN_FL) VALUES (@p0, 'H008-1', '単管パイプ', 1), (@p0, 'H008-2', '直交クランプ', 1), " &
                 "(@p0, 'H008-3', 'コンパネ', 1), (@p0, 'H008-4', '印字なし品', 0)", gstrKaiCd)
         Db.Exec("INSERT INTO M09_TOKSK_HIN_INSATU VALUES (@p0, 'T008', 'H008-2', 'CL-90', '特注クランプ')", gstrKaiCd)
-        Db.Exec("INSERT INTO D08_SYUKKA VALUES (@p0, 8001, 'T008', '000801', '20240401', 'H008-1', '0801', '単管パイプ', '4m', 10), " &
+        Db.Exec("INSERT INTO D08_SYUKKA (KAISYA_CD, SYUKKA_DATA_NO, TOKSK_CD, GENBA_CD, HAIT_YMD, HIN_CD, HIN_SYU_CD, HIN_NM1, KIKAKU, SYUKKA_SUR) VALUES (@p0, 8001, 'T008', '000801', '20240401', 'H008-1', '0801', '単管パイプ', '4m', 10), " &
                 "(@p0, 8002, 'T008', '000801', '20240405', 'H008-1', '0801', '単管パイプ', '4m', 5), (@p0, 8003, 'T008', '000801', '20240405', 'H008-2', '0801', '直交クランプ', '', 20.5), " &
                 "(@p0, 8004, 'T008', '000801', '20240405', 'H008-3', '0802', 'コンパネ', '', 30), (@p0, 8005, 'T008', '000801', '20240405', 'H008-4', '0801', '印字なし品', '', 3), " &
                 "(@p0, 8006, 'T008', '000801', '29991231', 'H008-1', '0801', '単管パイプ', '4m', 99)", gstrKaiCd)
@@ -238,7 +238,7 @@ Public Class FRM_DL13_001Test
     Public Sub QuantityStylesAndPageBreak()
         For i As Integer = 10 To 36
             Db.Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM, NOUHIN_PRIN_FL) VALUES (@p0, @p1, '品', 1)", gstrKaiCd, "H008-" & i)
-            Db.Exec("INSERT INTO D08_SYUKKA VALUES (@p0, @p1, 'T008', '000802', '20240401', @p2, '0801', '品', '', 2)", gstrKaiCd, 8000 + i, "H008-" & i)
+            Db.Exec("INSERT INTO D08_SYUKKA (KAISYA_CD, SYUKKA_DATA_NO, TOKSK_CD, GENBA_CD, HAIT_YMD, HIN_CD, HIN_SYU_CD, HIN_NM1, KIKAKU, SYUKKA_SUR) VALUES (@p0, @p1, 'T008', '000802', '20240401', @p2, '0801', '品', '', 2)", gstrKaiCd, 8000 + i, "H008-" & i)
         Next
         Using frm = NewForm("T008", "801")
             Dim cells As New List(Of String)
