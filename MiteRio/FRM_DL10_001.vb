@@ -39,7 +39,7 @@ Public Class FRM_DL10_001
                              Dim x As Integer = 84
                              For Each c As Control In PI_Ctls
                                  c.Location = New Point(x, y)
-                                 If TypeOf c Is Label OrElse TypeOf c Is ButtonBase Then c.Width = Math.Max(If(TypeOf c Is Label, 20, 100), c.GetPreferredSize(Size.Empty).Width + 8)
+                                 If TypeOf c Is Label OrElse TypeOf c Is ButtonBase Then c.Width = Math.Max(If(TypeOf c Is Label, 20, 100), c.GetPreferredSize(Size.Empty).Width + If(TypeOf c Is Label, 4, 24))
                                  If TypeOf c Is Ctl_GcColorDate Then c.Width = 100
                                  If TypeOf c Is Ctl_GcColorText Then c.Width = 160
                                  x += c.Width + 6
