@@ -37,6 +37,20 @@ Partial Public Class Ctl_GcCdBox
         Return rtn
     End Function
 
+    Private Function FncMst_Buka(ByVal PI_Sansyo As Boolean, ByRef PO_Rm As String, ByRef PO_Nm1 As String, ByRef PO_Nm2 As String) As Integer
+        Dim rtn As Integer = FK02.FK02_Search_Buka(Me.Text, PI_Sansyo, "")
+        If rtn = 0 Then Me.Text = FK02.gusrFK02_Buka.BUKA_CD.Trim
+        PO_Rm = FK02.gusrFK02_Buka.BUKA_NM.Trim
+        Return rtn
+    End Function
+
+    Private Function FncMst_Hin(ByVal PI_Sansyo As Boolean, ByRef PO_Rm As String, ByRef PO_Nm1 As String, ByRef PO_Nm2 As String) As Integer
+        Dim rtn As Integer = FK02.FK02_Search_Hin(Me.Text, PI_Sansyo, "", orgSiyoFlg)
+        If rtn = 0 Then Me.Text = FK02.gusrFK02_Hin.HIN_CD.Trim
+        PO_Rm = FK02.gusrFK02_Hin.HIN_NM.Trim
+        Return rtn
+    End Function
+
     ' F4・スペースで参照画面 (orgNeedKeyDownSansyo)
     Protected Overrides Sub OnKeyDown(ByVal e As KeyEventArgs)
         MyBase.OnKeyDown(e)

@@ -110,6 +110,15 @@ Public Class FRM_DL10_001
         End Using
     End Sub
 
+    ' 即時発行で起動されたとき (… 即時発行 <JDATA_NO>): その受注を発行して閉じる
+    Private Sub FRM_DL10_001_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        If gstrKidoMode <> "即時発行" OrElse Not IsNumeric(gstrKidoDataNo) Then Exit Sub
+        Dim strMsg As String = ""
+        MDL_DL10_001.PrintJikko_DL10(Me, CInt(gstrKidoDataNo), chkPreview.Checked, strMsg)
+        If strMsg <> "" Then MessageBox.Show(strMsg, "納品書発行", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        Me.Close()
+    End Sub
+
     Protected Overrides Sub SubF1Syori()
         SubSearch(True)
     End Sub

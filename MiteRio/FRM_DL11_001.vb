@@ -153,6 +153,15 @@ Public Class FRM_DL11_001
         Com05.Com05_IniSet(FK01.gstrMyPgIniFullPath, Me.Name, "Preview", If(chkPreview.Checked, "1", "0"))
     End Sub
 
+    ' 即時発行で起動されたとき (… 即時発行 <DATA_NO>): その売上を発行して閉じる
+    Private Sub FRM_DL11_001_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        If gstrKidoMode <> "即時発行" OrElse Not IsNumeric(gstrKidoDataNo) Then Exit Sub
+        Dim strMsg As String = ""
+        MDL_DL11_001.PrintJikko_DL11(Me, 0, CInt(gstrKidoDataNo), chkPreview.Checked, strMsg)
+        If strMsg <> "" Then MessageBox.Show(strMsg, "納品請求書発行", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        Me.Close()
+    End Sub
+
     Protected Overrides Sub SubF1Syori()
         SubSearch(True)
     End Sub
