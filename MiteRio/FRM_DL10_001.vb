@@ -116,7 +116,7 @@ Public Class FRM_DL10_001
         Dim strMsg As String = ""
         MDL_DL10_001.PrintJikko_DL10(Me, CInt(gstrKidoDataNo), chkPreview.Checked, strMsg)
         If strMsg <> "" Then MessageBox.Show(strMsg, "納品書発行", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        Me.Close()
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))       '表示時の他の処理 (Shown) の後で閉じる
     End Sub
 
     Protected Overrides Sub SubF1Syori()

@@ -159,7 +159,7 @@ Public Class FRM_DL11_001
         Dim strMsg As String = ""
         MDL_DL11_001.PrintJikko_DL11(Me, 0, CInt(gstrKidoDataNo), chkPreview.Checked, strMsg)
         If strMsg <> "" Then MessageBox.Show(strMsg, "納品請求書発行", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-        Me.Close()
+        Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))       '表示時の他の処理 (Shown) の後で閉じる
     End Sub
 
     Protected Overrides Sub SubF1Syori()

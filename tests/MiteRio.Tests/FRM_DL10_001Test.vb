@@ -165,20 +165,28 @@ Public Class FRM_DL10_001Test
         End Using
     End Sub
 
+    ' 起動引数 "即時発行 <JDATA_NO>" でその受注を発行して閉じる
     <Fact>
     Public Sub ImmediateIssueOfOneOrder()
-        Using frm As New FRM_DL10_001
-            Com05.Com05_IniSet(gstrMyPgIniFullPath, "FRM_DL10_001", "SokudenPreviewOn", "0")
-            Com05.Com05_IniSet(gstrMyPgIniFullPath, "FRM_DL10_001", "ZenkaiOn_NouhinHikae", "0")
-            Dim strMsg As String = ""
-            Assert.Equal(0, MDL_DL10_001.PrintJikko_DL10(frm, 1002, True, strMsg))
-            Assert.Equal(1, Denha(1002))
-            Assert.Equal(0, Denha(1001))
-            Assert.True(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品書(正)_1.png")))
-            Assert.False(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品書(控)_1.png")))
-            Using wb = Pages("受領書")
-                Assert.Equal("     1002", wb.Worksheet(1).Cell("E9").GetFormattedString())
-            End Using
+        Com05.Com05_IniSet(gstrMyPgIniFullPath, "FRM_DL10_001", "SokudenPreviewOn", "0")
+        Com05.Com05_IniSet(gstrMyPgIniFullPath, "FRM_DL10_001", "ZenkaiOn_NouhinHikae", "0")
+        gstrKidoMode = "即時発行"
+        gstrKidoDataNo = "1002"
+        Try
+            Dim frm As New FRM_DL10_001
+            frm.Show()
+            Application.DoEvents()
+            Assert.True(frm.IsDisposed)
+        Finally
+            gstrKidoMode = ""
+            gstrKidoDataNo = ""
+        End Try
+        Assert.Equal(1, Denha(1002))
+        Assert.Equal(0, Denha(1001))
+        Assert.True(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品書(正)_1.png")))
+        Assert.False(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品書(控)_1.png")))
+        Using wb = Pages("受領書")
+            Assert.Equal("     1002", wb.Worksheet(1).Cell("E9").GetFormattedString())
         End Using
     End Sub
 

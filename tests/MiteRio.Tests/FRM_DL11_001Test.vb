@@ -160,16 +160,24 @@ Public Class FRM_DL11_001Test
         End Using
     End Sub
 
+    ' 起動引数 "即時発行 <DATA_NO>" でその売上を発行して閉じる
     <Fact>
     Public Sub ImmediateIssueForOneSale()
-        Using frm As New FRM_DL11_001
-            Com05.Com05_IniSet(gstrMyPgIniFullPath, "FRM_DL11_001", "SokudenPreviewOn", "0")
-            Dim strMsg As String = ""
-            Assert.Equal(0, MDL_DL11_001.PrintJikko_DL11(frm, 0, 1102, True, strMsg))
-            Assert.True(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品請求書（正）_1.png")))
-            Assert.False(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品請求書（控）_1.png")))
-            Assert.Equal("5001", Page("納品請求書（正）", 1).Cell("G10").GetFormattedString())
-        End Using
+        Com05.Com05_IniSet(gstrMyPgIniFullPath, "FRM_DL11_001", "SokudenPreviewOn", "0")
+        gstrKidoMode = "即時発行"
+        gstrKidoDataNo = "1102"
+        Try
+            Dim frm As New FRM_DL11_001
+            frm.Show()
+            Application.DoEvents()
+            Assert.True(frm.IsDisposed)
+        Finally
+            gstrKidoMode = ""
+            gstrKidoDataNo = ""
+        End Try
+        Assert.True(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品請求書（正）_1.png")))
+        Assert.False(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品請求書（控）_1.png")))
+        Assert.Equal("5001", Page("納品請求書（正）", 1).Cell("G10").GetFormattedString())
     End Sub
 
     <Fact>
