@@ -59,6 +59,8 @@ Public Class FRM_DL10_001Test
 
     <Fact>
     Public Sub DetailSettingsAreSavedAndKept()
+        Db.Exec("DELETE FROM M28_BUKA WHERE BUKA_CD = 'B10'")
+        Db.Exec("INSERT INTO M28_BUKA (KAISYA_CD, BUKA_CD, BUKA_NM) VALUES (@p0, 'B10', '工事部')", gstrKaiCd)
         MDL_DL10_001.m_Joken.Initialize()
         Using frm As New FRM_DL10_002
             Assert.True(frm.radSurDecInjiNasi.Checked)
@@ -66,11 +68,14 @@ Public Class FRM_DL10_001Test
             frm.radTankaDecInjiSpace.Checked = True
             frm.chkInji_Kihon.Checked = False
             frm.txtJyuNoFr.Text = "1002"
+            frm.txtBukaCd.Text = "B10"
+            frm.txtBukaCd.CdCheck()
+            Assert.Equal("工事部", frm.lblBukaNm.Text)
             frm.chkSokudenPreviewOn.Checked = False
             Modal.CallMethod(frm, "btnOk_Click", Nothing, Nothing)
             Assert.Equal(DialogResult.OK, frm.DialogResult)
         End Using
-        Assert.Equal("1002", MDL_DL10_001.m_Joken.JyuNoFr)
+        Assert.Equal({"1002", "B10"}, {MDL_DL10_001.m_Joken.JyuNoFr, MDL_DL10_001.m_Joken.BukaCd})
         Assert.False(MDL_DL10_001.m_Joken.SokudenPreviewOn)
         Dim v As String = "", s As String = ""
         FK01_GetUnyoInfoOne("D06", "", "INJI_KIHON", v, s, s, s, s)
