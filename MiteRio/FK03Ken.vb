@@ -112,7 +112,7 @@ Public Class FRM_FK03Ken_Sansyo
     Friend WithEvents btnSearch As New Button With {.Name = "btnSearch", .Text = "検索", .Size = New Size(80, 26)}
     Friend WithEvents spdList As New FpSpread With {.Name = "spdList"}
     Friend WithEvents btnOk As New Button With {.Name = "btnOk", .Text = "選択", .Size = New Size(80, 26)}
-    Friend WithEvents btnCancel As New Button With {.Name = "btnCancel", .Text = "取消(Esc)", .Size = New Size(80, 26)}
+    Friend WithEvents btnCancel As New Button With {.Name = "btnCancel", .Text = "取消(Esc)", .DialogResult = DialogResult.Cancel, .Size = New Size(80, 26)}
     Friend Selected As gtypFK03Ken
     Private m_Lst As New List(Of gtypFK03Ken)
 

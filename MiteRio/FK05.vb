@@ -52,7 +52,7 @@ Public Class FRM_FK05_Sansyo
 
     Friend WithEvents spdList As New FpSpread
     Friend WithEvents btnOk As New Button With {.Text = "選択", .Size = New Size(80, 26), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
-    Friend WithEvents btnCancel As New Button With {.Text = "取消(Esc)", .Size = New Size(80, 26), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
+    Friend WithEvents btnCancel As New Button With {.Text = "取消(Esc)", .DialogResult = DialogResult.Cancel, .Size = New Size(80, 26), .Anchor = AnchorStyles.Bottom Or AnchorStyles.Right}
     Friend SelIdx As Integer = -1
 
     Public Sub New(ByVal PI_Title As String, ByVal PI_ColStyles As gtypFK05ColStyles, ByVal PI_DataLst As List(Of gtypFK05Data))

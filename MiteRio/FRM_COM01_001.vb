@@ -60,10 +60,11 @@ Public Class FRM_COM01_001
         Me.pnlFoot = New Panel With {.Dock = DockStyle.Bottom, .Height = 44, .Name = "pnlFoot"}
         Me.pnl1 = New Panel With {.Dock = DockStyle.Fill, .Name = "pnl1"}
 
+        ' F1～F4 は画面が使わないので隠す (隠れたボタンは F キーを取らず、入力欄の F4 参照などに渡る)
         Dim btns As Button() = New Button(11) {}
         For i As Integer = 0 To 11
             btns(i) = New Button With {.Name = "btnF" & (i + 1), .Text = If(i = 11, "終了", ""), .Size = New Size(60, 26),
-                                       .Location = New Point(4 + i * 64 + (i \ 4) * 6, 16), .TabStop = False}
+                                       .Location = New Point(4 + i * 64 + (i \ 4) * 6, 16), .TabStop = False, .Visible = (i >= 4)}
             Me.pnlFoot.Controls.Add(btns(i))
         Next
         btnF1 = btns(0) : btnF2 = btns(1) : btnF3 = btns(2) : btnF4 = btns(3) : btnF5 = btns(4) : btnF6 = btns(5)
@@ -71,7 +72,7 @@ Public Class FRM_COM01_001
         Dim lbls As Label() = New Label(11) {}
         For i As Integer = 0 To 11
             lbls(i) = New Label With {.Name = "lblF" & (i + 1), .Text = "F" & (i + 1), .AutoSize = False, .Size = New Size(60, 14),
-                                      .TextAlign = ContentAlignment.MiddleCenter, .Location = New Point(btns(i).Left, 2)}
+                                      .TextAlign = ContentAlignment.MiddleCenter, .Location = New Point(btns(i).Left, 2), .Visible = (i >= 4)}
             Me.pnlFoot.Controls.Add(lbls(i))
         Next
         lblF5 = lbls(4) : lblF6 = lbls(5) : lblF7 = lbls(6) : lblF8 = lbls(7) : lblF9 = lbls(8) : lblF10 = lbls(9) : lblF11 = lbls(10) : lblF12 = lbls(11)

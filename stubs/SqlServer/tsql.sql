@@ -8,3 +8,6 @@ DO $$ BEGIN
     CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = tsql_concat);
 EXCEPTION WHEN duplicate_function THEN NULL;
 END $$;
+-- ISNULL(int, '') is the int 0 in T-SQL ('' converts to 0)
+CREATE OR REPLACE FUNCTION isnull(integer, text) RETURNS integer
+    LANGUAGE sql IMMUTABLE AS 'SELECT coalesce($1, nullif(trim($2), '''')::integer, 0)';

@@ -1,0 +1,5 @@
+Partial Public Class Com01Def
+
+    Public Const RTN_ERR As Integer = -255
+
+End Class
