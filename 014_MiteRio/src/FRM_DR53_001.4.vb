@@ -1,6 +1,7 @@
 Imports FarPoint.Win.Spread
 Imports FarPoint.Win.Spread.CellType
 Imports GrapeCity.Win.Editors
+Imports MiteRio.Com01Def
 
 Partial Public Class FRM_DR53_001
     Inherits FRM_COM01_001

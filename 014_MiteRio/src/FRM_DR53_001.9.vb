@@ -397,7 +397,7 @@ Partial Public Class FRM_DR53_001
             PO_ErrMsg = vbNullString
             Dim intCurrentRow As Integer
             Dim intAddRow As Integer
-            Dim cb As CellRange
+            Dim cb As Model.CellRange
             Dim intLastRow As Integer
 
             '行数が同じならなにもせず選択セルのあるカラムへフォーカス

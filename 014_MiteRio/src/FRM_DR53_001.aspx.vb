@@ -1,6 +1,6 @@
 Option Explicit On
 
-Imports FKDef
+Imports MiteRio.FKDef
 
 Partial Public Class FRM_DR53_001
     Inherits FRM_COM01_001
@@ -97,6 +97,13 @@ Partial Public Class FRM_DR53_001
         SpdHideFldLstIdx = 23
         ''' <summary>Structure:typBd の全項目数</summary>
         Count_All
+
+        ' 001.4 (SetSpdInfo ほか) で使う名前 (同じ値の別名。2 の Kikaku は KIKAKU と同じ名前)
+        DenpyoKbn = 0 : Seihokbn_Naiyo = 1 : HonsyaHinban = 3 : HIKAZU = 4 : Hinmei = 5 : HIYMD = 6
+        MakerHinban = 7 : MakerMei = 8 : SiireTK = 9 : Sire_HKSS_Kikaku = 10 : SiireHinban = 11 : Rev = 12
+        Sire_HKSS_Kikaku_RevNo = 13 : EGW = 14 : EGW_Kikaku = 15 : EGW_RevNo = 16 : MSDS_Kikaku = 17 : MSDS_RevNo = 18
+        HAS_Kikaku = 19 : HAS_RevNo = 20 : DS_Kikaku = 21 : DS_RevNo = 22
+        CanVisibleFldCnt = 23 : FLGFLD = 23 : MaxCnt = 24
     End Enum
 #End Region
 
