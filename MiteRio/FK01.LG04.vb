@@ -1,8 +1,7 @@
-' 業務共通: プログラム名・会社略名 (起動時に読む)、規格の見出し
+' 業務共通: プログラム名・会社略名 (起動時に読む)
 Partial Public Module FK01
 
     Public gstrKaiRyk As String = ""                '会社略名 (M02_KAISYA.KAISYA_RM)
-    Public gstrKIKAKU_TITLE As String = "規格"       '運用設定 規格の見出し
 
     ' プログラム名 (C12_PROGRAM.PG_NM) と会社略名を読む (無ければ "")。0 = 正常、-255 = エラー (PO_ErrMsg)
     Public Function FK01_ReadPgNm(ByRef PO_ErrMsg As String) As Integer
