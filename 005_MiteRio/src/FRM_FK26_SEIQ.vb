@@ -130,6 +130,7 @@ Public Class FRM_FK26_SEIQ
                     If Com05.Com05_IniGet(FK01.gstrMyPgIniFullPath, Me.Name, "GamenLeft", WW_WinState) = 0 _
                             And WW_WinState <> "" Then
                         Me.Left = CInt(WW_WinState)
+                        Me.StartPosition = FormStartPosition.Manual   '中央表示では復元した位置が使われないため
                     End If
                 End If
             End If
