@@ -90,4 +90,19 @@ Partial Public Module FK01
         Return 0
     End Function
 
+    ' PI_hWnd の画面をこのプログラムの中で最前面にする。0 = 正常
+    Public Function FK01_FncToTopGamen(ByRef PI_hWnd As IntPtr, ByRef PO_ErrMsg As String) As Integer
+        For Each frm As Form In Application.OpenForms
+            If frm.Handle = PI_hWnd Then
+                If frm.WindowState = FormWindowState.Minimized Then frm.WindowState = FormWindowState.Normal
+                frm.Activate()
+            End If
+        Next
+        Return 0
+    End Function
+
+    Public Function FK01_FncToTopGamenEx(ByRef PI_hWnd As IntPtr, ByRef PO_ErrMsg As String) As Integer
+        Return FK01_FncToTopGamen(PI_hWnd, PO_ErrMsg)
+    End Function
+
 End Module
