@@ -52,7 +52,7 @@ Public Class FRM_COM09_001
     End Sub
 
     ' 段階 PI_Step を現在の段階にしてバーを 1 進める
-    Public Sub CountUp(ByVal PI_Step As Integer)
+    Public Sub CountUp(Optional ByVal PI_Step As Integer = 0)
         CountUpStep(PI_Step)
         If m_bar.Value < m_bar.Maximum Then m_bar.Value += 1
         Application.DoEvents()

@@ -61,7 +61,8 @@ Public Module StartUp
         gcnnMain = New Com01
         If gcnnMain.Connect(String.Format("Host={0};Port={1};Database={2};Username={3};Password={4}",
                                           ini("DB", "Host"), ini("DB", "Port"), ini("DB", "Database"), ini("DB", "User"), ini("DB", "Password")), PO_ErrMsg) <> 0 Then Return -255
-        Return FK01_ReadKaisya(PO_ErrMsg)
+        If FK01_ReadKaisya(PO_ErrMsg) <> 0 Then Return -255
+        Return FK01_ReadPgNm(PO_ErrMsg)
     End Function
 
     ' PG の画面 (FRM_<PG>_001、または画面のクラス名そのもの) を MiteRio と MiteRio.CS から探す
