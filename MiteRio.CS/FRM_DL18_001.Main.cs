@@ -259,7 +259,7 @@ namespace MiteRio
             XlsxReport1.Page.Start(C_XLS_SHEET_NM_SEI, "1");
             m_design_meisaiCnt = C_DSN_MEISAI_CNT_KAGAMI;
             if (SetPageTop() < 0) return -255;
-            XlsxReport1.Cell("**請求先名").Value = (m_drSeqsk["SEQSK_NM1"] + " " + m_drSeqsk["SEQSK_NM2"]).Trim() + " " + m_drSeqsk["KEISYO_NM"];
+            XlsxReport1.Cell("**請求先名").Value = ((m_drSeqsk["SEQSK_NM1"] + " " + m_drSeqsk["SEQSK_NM2"]).Trim() + " " + m_drSeqsk["KEISYO_NM"]).Trim();
             XlsxReport1.Cell("**請求先住所").Value = ("〒" + m_drSeqsk["POST_NO"] + " " + m_drSeqsk["ADR1"] + m_drSeqsk["ADR2"]).Trim();
             XlsxReport1.Cell("**担当者").Value = MDL_DL18_Main.m_Joken.injiTokskTanNm && m_drSeqsk["TAN_NM"].ToString().Trim() != "" ? "担当：" + m_drSeqsk["TAN_NM"] : "";
             return 0;

@@ -74,7 +74,7 @@ Public Module MDL_FK26_SEIQ
                      " LEFT JOIN D53_KENSYU_HD KH ON KH.KAISYA_CD = H.KAISYA_CD AND KH.KENSYU_DATA_NO = H.KENSYU_DATA_NO" &
                      " LEFT JOIN D54_KENSYU_BD KB ON KB.KAISYA_CD = H.KAISYA_CD AND KB.KENSYU_DATA_NO = H.KENSYU_DATA_NO AND KB.KENSYU_MEI_SEQ = B.KENSYU_MEI_SEQ" &
                      " LEFT JOIN M52_HIN KM ON KM.KAISYA_CD = KB.KAISYA_CD AND KM.HIN_CD = KB.HIN_CD" &
-                     " WHERE H.KAISYA_CD = @p0 AND (@p1 = '' OR H.SEQSK_CD = @p1) AND H.SIME_YMD = @p2"
+                     " WHERE H.KAISYA_CD = @p0 AND (@p1 = '' OR H.SEQSK_CD = @p1) AND H.SIME_YMD = @p2 ORDER BY H.SEQSK_CD, B.DATA_NO, B.MEI_SEQ"
             If gcnnMain.ExecuteAdapter(strSql, ds, "SeqUriage", gstrKaiCd, PI_SeqskCd, PI_SimeYmd) < 0 Then
                 PO_ErrMsg = "売上データの読み込みに失敗しました。"
                 Return -255
