@@ -8,3 +8,6 @@ DO $$ BEGIN
     CREATE OPERATOR + (LEFTARG = text, RIGHTARG = text, FUNCTION = tsql_concat);
 EXCEPTION WHEN duplicate_function THEN NULL;
 END $$;
+-- CONVERT(VARCHAR, <日時の文字列>, 111) (TSql.vb が to_char にする) のため、文字列の日時も to_char できるようにする
+CREATE OR REPLACE FUNCTION to_char(text, text) RETURNS text
+    LANGUAGE sql IMMUTABLE AS 'SELECT CASE WHEN trim($1) = '''' THEN '''' ELSE to_char($1::timestamp, $2) END';
