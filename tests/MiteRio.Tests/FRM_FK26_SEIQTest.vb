@@ -145,10 +145,10 @@ Public Class FRM_FK26_SEIQTest
                            gcnnMain.ExecuteAdapter("SELECT TANID || ':' || HWND AS R FROM C14_ACTIVE_PG WHERE KAISYA_CD = @p0 AND PG_ID = 'D11' ORDER BY TANID", ds, "", gstrKaiCd)
                            Return String.Join(" ", ds.Tables(0).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
                        End Function
-            Db.Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KYOKA_KBN) VALUES (@p0, @p1, 'D11', 0)", gstrKaiCd, gstrInpMan)
+            Db.Exec("INSERT INTO M30_KENGEN (KAISYA_CD, TAN_CD, PG_ID, KENGEN) VALUES (@p0, @p1, 'D11', 0)", gstrKaiCd, gstrInpMan)
             dbl()
             Assert.Equal("", rows())
-            Db.Exec("UPDATE M30_KENGEN SET KYOKA_KBN = 1 WHERE KAISYA_CD = @p0 AND PG_ID = 'D11'", gstrKaiCd)
+            Db.Exec("UPDATE M30_KENGEN SET KENGEN = 1 WHERE KAISYA_CD = @p0 AND PG_ID = 'D11'", gstrKaiCd)
             Db.Exec("INSERT INTO C14_ACTIVE_PG (KAISYA_CD, PG_ID, TANID, HWND) VALUES (@p0, 'D11', @p1, 77)", gstrKaiCd, gstrTanmatu)
             dbl()
             Db.Exec("UPDATE C14_ACTIVE_PG SET TANID = 'T005OTHER' WHERE KAISYA_CD = @p0", gstrKaiCd)

@@ -1,5 +1,4 @@
-' 請求先 (請求先として使用する得意先) の検索。D の FK02_Search_Seqsk (FK02.M32.vb) が main に来るまでの最小限に、
-' 請求先の消費税の処理 (gusrFK02_Seqsk.TAX_PROC_FL、請求書発行が読む) を加えたもの
+' 請求先 (請求先として使用する得意先) の検索
 Partial Public Module FK02
 
     ' 0:有り (gusrFK02_Toksk、gusrFK02_Seqsk) 15:無し -255:エラー
@@ -11,11 +10,8 @@ Partial Public Module FK02
             "SELECT TOKSK_CD, TOKSK_NM1, TOKSK_NM2, TOKSK_RM, KEISYO_NM, EIG_TNT_CD, GOTANTOU, JIGYOU_CD, HIKITORI_PRN_FL, TAX_PROC_FL FROM M32_TOKSK WHERE KAISYA_CD = @p0 AND OYA_FL = 1" &
             If(PI_Siyo = FK02Siyokbn.SiyoOn, " AND SIYO_KBN = 1", ""),
             "TOKSK_CD", "CASE WHEN JIGYOU_CD = @p1 THEN 0 ELSE 1 END, TOKSK_CD", PI_Cd, PI_Sansyo, PI_Cd, dr, FK01.gstrKaiCd, If(PI_JigyouCd, ""))
-        If rtn = 0 Then
-            SetRec(dr, gusrFK02_Toksk)
-            gusrFK02_Seqsk.SEQSK_CD = CStr(dr("TOKSK_CD"))
-            gusrFK02_Seqsk.TAX_PROC_FL = CType(dr("TAX_PROC_FL"), FKDef.genmTaxProcFl)
-        End If
+        If rtn = 0 Then SetRec(dr, gusrFK02_Toksk)
+        If rtn = 0 Then gusrFK02_Seqsk = New gtypSeqsk_Rec With {.SEQSK_CD = CStr(dr("TOKSK_CD")), .TAX_PROC_FL = CType(dr("TAX_PROC_FL"), FKDef.genmTaxProcFl)}
         Return rtn
     End Function
 
