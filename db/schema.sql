@@ -533,6 +533,7 @@ CREATE TABLE IF NOT EXISTS M33_GENBA (
     GENBA_CD varchar(6) NOT NULL,
     GENBA_NM1 varchar(100) NOT NULL DEFAULT '',
     GENBA_NM2 varchar(100) NOT NULL DEFAULT '',
+    GENBA_KM varchar(100) NOT NULL DEFAULT '',
     GENBA_RM varchar(40) NOT NULL DEFAULT '',
     POST_NO varchar(10) NOT NULL DEFAULT '',
     ADR1 varchar(100) NOT NULL DEFAULT '',
@@ -776,27 +777,6 @@ CREATE TABLE IF NOT EXISTS R13_KAISYU_YOTEI (
 );
 
 
--- コード変更 (F70) が書き換えるテーブルと列。どのテーブルも KAISYA_CD と CNTER を持つ (ロックと更新の条件)。
--- ほかで作るテーブルには列だけ足す (この節は schema.sql の最後に置く)
-CREATE TABLE IF NOT EXISTS D01_MIT_HD (
-    KAISYA_CD varchar(2) NOT NULL DEFAULT '',
-    TOKSK_CD varchar(14) NOT NULL DEFAULT '',
-    GENBA_CD varchar(14) NOT NULL DEFAULT '',
-    UNCHIN_HIN_CD varchar(14) NOT NULL DEFAULT '',
-    JIGYOU_CD varchar(14) NOT NULL DEFAULT '',
-    BUKA_CD varchar(14) NOT NULL DEFAULT '',
-    TAN_CD varchar(14) NOT NULL DEFAULT '',
-    INPMAN varchar(10) NOT NULL DEFAULT '',
-    CNTER integer NOT NULL DEFAULT 0
-);
-CREATE TABLE IF NOT EXISTS D02_MIT_BD (
-    KAISYA_CD varchar(2) NOT NULL DEFAULT '',
-    SIRSK_CD varchar(14) NOT NULL DEFAULT '',
-    HIN_CD varchar(14) NOT NULL DEFAULT '',
-    SOUKO_CD varchar(14) NOT NULL DEFAULT '',
-    INPMAN varchar(10) NOT NULL DEFAULT '',
-    CNTER integer NOT NULL DEFAULT 0
-);
 CREATE TABLE IF NOT EXISTS D17_CAR_RENT (
     KAISYA_CD varchar(2) NOT NULL DEFAULT '',
     KASI_HIN_CD varchar(14) NOT NULL DEFAULT '',
@@ -1477,4 +1457,86 @@ CREATE TABLE IF NOT EXISTS WK_LU01_KESI (
     MEI_SEQ integer NOT NULL,
     MIKESI_KIN numeric(15,0) NOT NULL DEFAULT 0,
     PRIMARY KEY (TANID, DATA_NO, MEI_SEQ)
+);
+
+-- 見積ヘッダ (MIT_STATE 10:仮見積 1:見積 0:失注、日時は 'yyyy/MM/dd HH:mm:ss')
+CREATE TABLE IF NOT EXISTS D01_MIT_HD (
+    KAISYA_CD varchar(2) NOT NULL,
+    MDATA_NO integer NOT NULL,
+    MIT_NO varchar(10) NOT NULL DEFAULT '',
+    DEN_YMD varchar(8) NOT NULL DEFAULT '',
+    START_YMD varchar(8) NOT NULL DEFAULT '',
+    HAIT_YMD varchar(8) NOT NULL DEFAULT '',
+    HAIT_TIME varchar(5) NOT NULL DEFAULT '',
+    MIT_STATE integer NOT NULL DEFAULT 1,
+    JYU_KAKUDO varchar(10) NOT NULL DEFAULT '',
+    JYU_RELAY_FL integer NOT NULL DEFAULT 0,
+    TOKSK_CD varchar(14) NOT NULL DEFAULT '',
+    TOKSK_NM1 varchar(60) NOT NULL DEFAULT '',
+    TOKSK_NM2 varchar(60) NOT NULL DEFAULT '',
+    GENBA_CD varchar(6) NOT NULL DEFAULT '',
+    GENBA_NM1 varchar(60) NOT NULL DEFAULT '',
+    GENBA_NM2 varchar(60) NOT NULL DEFAULT '',
+    POST_NO varchar(10) NOT NULL DEFAULT '',
+    ADR1 varchar(60) NOT NULL DEFAULT '',
+    ADR2 varchar(60) NOT NULL DEFAULT '',
+    TELNO varchar(20) NOT NULL DEFAULT '',
+    TAN_CD varchar(4) NOT NULL DEFAULT '',
+    BUKA_CD varchar(4) NOT NULL DEFAULT '',
+    JIGYOU_CD varchar(2) NOT NULL DEFAULT '',
+    TORIHIKI_NM varchar(60) NOT NULL DEFAULT '',
+    YUKOKIGEN_NM varchar(60) NOT NULL DEFAULT '',
+    GOTANTOU varchar(30) NOT NULL DEFAULT '',
+    TOKSK_TNO varchar(30) NOT NULL DEFAULT '',
+    TEKI_NM varchar(60) NOT NULL DEFAULT '',
+    KENMEI varchar(60) NOT NULL DEFAULT '',
+    MEMO varchar(400) NOT NULL DEFAULT '',
+    TAX_PROC_FL integer NOT NULL DEFAULT 0,
+    CHG_YMD varchar(19) NOT NULL DEFAULT '',
+    INPMAN varchar(10) NOT NULL DEFAULT '',
+    CNTER integer NOT NULL DEFAULT 0,
+    UNCHIN_HIN_CD varchar(14) NOT NULL DEFAULT '',
+    PRIMARY KEY (KAISYA_CD, MDATA_NO)
+);
+
+-- 見積明細 (GYO_SYU_FL 0:明細 1:その明細の基本料)
+CREATE TABLE IF NOT EXISTS D02_MIT_BD (
+    KAISYA_CD varchar(2) NOT NULL,
+    MDATA_NO integer NOT NULL,
+    MMEI_SEQ integer NOT NULL,
+    GYO_SYU_FL integer NOT NULL DEFAULT 0,
+    LINE_NO integer NOT NULL DEFAULT 0,
+    DENKU_CD varchar(3) NOT NULL DEFAULT '',
+    SOUKO_CD varchar(4) NOT NULL DEFAULT '',
+    HIN_CD varchar(14) NOT NULL DEFAULT '',
+    HIN_NM1 varchar(60) NOT NULL DEFAULT '',
+    KIKAKU varchar(30) NOT NULL DEFAULT '',
+    HIN_SYU_CD varchar(4) NOT NULL DEFAULT '',
+    TANI_NM varchar(10) NOT NULL DEFAULT '',
+    HAIT_KBN varchar(4) NOT NULL DEFAULT '',
+    HENK_KBN varchar(4) NOT NULL DEFAULT '',
+    HENK_YMD varchar(8) NOT NULL DEFAULT '',
+    HOSYO_NISSU numeric(7,2) NOT NULL DEFAULT 0,
+    NISSU numeric(7,2) NOT NULL DEFAULT 0,
+    TUKISU numeric(7,2) NOT NULL DEFAULT 0,
+    SUR numeric(13,3) NOT NULL DEFAULT 0,
+    TANKA numeric(15,2) NOT NULL DEFAULT 0,
+    KIN numeric(15,0) NOT NULL DEFAULT 0,
+    KAZEI_CD varchar(2) NOT NULL DEFAULT '',
+    ZEIOFF numeric(15,0) NOT NULL DEFAULT 0,
+    ZEI numeric(15,0) NOT NULL DEFAULT 0,
+    IKKATUZEI numeric(15,0) NOT NULL DEFAULT 0,
+    GENTANKA numeric(15,2) NOT NULL DEFAULT 0,
+    GENKA numeric(15,0) NOT NULL DEFAULT 0,
+    GEN_ZEIOFF numeric(15,0) NOT NULL DEFAULT 0,
+    GEN_ZEI numeric(15,0) NOT NULL DEFAULT 0,
+    LOSS_FL integer NOT NULL DEFAULT 0,
+    JYU_SUMI_FL integer NOT NULL DEFAULT 0,
+    CHECK_MK integer NOT NULL DEFAULT 0,
+    SIRSK_CD varchar(14) NOT NULL DEFAULT '',
+    BIKOU varchar(100) NOT NULL DEFAULT '',
+    CHG_YMD varchar(19) NOT NULL DEFAULT '',
+    INPMAN varchar(10) NOT NULL DEFAULT '',
+    CNTER integer NOT NULL DEFAULT 0,
+    PRIMARY KEY (KAISYA_CD, MDATA_NO, MMEI_SEQ, GYO_SYU_FL)
 );
