@@ -2238,7 +2238,7 @@ Module MDL_LU03_001
                     .ChgYmdTo = dr("UNYO_VAL")
                 End If
 
-                dr = dt.Rows.Find(strHead & "NyukojiChk")
+                dr = dt.Rows.Find(strHead & "NyukojiChk ")
                 If Not dr Is Nothing Then
                     If CStr(dr("UNYO_VAL")) = "1" Then
                         .NyukojiChk = True
@@ -2247,7 +2247,7 @@ Module MDL_LU03_001
                     End If
                 End If
 
-                dr = dt.Rows.Find(strHead & "SyukkojiChk")
+                dr = dt.Rows.Find(strHead & "SyukkojiChk ")
                 If Not dr Is Nothing Then
                     If CStr(dr("UNYO_VAL")) = "1" Then
                         .SyukkojiChk = True
@@ -2256,7 +2256,7 @@ Module MDL_LU03_001
                     End If
                 End If
 
-                dr = dt.Rows.Find(strHead & "MukouCk")
+                dr = dt.Rows.Find(strHead & "MukouCk ")
                 If Not dr Is Nothing Then
                     If CStr(dr("UNYO_VAL")) = "1" Then
                         .MukouCk = True
