@@ -13,6 +13,17 @@ Public Class CLS_M31_TokskBnr
     Public Function GetTokskBnr(ByRef PO_Ds As DataSet, ByRef PI_Opt As String, ByRef PO_ErrMsg As String) As Integer
         Return FncGet(PO_Ds, "", PO_ErrMsg)
     End Function
+    ' 全件をリストに (取込のコードの確認用)
+    Public Function GetTokskBnr(ByRef PO_List As List(Of MstDef.gtypBnr), ByRef PO_ErrMsg As String) As Integer
+        Dim ds As New DataSet
+        Dim intRtn As Integer = FncGet(ds, "", PO_ErrMsg)
+        PO_List.Clear()
+        If intRtn < 0 Then Return intRtn
+        For Each dr As DataRow In ds.Tables(0).Rows
+            PO_List.Add(New MstDef.gtypBnr With {.CD = CStr(dr(m_strCdCol)), .NM = CStr(dr(m_strNmCol))})
+        Next
+        Return 0
+    End Function
     Public Function GetOneTokskBnr(ByVal PI_Cd As String, ByRef PO_Bnr As MstDef.gtypBnr, ByRef PO_ErrMsg As String) As Integer
         Return FncGetOne(PI_Cd, PO_Bnr, PO_ErrMsg)
     End Function

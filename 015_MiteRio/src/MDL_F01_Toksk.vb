@@ -353,7 +353,7 @@ exit_function:
         Return intRet
     End Function
     ''' <summary>
-    ''' Records which optional columns are mapped. It loads the account and supplier masters only
+    ''' Records which optional columns are mapped. It loads the account, supplier and customer-class masters only
     ''' when their columns are present, because only those columns' cases search them.
     ''' </summary>
     Private Function GetOtherMaster(ByRef PO_ErrMsg As String) As Integer
@@ -393,6 +393,13 @@ exit_function:
                         '仕入先
                         m_clsSirsk = New CLS_M42_Sirsk(gcnnMain)
                         intRtn = m_clsSirsk.GetSirsk(m_lstSirsk, PO_ErrMsg)
+                        If intRtn < 0 Then
+                            GoTo exit_function
+                        End If
+                    Case CInt(MyId.TOKSK_BNR_CD)
+                        '得意先分類
+                        m_clsTokskBnr = New CLS_M31_TokskBnr(gcnnMain)
+                        intRtn = m_clsTokskBnr.GetTokskBnr(m_lstTokskBnr, PO_ErrMsg)
                         If intRtn < 0 Then
                             GoTo exit_function
                         End If

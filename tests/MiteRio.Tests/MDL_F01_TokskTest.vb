@@ -18,10 +18,13 @@ Public Class MDL_F01_TokskTest
 
     ' 列は 得意先コード、名称１、略名、住所１、請求先コード、締切形式
     Private Function Import(ParamArray PI_Lines As String()) As Integer
+        Return Import({0, 1, 4, 6, 16, 18}, PI_Lines)
+    End Function
+    Private Function Import(ByVal PI_Ids As Integer(), ParamArray PI_Lines As String()) As Integer
         Dim strErr As String = ""
         IO.File.WriteAllText(m_strFile, "コード" & vbTab & "名称" & vbCrLf & String.Join(vbCrLf, PI_Lines) & vbCrLf, Encoding.GetEncoding(932))
         m_arrID.Clear()
-        m_arrID.AddRange({0, 1, 4, 6, 16, 18})
+        m_arrID.AddRange(PI_Ids)
         MDL_F01_Main.m_frmSyori = New FRM_COM09_001(Nothing, True, {"", "", "", "", ""})
         Try
             Import = Import_Toksk(m_strFile, 1, strErr)
@@ -67,6 +70,16 @@ Public Class MDL_F01_TokskTest
         Assert.Equal(FKDef.genmSimeType.Tudo, c.SIME_TYPE)
         Assert.Equal(30, c.TEGATA_SITE)                     ' ファイルに無い項目はそのまま
         Assert.Equal(5, c.CNTER)
+    End Sub
+
+    <Fact>
+    Public Sub ImportsCustomerClassOfTheClassMaster()
+        Db.Exec("INSERT INTO M31_TOKSK_BNR (KAISYA_CD, TOKSK_BNR_CD, TOKSK_BNR_NM) VALUES (@p0, 'T15K', '建設') ON CONFLICT DO NOTHING", gstrKaiCd)
+        ' 列は 得意先コード、名称１、請求先コード、得意先分類コード (63)
+        Assert.True(0 = Import({0, 1, 16, 63}, "T15D" & vbTab & "東建設" & vbTab & "T15D" & vbTab & "T15K"), LastErr)
+        Assert.Equal("T15K", Toksk("T15D").TOKSK_BNR_CD)
+        Assert.Equal(-255, Import({0, 1, 16, 63}, "T15D" & vbTab & "東建設" & vbTab & "T15D" & vbTab & "T15X"))
+        Assert.Contains("得意先分類コード", LastErr)
     End Sub
 
     <Fact>
