@@ -6,20 +6,17 @@ Partial Public Module FK02
         Public TOKSK_CD As String
         Public TOKSK_NM1 As String
         Public TOKSK_NM2 As String
-        Public TOKSK_RM As String
         Public KEISYO_NM As String
         Public EIG_TNT_CD As String
         Public GOTANTOU As String
-        Public JIGYOU_CD As String
         Public HIKITORI_PRN_FL As Integer
         Public Sub Initialize()
-            TOKSK_CD = "" : TOKSK_NM1 = "" : TOKSK_NM2 = "" : TOKSK_RM = "" : KEISYO_NM = "" : EIG_TNT_CD = "" : GOTANTOU = "" : JIGYOU_CD = ""
+            TOKSK_CD = "" : TOKSK_NM1 = "" : TOKSK_NM2 = "" : KEISYO_NM = "" : EIG_TNT_CD = "" : GOTANTOU = ""
             HIKITORI_PRN_FL = 0
         End Sub
     End Structure
 
     Public Structure gtypGenba_Rec
-        Public TOKSK_CD As String
         Public GENBA_CD As String
         Public GENBA_NM1 As String
         Public GENBA_NM2 As String
@@ -30,7 +27,7 @@ Partial Public Module FK02
         Public TELNO As String
         Public GOTANTOU As String
         Public Sub Initialize()
-            TOKSK_CD = "" : GENBA_CD = "" : GENBA_NM1 = "" : GENBA_NM2 = "" : GENBA_RM = "" : POST_NO = "" : ADR1 = "" : ADR2 = "" : TELNO = "" : GOTANTOU = ""
+            GENBA_CD = "" : GENBA_NM1 = "" : GENBA_NM2 = "" : GENBA_RM = "" : POST_NO = "" : ADR1 = "" : ADR2 = "" : TELNO = "" : GOTANTOU = ""
         End Sub
     End Structure
 
@@ -46,14 +43,12 @@ Partial Public Module FK02
     End Structure
 
     Public Structure gtypJigyou_Rec
-        Public JIGYOU_CD As String
         Public JIGYOU_NM As String
-        Public JIGYOU_RM As String
         Public PRINT_MOJI1 As String
         Public PRINT_MOJI2 As String
         Public PRINT_MOJI3 As String
         Public Sub Initialize()
-            JIGYOU_CD = "" : JIGYOU_NM = "" : JIGYOU_RM = "" : PRINT_MOJI1 = "" : PRINT_MOJI2 = "" : PRINT_MOJI3 = ""
+            JIGYOU_NM = "" : PRINT_MOJI1 = "" : PRINT_MOJI2 = "" : PRINT_MOJI3 = ""
         End Sub
     End Structure
 

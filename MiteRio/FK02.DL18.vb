@@ -2,10 +2,8 @@
 Partial Public Module FK02
 
     Public Structure gtypSeqsk_Rec
-        Public SEQSK_CD As String
         Public TAX_PROC_FL As FKDef.genmTaxProcFl
         Public Sub Initialize()
-            SEQSK_CD = ""
             TAX_PROC_FL = FKDef.genmTaxProcFl.SeiqSoto
         End Sub
     End Structure

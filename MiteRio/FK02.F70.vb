@@ -4,9 +4,9 @@
 Partial Public Module FK02
 
     Public Structure gtypSirsk_Rec
-        Public SIRSK_CD, SIRSK_NM1, SIRSK_NM2 As String
+        Public SIRSK_NM1, SIRSK_NM2 As String
         Public Sub Initialize()
-            SIRSK_CD = "" : SIRSK_NM1 = "" : SIRSK_NM2 = ""
+            SIRSK_NM1 = "" : SIRSK_NM2 = ""
         End Sub
     End Structure
 
@@ -18,9 +18,9 @@ Partial Public Module FK02
     End Structure
 
     Public Structure gtypSouko_Rec
-        Public SOUKO_CD, SOUKO_NM As String
+        Public SOUKO_NM As String
         Public Sub Initialize()
-            SOUKO_CD = "" : SOUKO_NM = ""
+            SOUKO_NM = ""
         End Sub
     End Structure
 
@@ -32,17 +32,17 @@ Partial Public Module FK02
     End Structure
 
     Public Structure gtypKoza_Rec
-        Public KOZA_CD, KOZA_NM As String
+        Public KOZA_NM As String
         Public Sub Initialize()
-            KOZA_CD = "" : KOZA_NM = ""
+            KOZA_NM = ""
         End Sub
     End Structure
 
     ' 分類マスタ (得意先・仕入先・商品・整備分類)
     Public Structure gtypBnr_Rec
-        Public BNR_CD, BNR_NM As String
+        Public BNR_NM As String
         Public Sub Initialize()
-            BNR_CD = "" : BNR_NM = ""
+            BNR_NM = ""
         End Sub
     End Structure
 

@@ -11,7 +11,7 @@ Partial Public Module FK02
             If(PI_Siyo = FK02Siyokbn.SiyoOn, " AND SIYO_KBN = 1", ""),
             "TOKSK_CD", "CASE WHEN JIGYOU_CD = @p1 THEN 0 ELSE 1 END, TOKSK_CD", PI_Cd, PI_Sansyo, PI_Cd, dr, FK01.gstrKaiCd, If(PI_JigyouCd, ""))
         If rtn = 0 Then SetRec(dr, gusrFK02_Toksk)
-        If rtn = 0 Then gusrFK02_Seqsk = New gtypSeqsk_Rec With {.SEQSK_CD = CStr(dr("TOKSK_CD")), .TAX_PROC_FL = CType(dr("TAX_PROC_FL"), FKDef.genmTaxProcFl)}
+        If rtn = 0 Then gusrFK02_Seqsk = New gtypSeqsk_Rec With {.TAX_PROC_FL = CType(dr("TAX_PROC_FL"), FKDef.genmTaxProcFl)}
         Return rtn
     End Function
 
