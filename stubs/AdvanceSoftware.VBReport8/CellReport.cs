@@ -19,7 +19,7 @@ namespace AdvanceSoftware.VBReport8
     /// <summary>A failure while filling the report; GetException() tells what failed.</summary>
     public class ReportErrorEventArgs : ErrorEventArgs
     {
-        public ReportErrorEventArgs(Exception ex) : base(ex) { }
+        internal ReportErrorEventArgs(Exception ex) : base(ex) { }
     }
 
     /// <summary>Fills templates: cells are named by marker texts ("**name") placed in the template
@@ -123,7 +123,7 @@ namespace AdvanceSoftware.VBReport8
                 wb.SaveAs(outPath);
                 file = outPath;
             }
-            docs[docName] = new ReportDocument(docName, file, file == null ? new string[0] : pages.ToArray());
+            docs[docName] = new ReportDocument(file, file == null ? new string[0] : pages.ToArray());
             wb.Dispose(); wb = null;
         }
 

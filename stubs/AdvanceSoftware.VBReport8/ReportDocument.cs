@@ -11,9 +11,8 @@ namespace AdvanceSoftware.Hobiken
 {
     public class ReportDocument
     {
-        internal ReportDocument(string name, string filePath, string[] pages) { Name = name; FilePath = filePath; Pages = pages; }
+        internal ReportDocument(string filePath, string[] pages) { FilePath = filePath; Pages = pages; }
 
-        public string Name { get; }
         /// <summary>The saved .xlsx, or null when the document has no page.</summary>
         public string FilePath { get; }
         /// <summary>The sheet names of the pages, in order.</summary>

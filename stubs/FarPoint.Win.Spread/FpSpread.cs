@@ -19,26 +19,14 @@ namespace FarPoint.Win.Spread
         public int Column { get; }
     }
 
-    public class LeaveCellEventArgs : EventArgs
-    {
-        public LeaveCellEventArgs(int row, int column, int newRow, int newColumn) { Row = row; Column = column; NewRow = newRow; NewColumn = newColumn; }
-        public int Row { get; }
-        public int Column { get; }
-        public int NewRow { get; }
-        public int NewColumn { get; }
-        /// <summary>Set to keep the active cell where it is.</summary>
-        public bool Cancel { get; set; }
-    }
+    public class LeaveCellEventArgs : EventArgs { }
 
     public class CellClickEventArgs : EventArgs
     {
         public CellClickEventArgs(int row, int column, bool columnHeader, bool rowHeader, MouseButtons button)
-        { Row = row; Column = column; ColumnHeader = columnHeader; RowHeader = rowHeader; Button = button; }
+        { Row = row; ColumnHeader = columnHeader; }
         public int Row { get; }
-        public int Column { get; }
         public bool ColumnHeader { get; }
-        public bool RowHeader { get; }
-        public MouseButtons Button { get; }
     }
 
     public class TopChangeEventArgs : EventArgs { }
@@ -48,9 +36,6 @@ namespace FarPoint.Win.Spread
     /// <summary>Asked before a text tip is shown for a cell whose text doesn't fit.</summary>
     public class TextTipFetchEventArgs : EventArgs
     {
-        public TextTipFetchEventArgs(string tipText) { TipText = tipText; }
-        public string TipText { get; set; }
-        public bool ShowTip { get; set; } = true;
         public bool WrapText { get; set; }
         /// <summary>Width in pixels at which a wrapped tip breaks its lines.</summary>
         public int TipWidth { get; set; }
@@ -502,14 +487,12 @@ namespace FarPoint.Win.Spread
             return -1;
         }
 
-        /// <summary>Moves the active cell as the user does: LeaveCell (which may cancel), scroll into view, EnterCell.</summary>
+        /// <summary>Moves the active cell as the user does: LeaveCell, scroll into view, EnterCell.</summary>
         bool MoveTo(int row, int col)
         {
             var s = active;
             if (row == s.ActiveRowIndex && col == s.ActiveColumnIndex) return true;
-            var la = new LeaveCellEventArgs(s.ActiveRowIndex, s.ActiveColumnIndex, row, col);
-            LeaveCell?.Invoke(this, la);
-            if (la.Cancel) return false;
+            LeaveCell?.Invoke(this, new LeaveCellEventArgs());
             s.MoveActive(row, col);
             ShowActiveCell(VerticalPosition.Nearest, HorizontalPosition.Nearest);
             Invalidate();
@@ -575,10 +558,9 @@ namespace FarPoint.Win.Spread
             var rc = GetCellRectangle(0, 0, row, col);
             var font = s.ResolveRef(s.data, row, col, st => st.Font) ?? Font;
             if (text.Length == 0 || rc.IsEmpty || TextRenderer.MeasureText(text, font).Width <= rc.Width - 4) return;
-            var a = new TextTipFetchEventArgs(text);
+            var a = new TextTipFetchEventArgs();
             TextTipFetch?.Invoke(this, a);
-            if (!a.ShowTip || string.IsNullOrEmpty(a.TipText)) return;
-            tip.Show(a.WrapText && a.TipWidth > 0 ? Wrap(a.TipText, a.TipWidth, font) : a.TipText, this, tipMouse.X + 12, tipMouse.Y + 18);
+            tip.Show(a.WrapText && a.TipWidth > 0 ? Wrap(text, a.TipWidth, font) : text, this, tipMouse.X + 12, tipMouse.Y + 18);
         }
 
         static string Wrap(string text, int width, Font font)

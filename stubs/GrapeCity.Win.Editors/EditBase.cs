@@ -118,7 +118,6 @@ namespace GrapeCity.Win.Editors
         public bool DroppedDown => popup != null && popup.Visible;
 
         public event EventHandler<DropDownOpeningEventArgs> DropDownOpening;
-        public event EventHandler SideButtonClick;
 
         public override string Text { get => Box.Text; set { SetBox(value ?? ""); Modified = false; } }
 
@@ -265,8 +264,6 @@ namespace GrapeCity.Win.Editors
             }
             Box.BringToFront();   // docked last, so it fills what the buttons leave
         }
-
-        internal void ButtonClicked() => SideButtonClick?.Invoke(this, EventArgs.Empty);
 
         // ---- drop-down ----
         internal void OpenDropDown()

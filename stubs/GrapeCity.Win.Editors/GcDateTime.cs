@@ -28,7 +28,7 @@ namespace GrapeCity.Win.Editors
     {
         DateTime? value;
 
-        public GcDateTime()
+        internal GcDateTime()
         {
             Fields.Changed = DisplayFields.Changed = ShowValue;
         }
@@ -42,7 +42,6 @@ namespace GrapeCity.Win.Editors
         /// <summary>What is done with typed text that is no date or lies outside MinDate..MaxDate.</summary>
         public ValueProcessOption InvalidValueAction { get; set; }
         /// <summary>Raised when invalid input was reverted under ReversionAndRaisingEvent.</summary>
-        public event EventHandler InvalidInput;
 
         internal virtual Tok[] DefaultToks => new[] { Tok.Field('y'), Tok.Literal("/"), Tok.Field('M'), Tok.Literal("/"), Tok.Field('d'),
             Tok.Literal(" "), Tok.Field('H'), Tok.Literal(":"), Tok.Field('m'), Tok.Literal(":"), Tok.Field('s') };
@@ -72,7 +71,6 @@ namespace GrapeCity.Win.Editors
         {
             if (!Dirty) return;
             if (Parse(Box.Text, out var v) && InRange(v)) value = v;
-            else if (InvalidValueAction == ValueProcessOption.ReversionAndRaisingEvent) InvalidInput?.Invoke(this, EventArgs.Empty);
         }
 
         static string Format(DateTime d, List<Tok> toks, bool fixedWidth, bool literals)

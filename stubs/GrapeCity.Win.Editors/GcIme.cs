@@ -25,7 +25,6 @@ namespace GrapeCity.Win.Editors
         readonly Dictionary<Control, ReadingStringOutput> outputs = new Dictionary<Control, ReadingStringOutput>();
         readonly Dictionary<Control, string> lastText = new Dictionary<Control, string>();
 
-        public GcIme() { }
         public GcIme(IContainer container) { container?.Add(this); }
 
         public void SetReadingStringOutput(Control control, ReadingStringOutput output)

@@ -26,7 +26,7 @@ namespace GrapeCity.Win.Editors
     {
         int min, max;
         internal Action Changed;
-        public int MinDigits { get => min; set { min = value; Changed?.Invoke(); } }
+        internal int MinDigits { get => min; set { min = value; Changed?.Invoke(); } }
         public int MaxDigits { get => max; set { max = value; Changed?.Invoke(); } }
     }
 
@@ -52,7 +52,6 @@ namespace GrapeCity.Win.Editors
         /// <summary>What is done with typed text that is no number or lies outside MinValue..MaxValue.</summary>
         public ValueProcessOption InvalidValueAction { get; set; }
         /// <summary>Raised when invalid input was reverted under ReversionAndRaisingEvent.</summary>
-        public event EventHandler InvalidInput;
 
         /// <summary>The number, or null when the box is empty. While the user types, the typed number once it parses.</summary>
         public decimal? Value
@@ -77,7 +76,6 @@ namespace GrapeCity.Win.Editors
         {
             if (!Dirty) return;
             if (Parse(Box.Text, out var v) && InRange(v)) value = v;
-            else if (InvalidValueAction == ValueProcessOption.ReversionAndRaisingEvent) InvalidInput?.Invoke(this, EventArgs.Empty);
         }
 
         string Format(decimal v, bool groups)

@@ -44,7 +44,6 @@ namespace GrapeCity.Win.Editors
     {
         readonly Dictionary<Control, ShortcutCollection> others = new Dictionary<Control, ShortcutCollection>();
 
-        public GcShortcut() { }
         public GcShortcut(IContainer container) { container?.Add(this); }
 
         /// <summary>Binds the keys of the collection while the control has the focus (null unbinds).</summary>

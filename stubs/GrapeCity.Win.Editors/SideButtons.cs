@@ -42,7 +42,7 @@ namespace GrapeCity.Win.Editors
         internal override Control Create()
         {
             var b = new ArrowButton(ScrollButton.Down, this) { Dock = DockStyle.Right, Width = 17 };
-            b.Click += (s, e) => { Owner.ButtonClicked(); Owner.OpenDropDown(); };
+            b.Click += (s, e) => Owner.OpenDropDown();
             return b;
         }
     }
@@ -64,7 +64,6 @@ namespace GrapeCity.Win.Editors
 
         void Step(int step)
         {
-            Owner.ButtonClicked();
             if (Owner.Spin.AllowSpin && !Owner.ReadOnly && Owner.Enabled) Owner.SpinBy(step);
         }
     }
