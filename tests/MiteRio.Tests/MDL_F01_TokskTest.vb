@@ -76,10 +76,14 @@ Public Class MDL_F01_TokskTest
     Public Sub ImportsCustomerClassOfTheClassMaster()
         Db.Exec("INSERT INTO M31_TOKSK_BNR (KAISYA_CD, TOKSK_BNR_CD, TOKSK_BNR_NM) VALUES (@p0, 'T15K', '建設') ON CONFLICT DO NOTHING", gstrKaiCd)
         ' 列は 得意先コード、名称１、請求先コード、得意先分類コード (63)
-        Assert.True(0 = Import({0, 1, 16, 63}, "T15D" & vbTab & "東建設" & vbTab & "T15D" & vbTab & "T15K"), LastErr)
-        Assert.Equal("T15K", Toksk("T15D").TOKSK_BNR_CD)
-        Assert.Equal(-255, Import({0, 1, 16, 63}, "T15D" & vbTab & "東建設" & vbTab & "T15D" & vbTab & "T15X"))
-        Assert.Contains("得意先分類コード", LastErr)
+        Try
+            Assert.True(0 = Import({0, 1, 16, 63}, "T15D" & vbTab & "東建設" & vbTab & "T15D" & vbTab & "T15K"), LastErr)
+            Assert.Equal("T15K", Toksk("T15D").TOKSK_BNR_CD)
+            Assert.Equal(-255, Import({0, 1, 16, 63}, "T15D" & vbTab & "東建設" & vbTab & "T15D" & vbTab & "T15X"))
+            Assert.Contains("得意先分類コード", LastErr)
+        Finally
+            Db.Exec("DELETE FROM M31_TOKSK_BNR WHERE TOKSK_BNR_CD = 'T15K'")
+        End Try
     End Sub
 
     <Fact>
