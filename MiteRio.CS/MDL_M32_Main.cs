@@ -51,7 +51,7 @@ namespace MiteRio
             m_clsToksk = new CLS_M32_Toksk(ref FK01.gcnnMain);
             m_clsKaisyu = new CLS_M23_Kaisyu(ref FK01.gcnnMain);
             int intKengen = 0;
-            if (FK01.FK01_GetKengen(C_PG_ID, FK01.gstrInpMan, ref intKengen, ref PO_ErrMsg) < 0 || FK01.FK01_ReadUnyo_Mst(ref PO_ErrMsg) < 0) return -255;
+            if (FK01.FK01_GetKengen(C_PG_ID, FK01.gstrInpMan, ref intKengen, ref PO_ErrMsg) < 0 || FK01.FK01_ReadSysUnyo(ref PO_ErrMsg) < 0) return -255;
             m_kengenAdd = FK01.FK01_Kengen_CanAdd(intKengen);
             m_kengenEdt = FK01.FK01_Kengen_CanEdit(intKengen);
             m_kengenDel = FK01.FK01_Kengen_CanDel(intKengen);

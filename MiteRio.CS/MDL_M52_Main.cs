@@ -42,7 +42,7 @@ namespace MiteRio
             PO_ErrMsg = "";
             m_clsHin = new CLS_M52_Hin(ref FK01.gcnnMain);
             int intKengen = 0;
-            if (FK01.FK01_GetKengen(C_PG_ID, FK01.gstrInpMan, ref intKengen, ref PO_ErrMsg) < 0 || FK01.FK01_ReadUnyo_Mst(ref PO_ErrMsg) < 0) return -255;
+            if (FK01.FK01_GetKengen(C_PG_ID, FK01.gstrInpMan, ref intKengen, ref PO_ErrMsg) < 0 || FK01.FK01_ReadSysUnyo(ref PO_ErrMsg) < 0) return -255;
             m_kengenAdd = FK01.FK01_Kengen_CanAdd(intKengen);
             m_kengenEdt = FK01.FK01_Kengen_CanEdit(intKengen);
             if (ReadList("SELECT HIN_SYU_CD, HIN_SYU_NM FROM M62_HIN_SYU WHERE KAISYA_CD = @p0 ORDER BY HIN_SYU_CD", m_listHinSyu, ref PO_ErrMsg) < 0

@@ -13,10 +13,11 @@ Partial Public Module FK01
     Public gunyZEI_CD As String = ""                    '運用設定 消費税の商品コード
     Public gunyAKAKUROTENKI_KBN As FKDef.genmAkakuroTenkiKbn = FKDef.genmAkakuroTenkiKbn.Nasi  '赤黒転記区分
 
-    ' 運用設定 (C15_UNYO、PG_ID "C15") の値を FK01 の運用設定に読む (無いキーは初期値のまま)
+    ' 運用設定 (C15_UNYO、PG_ID "C15") の値を FK01 の運用設定に読む (無いキーは初期値のまま)。0:正常 -255:エラー
     Public Function FK01_ReadSysUnyo(ByRef PO_ErrMsg As String) As Integer
         Dim strVal As String = "", s1 As String = "", s2 As String = "", s3 As String = ""
-        For Each strKey As String In {"KESSAN_MD", "KAISI_YMD", "SYUKKA_URI_YMD", "TAX_LAST_LINE_NO", "ZEI_CD", "HIN_BNR1", "HIN_BNR2", "INP_TAN_KBN", "USE_SOUKO"}
+        For Each strKey As String In {"KESSAN_MD", "KAISI_YMD", "SYUKKA_URI_YMD", "TAX_LAST_LINE_NO", "ZEI_CD", "HIN_BNR1", "HIN_BNR2", "HIN_BNR3", "INP_TAN_KBN", "USE_SOUKO",
+                                      "KAIKEI_SOFT", "FB_HIKI_NYUKIN_OPTION", "ZEI_KEISAN_TOKSK", "HOSYO_SEQ_KBN_INI", "GENKA_HOU", "TANA_HOU", "KAZEI_URI_CD", "KAZEI_SIR_CD"}
             Select Case FK01_GetUnyoInfoOne("C15", "", strKey, strVal, PO_ErrMsg, s1, s2, s3)
                 Case 0
                     Select Case strKey
@@ -27,6 +28,15 @@ Partial Public Module FK01
                         Case "ZEI_CD" : gunyZEI_CD = strVal
                         Case "HIN_BNR1" : gstrHIN_BNR1 = strVal
                         Case "HIN_BNR2" : gstrHIN_BNR2 = strVal
+                        Case "HIN_BNR3" : gstrHIN_BNR3 = strVal
+                        Case "KAIKEI_SOFT" : gunyKAIKEI_SOFT = CType(CInt(Val(strVal)), FKDef.genmKaikeiSoft)
+                        Case "FB_HIKI_NYUKIN_OPTION" : gunyFB_HIKI_NYUKIN_OPTION = CType(CInt(Val(strVal)), EN_FB_HIKI_NYUKIN_OPTION)
+                        Case "ZEI_KEISAN_TOKSK" : gunyZEI_KEISAN_TOKSK = CType(CInt(Val(strVal)), FKDef.genmZeiKeisan)
+                        Case "HOSYO_SEQ_KBN_INI" : gunyHOSYO_SEQ_KBN_INI = CType(CInt(Val(strVal)), FKDef.genmHosyoSeqFl)
+                        Case "GENKA_HOU" : gunyGENKA_HOU = CType(CInt(Val(strVal)), FKDef.genmGenkaHou)
+                        Case "TANA_HOU" : gunyTANA_HOU = CType(CInt(Val(strVal)), FKDef.genmTanaHou)
+                        Case "KAZEI_URI_CD" : gunyKAZEI_URI_CD = strVal.Trim
+                        Case "KAZEI_SIR_CD" : gunyKAZEI_SIR_CD = strVal.Trim
                         Case "INP_TAN_KBN" : gunyINP_TAN_KBN = CType(CInt(Val(strVal)), FKDef.genmInpTanKbn)
                         Case "USE_SOUKO" : gunyUSE_SOUKO = CType(CInt(Val(strVal)), FKDef.genmKyokaKbn)
                     End Select

@@ -23,34 +23,6 @@ Partial Public Module FK01
     Public gstrHIN_BNR2 As String = "商品分類２"
     Public gstrHIN_BNR3 As String = "商品分類３"
 
-    ' 運用設定 (C15_UNYO、PG_ID "C15") のマスタ登録に使う値を読む (無いキーは初期値のまま)。0:正常 -255:エラー
-    Public Function FK01_ReadUnyo_Mst(ByRef PO_ErrMsg As String) As Integer
-        Dim strVal As String = "", s1 As String = "", s2 As String = "", s3 As String = ""
-        For Each strKey As String In {"KAIKEI_SOFT", "FB_HIKI_NYUKIN_OPTION", "ZEI_KEISAN_TOKSK", "HOSYO_SEQ_KBN_INI", "GENKA_HOU", "TANA_HOU",
-                                      "KAZEI_URI_CD", "KAZEI_SIR_CD", "HIN_BNR1", "HIN_BNR2", "HIN_BNR3"}
-            Select Case FK01_GetUnyoInfoOne("C15", "", strKey, strVal, PO_ErrMsg, s1, s2, s3)
-                Case 0
-                    Select Case strKey
-                        Case "KAIKEI_SOFT" : gunyKAIKEI_SOFT = CType(CInt(Val(strVal)), FKDef.genmKaikeiSoft)
-                        Case "FB_HIKI_NYUKIN_OPTION" : gunyFB_HIKI_NYUKIN_OPTION = CType(CInt(Val(strVal)), EN_FB_HIKI_NYUKIN_OPTION)
-                        Case "ZEI_KEISAN_TOKSK" : gunyZEI_KEISAN_TOKSK = CType(CInt(Val(strVal)), FKDef.genmZeiKeisan)
-                        Case "HOSYO_SEQ_KBN_INI" : gunyHOSYO_SEQ_KBN_INI = CType(CInt(Val(strVal)), FKDef.genmHosyoSeqFl)
-                        Case "GENKA_HOU" : gunyGENKA_HOU = CType(CInt(Val(strVal)), FKDef.genmGenkaHou)
-                        Case "TANA_HOU" : gunyTANA_HOU = CType(CInt(Val(strVal)), FKDef.genmTanaHou)
-                        Case "KAZEI_URI_CD" : gunyKAZEI_URI_CD = strVal.Trim
-                        Case "KAZEI_SIR_CD" : gunyKAZEI_SIR_CD = strVal.Trim
-                        Case "HIN_BNR1" : gstrHIN_BNR1 = strVal
-                        Case "HIN_BNR2" : gstrHIN_BNR2 = strVal
-                        Case "HIN_BNR3" : gstrHIN_BNR3 = strVal
-                    End Select
-                Case 15
-                Case Else
-                    Return -255
-            End Select
-        Next
-        Return 0
-    End Function
-
     ' 削除の権限 (FK01_GetKengen の権限のビット 8)
     Public Function FK01_Kengen_CanDel(ByVal PI_Kengen As Integer) As Boolean
         Return (PI_Kengen And 8) <> 0

@@ -24,7 +24,7 @@ Public Class FRM_F01_001
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         MyBase.OnLoad(e)
         Dim strErrMsg As String = ""
-        If FK01_ReadUnyo_Mst(strErrMsg) <> 0 OrElse SetListTokskItem(lvwItem, strErrMsg) <> 0 Then MessageBox.Show(strErrMsg, "マスタインポート", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        If FK01_ReadSysUnyo(strErrMsg) <> 0 OrElse SetListTokskItem(lvwItem, strErrMsg) <> 0 Then MessageBox.Show(strErrMsg, "マスタインポート", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
     End Sub
 
     ' 取込

@@ -1,3 +1,4 @@
+' SQL Server stand-in (PostgreSQL 15): rewrites the T-SQL forms PostgreSQL can't parse, applied by Com01 to each statement.
 Imports System.Text.RegularExpressions
 
 ''' <summary>
