@@ -34,18 +34,7 @@ Public Class CLS_M42_Sirsk
 
     ' 大文字・小文字だけが違う同じコードの仕入先があれば -100
     Public Function CheckCd_Lower(ByVal PI_Cd As String, ByRef PO_ErrMsg As String) As Integer
-        PO_ErrMsg = ""
-        Dim ds As New DataSet
-        Select Case m_Com01.ExecuteAdapter("SELECT SIRSK_CD FROM M42_SIRSK WHERE lower(SIRSK_CD) = lower(@p1) AND SIRSK_CD <> @p1 AND KAISYA_CD = @p0", ds, "", gstrKaiCd, PI_Cd)
-            Case Com01Def.Com01Err.Inv
-                Return 0
-            Case Com01Def.Com01Err.Ok
-                PO_ErrMsg = "大文字・小文字違いの同じコード[" & PI_Cd & "]が登録済みです。"
-                Return -100
-            Case Else
-                PO_ErrMsg = "仕入先マスタのチェックに失敗しました。(仕入先コード[" & PI_Cd & "])"
-                Return -255
-        End Select
+        Return MstDef.CheckCd_Lower(m_Com01, "M42_SIRSK", "SIRSK_CD", PI_Cd, "仕入先マスタ", "仕入先コード", PO_ErrMsg)
     End Function
 
 End Class

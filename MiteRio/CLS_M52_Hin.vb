@@ -123,18 +123,7 @@ Public Class CLS_M52_Hin
 
     ' 大文字・小文字だけが違う同じコードの商品があれば -100
     Public Function CheckCd_Lower(ByVal PI_Cd As String, ByRef PO_ErrMsg As String) As Integer
-        PO_ErrMsg = ""
-        Dim ds As New DataSet
-        Select Case m_Com01.ExecuteAdapter("SELECT HIN_CD FROM M52_HIN WHERE lower(HIN_CD) = lower(@p1) AND HIN_CD <> @p1 AND KAISYA_CD = @p0", ds, "", gstrKaiCd, PI_Cd)
-            Case Com01Def.Com01Err.Inv
-                Return 0
-            Case Com01Def.Com01Err.Ok
-                PO_ErrMsg = "大文字・小文字違いの同じコード[" & PI_Cd & "]が登録済みです。"
-                Return -100
-            Case Else
-                PO_ErrMsg = "商品マスタのチェックに失敗しました。(商品コード[" & PI_Cd & "])"
-                Return -255
-        End Select
+        Return MstDef.CheckCd_Lower(m_Com01, "M52_HIN", "HIN_CD", PI_Cd, "商品マスタ", "商品コード", PO_ErrMsg)
     End Function
 
 End Class

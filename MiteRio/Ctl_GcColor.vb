@@ -29,6 +29,12 @@ Public Class Ctl_GcColor
         AddHandler PI_Ctl.ReadOnlyChanged, paint
     End Sub
 
+    ' チェックボックス・ラジオボタンはフォーカス中だけ背景色を付ける
+    Friend Shared Sub Attach(ByVal PI_Ctl As ButtonBase)
+        AddHandler PI_Ctl.GotFocus, Sub(s, e) PI_Ctl.BackColor = CtlDef.focusBackColor
+        AddHandler PI_Ctl.LostFocus, Sub(s, e) PI_Ctl.BackColor = Color.Transparent
+    End Sub
+
 End Class
 
 Public Class Ctl_GcColorText
@@ -172,25 +178,15 @@ End Class
 Public Class Ctl_ColorCheck
     Inherits CheckBox
 
-    Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
-        MyBase.OnGotFocus(e)
-        Me.BackColor = CtlDef.focusBackColor
-    End Sub
-    Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
-        MyBase.OnLostFocus(e)
-        Me.BackColor = Color.Transparent
+    Public Sub New()
+        Ctl_GcColor.Attach(Me)
     End Sub
 End Class
 
 Public Class Ctl_ColorRadio
     Inherits RadioButton
 
-    Protected Overrides Sub OnGotFocus(ByVal e As EventArgs)
-        MyBase.OnGotFocus(e)
-        Me.BackColor = CtlDef.focusBackColor
-    End Sub
-    Protected Overrides Sub OnLostFocus(ByVal e As EventArgs)
-        MyBase.OnLostFocus(e)
-        Me.BackColor = Color.Transparent
+    Public Sub New()
+        Ctl_GcColor.Attach(Me)
     End Sub
 End Class

@@ -45,4 +45,21 @@ Partial Public Class MstDef
         Return GetValListNm(PI_List, CStr(PI_Val))
     End Function
 
+    ' 大文字・小文字だけが違う同じコードがマスタ PI_Table にあれば -100 (無ければ 0、読込エラーは -255)
+    Public Shared Function CheckCd_Lower(ByVal PI_Com01 As Com01, ByVal PI_Table As String, ByVal PI_CdCol As String, ByVal PI_Cd As String,
+                                         ByVal PI_MstNm As String, ByVal PI_CdNm As String, ByRef PO_ErrMsg As String) As Integer
+        PO_ErrMsg = ""
+        Dim ds As New DataSet
+        Select Case PI_Com01.ExecuteAdapter("SELECT " & PI_CdCol & " FROM " & PI_Table & " WHERE lower(" & PI_CdCol & ") = lower(@p1) AND " & PI_CdCol & " <> @p1 AND KAISYA_CD = @p0", ds, "", gstrKaiCd, PI_Cd)
+            Case Com01Def.Com01Err.Inv
+                Return 0
+            Case Com01Def.Com01Err.Ok
+                PO_ErrMsg = "大文字・小文字違いの同じコード[" & PI_Cd & "]が登録済みです。"
+                Return -100
+            Case Else
+                PO_ErrMsg = PI_MstNm & "のチェックに失敗しました。(" & PI_CdNm & "[" & PI_Cd & "])"
+                Return -255
+        End Select
+    End Function
+
 End Class
