@@ -11,6 +11,7 @@ Public Class FRM_FK26_SEIQTest
 
     Public Sub New()
         Db.Start("FK26")
+        gKetaSUR_SYOSU_DISP = 2
         For Each t In {"D11_URI_HD", "D12_URI_BD", "D13_HENKYAK"}
             Db.Exec("DELETE FROM " & t & " WHERE KAISYA_CD = @p0 AND " & If(t = "D13_HENKYAK", "SYUKKA_DATA_NO", "DATA_NO") & " BETWEEN 500100 AND 500199", gstrKaiCd)
         Next
