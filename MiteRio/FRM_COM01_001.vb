@@ -60,7 +60,7 @@ Public Class FRM_COM01_001
         Me.pnlFoot = New Panel With {.Dock = DockStyle.Bottom, .Height = 44, .Name = "pnlFoot"}
         Me.pnl1 = New Panel With {.Dock = DockStyle.Fill, .Name = "pnl1"}
 
-        ' F1～F4 は画面が使わないので隠す (隠れたボタンは F キーを取らず、入力欄の F4 参照などに渡る)
+        ' F1～F4 は画面が文字を付けるまで隠す (隠れたボタンは F キーを取らず、入力欄の F4 参照などに渡る)
         Dim btns As Button() = New Button(11) {}
         For i As Integer = 0 To 11
             btns(i) = New Button With {.Name = "btnF" & (i + 1), .Text = If(i = 11, "終了", ""), .Size = New Size(60, 26),
@@ -91,6 +91,13 @@ Public Class FRM_COM01_001
         Dim btn As Button = FuncButton(CInt(PI_Idx) + 5)
         btn.Enabled = (PI_State = SyoriBtnState.CanUse)
         btn.BackColor = If(PI_State = SyoriBtnState.InUse, Color.Orange, SystemColors.Control)
+    End Sub
+
+    ' 画面が F1～F4 に文字を付けたら、そのボタンと F 番号を表示する
+    Private Sub btnF1_4_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles btnF1.TextChanged, btnF2.TextChanged, btnF3.TextChanged, btnF4.TextChanged
+        Dim btn As Button = CType(sender, Button)
+        btn.Visible = (btn.Text <> "")
+        pnlFoot.Controls("lbl" & btn.Name.Substring(3)).Visible = (btn.Text <> "")
     End Sub
 
     Private Function FuncButton(ByVal PI_No As Integer) As Button

@@ -174,7 +174,7 @@ Public Class FRM_DL10_001
                 strMsg = "出力チェックのいずれかをONにしてください"
                 Exit Try
             End If
-            MDL_DL10_001.m_dtPrintOn = MDL_DL10_001.m_dtDenpyo.Clone
+            MDL_DL10_001.m_dtPrintOn = If(MDL_DL10_001.m_dtDenpyo, New DataTable).Clone
             For r As Integer = 0 To spdList_Sheet1.RowCount - 1
                 If Not CBool(spdList_Sheet1.Cells(r, 0).Value) Then Continue For
                 For Each dr As DataRow In MDL_DL10_001.m_dtDenpyo.Select("JDATA_NO = " & m_lstJDataNo(r))

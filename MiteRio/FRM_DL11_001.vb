@@ -205,7 +205,7 @@ Public Class FRM_DL11_001
                 Exit Try
             End If
             SubSetJoken()
-            MDL_DL11_001.m_dtPrintOn = MDL_DL11_001.m_dtDenpyo.Clone
+            MDL_DL11_001.m_dtPrintOn = If(MDL_DL11_001.m_dtDenpyo, New DataTable).Clone
             For r As Integer = 0 To spdList_Sheet1.RowCount - 1
                 If CBool(spdList_Sheet1.Cells(r, 0).Value) Then MDL_DL11_001.m_dtPrintOn.ImportRow(MDL_DL11_001.m_dtDenpyo.Rows(r))
             Next

@@ -205,8 +205,7 @@ Public Class FRM_DL21_001
     Protected Overrides Sub SubF10Syori()
         Dim msgText As String = ""
         Try
-            If MDL_DL21_001.m_dtDenpyo Is Nothing Then Exit Try
-            MDL_DL21_001.m_dtPrintOn = MDL_DL21_001.m_dtDenpyo.Clone()
+            MDL_DL21_001.m_dtPrintOn = If(MDL_DL21_001.m_dtDenpyo, New DataTable).Clone()
             For i As Integer = 0 To spdDenpyo.ActiveSheet.RowCount - 1
                 If CBool(spdDenpyo.ActiveSheet.Cells(i, 0).Value) Then MDL_DL21_001.m_dtPrintOn.ImportRow(MDL_DL21_001.m_dtDenpyo.Rows(i))
             Next

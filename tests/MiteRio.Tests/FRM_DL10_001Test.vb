@@ -95,7 +95,7 @@ Public Class FRM_DL10_001Test
     Public Sub SearchesPrintableOrdersByConditions()
         Using frm As New FRM_DL10_001
             frm.Show()
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             Assert.Equal({1002, 1001}, frm.m_lstJDataNo)
             Assert.Equal("2024/05/04", frm.spdList_Sheet1.Cells(0, 1).Value)
             Assert.Equal("1001", frm.spdList_Sheet1.Cells(1, 2).Value)
@@ -103,24 +103,26 @@ Public Class FRM_DL10_001Test
             Assert.Equal(3, MDL_DL10_001.m_dtDenpyo.Select("JDATA_NO = 1001").Length)
             frm.radHakkoAll.Checked = True
             frm.txtHaitYmdFr.Text = "20240503"
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             Assert.Equal({1002, 1003}, frm.m_lstJDataNo)
             frm.txtGenbaNm.Text = "発行"
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             Assert.Equal({1003}, frm.m_lstJDataNo)
         End Using
     End Sub
 
     <Fact>
-    Public Sub SearchWithNoRowsSaysSo()
+    Public Sub IssueBeforeSearchAndSearchWithNoRowsSaySo()
         Using dlg As New Modal()
             Using frm As New FRM_DL10_001
                 frm.Show()
+                MDL_DL10_001.m_dtDenpyo = Nothing      '検索する前の発行
+                frm.btnF10.PerformClick()
                 frm.txtTokskCd.Text = "T010N"
-                Modal.CallMethod(frm, "SubF1Syori")
+                frm.btnF1.PerformClick()
                 Assert.Empty(frm.m_lstJDataNo)
             End Using
-            Assert.Equal({"該当するデータがありません"}, dlg.Messages)
+            Assert.Equal({"発行する受注を選択してください", "該当するデータがありません"}, dlg.Messages)
         End Using
     End Sub
 
@@ -128,11 +130,11 @@ Public Class FRM_DL10_001Test
     Public Sub PrintsCheckedOrdersAndMarksThemIssued()
         Using frm As New FRM_DL10_001
             frm.Show()
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             frm.spdList_Sheet1.Cells(1, 0).Value = True
             frm.chkPreview.Checked = False
             MDL_DL10_001.m_Joken.Inji_Kihon = True
-            Modal.CallMethod(frm, "SubF10Syori")
+            frm.btnF10.PerformClick()
             For Each doc In {"納品書(正)", "納品書(控)", "出荷指示書", "受領書"}
                 Assert.True(File.Exists(Path.Combine(gstrPrintOutDirNm, doc & "_1.png")), doc)
             Next
@@ -163,7 +165,7 @@ Public Class FRM_DL10_001Test
                                        lstPreview.Add(f.Text)
                                        f.Close()
                                    End Sub)
-                Modal.CallMethod(frm, "SubF10Syori")
+                frm.btnF10.PerformClick()
             End Using
             Assert.Equal({"納品書(正)", "出荷指示書", "受領書"}, lstPreview)
             Assert.Equal(1, Denha(1002))
@@ -205,10 +207,10 @@ Public Class FRM_DL10_001Test
         Using frm As New FRM_DL10_001
             frm.Show()
             frm.chkPreview.Checked = False
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             frm.spdList_Sheet1.Cells(0, 0).Value = True
             frm.spdList_Sheet1.Cells(1, 0).Value = True
-            Modal.CallMethod(frm, "SubF10Syori")
+            frm.btnF10.PerformClick()
             Using wb = Pages("納品書(正)")
                 Assert.Equal(3, wb.Worksheets.Count)
                 Assert.Equal({"     1002", "1", "行30"}, {wb.Worksheet(1).Cell("E9").GetFormattedString(), wb.Worksheet(1).Cell("F2").GetFormattedString(), wb.Worksheet(1).Cell("B49").GetFormattedString().Trim})

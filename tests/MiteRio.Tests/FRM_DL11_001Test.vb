@@ -58,12 +58,12 @@ Public Class FRM_DL11_001Test
     Public Sub ListsPrintableSlipsByConditions()
         Using frm As New FRM_DL11_001
             frm.Show()
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             Assert.Equal(2, frm.spdList_Sheet1.RowCount)
             Assert.Equal({"2024/06/05", "", "5001", "習志野倉庫"}, {frm.spdList_Sheet1.Cells(0, 1).Value, frm.spdList_Sheet1.Cells(0, 2).Value, frm.spdList_Sheet1.Cells(0, 3).Value, frm.spdList_Sheet1.Cells(0, 5).Value})
             Assert.Equal({"1101", "伊藤"}, {frm.spdList_Sheet1.Cells(1, 2).Value, frm.spdList_Sheet1.Cells(1, 7).Value})
             frm.txtDenNoFr.Text = "5000"
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             Assert.Equal(1, frm.spdList_Sheet1.RowCount)
             Assert.Equal("5001", frm.spdList_Sheet1.Cells(0, 3).Value)
         End Using
@@ -75,7 +75,7 @@ Public Class FRM_DL11_001Test
             Using frm As New FRM_DL11_001
                 frm.Show()
                 frm.txtTokskCd.Text = "T011M"
-                Modal.CallMethod(frm, "SubF1Syori")
+                frm.btnF1.PerformClick()
                 Assert.Equal(0, frm.spdList_Sheet1.RowCount)
             End Using
             Assert.Equal({"該当するデータがありません"}, dlg.Messages)
@@ -86,7 +86,7 @@ Public Class FRM_DL11_001Test
     Public Sub PrintsOriginalAndCopyWithTaxLinesPerRate()
         Using frm As New FRM_DL11_001
             frm.Show()
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             Check(frm, "1101")
             frm.chkInsatuOn(1).Checked = True
             frm.chkPreview.Checked = False
@@ -94,7 +94,7 @@ Public Class FRM_DL11_001Test
             frm.cboTankaInji.SelectedIndex = 0
             frm.chkKubunKisai.Checked = True
             frm.chkTaxInvoiceNo.Checked = True
-            Modal.CallMethod(frm, "SubF10Syori")
+            frm.btnF10.PerformClick()
             Assert.True(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品請求書（正）_1.png")))
             Assert.True(File.Exists(Path.Combine(gstrPrintOutDirNm, "納品請求書（控）_1.png")))
             Dim ws = Page("納品請求書（控）", 1)
@@ -115,7 +115,7 @@ Public Class FRM_DL11_001Test
                                        lstPreview.Add(f.Text)
                                        f.Close()
                                    End Sub)
-                Modal.CallMethod(frm, "SubF10Syori")
+                frm.btnF10.PerformClick()
             End Using
             Assert.Equal({"納品請求書（正）", "納品請求書（控）"}, lstPreview)
         End Using
@@ -127,12 +127,12 @@ Public Class FRM_DL11_001Test
         Db.Exec("UPDATE D11_URI_HD SET TAX_PROC_FL = 0 WHERE DATA_NO = 1101")
         Using frm As New FRM_DL11_001
             frm.Show()
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             Check(frm, "1101")
             frm.chkPreview.Checked = False
             frm.chkKubunKisai.Checked = False
             frm.chkTaxInvoiceNo.Checked = False
-            Modal.CallMethod(frm, "SubF10Syori")
+            frm.btnF10.PerformClick()
             Dim ws = Page("納品請求書（正）", 1)
             Assert.Equal({"", "", "", ""}, {ws.Cell("G21").GetFormattedString(), ws.Cell("A26").GetFormattedString(), ws.Cell("D51").GetFormattedString(), ws.Cell("E8").GetFormattedString()})
             Assert.Equal({"3,700", "3,700"}, {ws.Cell("D50").GetFormattedString(), ws.Cell("D52").GetFormattedString()})
@@ -148,10 +148,10 @@ Public Class FRM_DL11_001Test
         Next
         Using frm As New FRM_DL11_001
             frm.Show()
-            Modal.CallMethod(frm, "SubF1Syori")
+            frm.btnF1.PerformClick()
             Check(frm, "5001")
             frm.chkPreview.Checked = False
-            Modal.CallMethod(frm, "SubF10Syori")
+            frm.btnF10.PerformClick()
             Assert.Equal(2, MDL_DL11_001.m_XlsxReport1.GetDocument("納品請求書（正）").Pages.Length)
             Assert.Equal("行29", Page("納品請求書（正）", 1).Cell("A49").GetFormattedString().Trim)
             Dim ws = Page("納品請求書（正）", 2)

@@ -31,8 +31,8 @@ Public Class FRM_DL21_001Test
         Return CType(o.GetType().GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(o), T)
     End Function
 
-    ' F キーの処理を実行し、出た MessageBox の文言を集めて閉じる (Mono の MessageBoxForm)
-    Private Shared Function Run(ByVal frm As Form, ByVal PI_Syori As String) As List(Of String)
+    ' F キーのボタンを押し、出た MessageBox の文言を集めて閉じる (Mono の MessageBoxForm)
+    Private Shared Function Run(ByVal frm As Form, ByVal PI_Btn As Button) As List(Of String)
         Dim lst As New List(Of String)
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
@@ -45,7 +45,7 @@ Public Class FRM_DL21_001Test
                              End Sub
         tmr.Start()
         Try
-            frm.GetType().GetMethod(PI_Syori, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing)
+            PI_Btn.PerformClick()
         Finally
             tmr.Dispose()
         End Try
@@ -73,39 +73,39 @@ Public Class FRM_DL21_001Test
     <Fact>
     Public Sub SearchListsHeadersByTypeIssueStateAndConditions()
         Using frm = NewForm()
-            Assert.Empty(Run(frm, "SubF1Syori"))
+            Assert.Empty(Run(frm, frm.btnF1))
             Assert.Equal({"1002", "1001"}, Listed(frm))             '注文書・未発行、発注日の新しい順
             Assert.Equal("山田", Listed(frm, col:=6)(0))
 
             Fld(Of Ctl_ColorRadio)(frm, "radHakkoAlready").Checked = True
-            Run(frm, "SubF1Syori")
+            Run(frm, frm.btnF1)
             Assert.Equal({"1003"}, Listed(frm))
 
             Fld(Of Ctl_ColorRadio)(frm, "radIrai").Checked = True
             Fld(Of Ctl_ColorRadio)(frm, "radHakkoYet").Checked = True
-            Run(frm, "SubF1Syori")
+            Run(frm, frm.btnF1)
             Assert.Equal({"1004"}, Listed(frm))
 
             Fld(Of Ctl_ColorRadio)(frm, "radChumon").Checked = True
             Fld(Of Ctl_ColorRadio)(frm, "radHakkoAll").Checked = True
             Fld(Of Ctl_GcColorDate)(frm, "txtHtuYmdFr").Text = "20240420"
             Fld(Of Ctl_GcColorDate)(frm, "txtHtuYmdTo").Text = "20240501"
-            Run(frm, "SubF1Syori")
+            Run(frm, frm.btnF1)
             Assert.Equal({"1001", "1003"}, Listed(frm))
 
             Fld(Of Ctl_GcColorText)(frm, "txtHinCd").Text = "001H2"   '明細の条件
-            Run(frm, "SubF1Syori")
+            Run(frm, frm.btnF1)
             Assert.Equal({"1001"}, Listed(frm))
 
             Fld(Of Ctl_GcColorDate)(frm, "txtHtuYmdFr").Text = ""
             Fld(Of Ctl_GcColorDate)(frm, "txtHtuYmdTo").Text = ""
             Fld(Of Ctl_GcColorText)(frm, "txtHinCd").Text = ""
             Fld(Of Ctl_GcColorText)(frm, "txtSirskCd").Text = "001S2"
-            Run(frm, "SubF1Syori")
+            Run(frm, frm.btnF1)
             Assert.Equal({"1002"}, Listed(frm))
 
             Fld(Of Ctl_GcColorText)(frm, "txtSirskCd").Text = "001S9"
-            Assert.Equal({"該当するデータはありません"}, Run(frm, "SubF1Syori"))
+            Assert.Equal({"該当するデータはありません"}, Run(frm, frm.btnF1))
             Assert.Empty(Listed(frm))
         End Using
     End Sub
@@ -113,9 +113,9 @@ Public Class FRM_DL21_001Test
     <Fact>
     Public Sub IssueMarksChosenOrdersAndShowsTheirLines()
         Using frm = NewForm()
-            Run(frm, "SubF1Syori")
+            Run(frm, frm.btnF1)
             Fld(Of FpSpread)(frm, "spdDenpyo").ActiveSheet.Cells(1, 0).Value = True       '1001
-            Assert.Equal({"1 件を発行しました（明細 2 行）"}, Run(frm, "SubF10Syori"))
+            Assert.Equal({"1 件を発行しました（明細 2 行）"}, Run(frm, frm.btnF10))
             Assert.Equal("1,0", Flags(1001))
             Assert.Equal("0,0", Flags(1002))
             Assert.Equal({"1", "2"}, Listed(frm, "spdMeisai", 1))       '合計行と消費税行は読まない
@@ -129,17 +129,17 @@ Public Class FRM_DL21_001Test
         Using frm = NewForm()
             Fld(Of Ctl_ColorRadio)(frm, "radIrai").Checked = True
             Fld(Of Ctl_ColorRadio)(frm, "radHakkoAll").Checked = True
-            Run(frm, "SubF1Syori")
+            Run(frm, frm.btnF1)
             Dim sht As SheetView = Fld(Of FpSpread)(frm, "spdDenpyo").ActiveSheet
             Fld(Of Ctl_ColorCheck)(frm, "chkIraiNotPrintNebiki").Checked = True
             sht.Cells(0, 0).Value = True
-            Run(frm, "SubF10Syori")
+            Run(frm, frm.btnF10)
             Assert.Equal("0,1", Flags(1004))
             Assert.Equal({"1"}, Listed(frm, "spdMeisai", 1))
 
             Fld(Of Ctl_ColorCheck)(frm, "chkIraiNotPrintNebiki").Checked = False
             sht.Cells(0, 0).Value = True
-            Run(frm, "SubF10Syori")
+            Run(frm, frm.btnF10)
             Assert.Equal({"1", "2"}, Listed(frm, "spdMeisai", 1))
         End Using
     End Sub
@@ -153,9 +153,9 @@ Public Class FRM_DL21_001Test
             Fld(Of Ctl_ColorCheck)(frm, "chkInjiHinCd").Checked = False
             Fld(Of Ctl_GcColorCombo)(frm, "cboSurDecZero").SelectedIndex = 1
             Fld(Of Ctl_GcColorText)(frm, "txtComment").Text = "至急"
-            Run(frm, "SubF1Syori")
+            Run(frm, frm.btnF1)
             Fld(Of FpSpread)(frm, "spdDenpyo").ActiveSheet.Cells(0, 0).Value = True
-            Run(frm, "SubF10Syori")
+            Run(frm, frm.btnF10)
         End Using
         Using frm = NewForm()
             Assert.True(Fld(Of Ctl_ColorCheck)(frm, "chkChumonNotPrintTnkKin").Checked)
@@ -169,8 +169,8 @@ Public Class FRM_DL21_001Test
     <Fact>
     Public Sub IssueWithNothingChosenStopsWithMessage()
         Using frm = NewForm()
-            Run(frm, "SubF1Syori")
-            Assert.Equal({"発行する伝票を選択してください"}, Run(frm, "SubF10Syori"))
+            Run(frm, frm.btnF1)
+            Assert.Equal({"発行する伝票を選択してください"}, Run(frm, frm.btnF10))
             Assert.Equal("0,0", Flags(1001))
             Assert.Empty(Listed(frm, "spdMeisai"))
         End Using
