@@ -3,7 +3,7 @@ Imports FarPoint.Win.Spread.CellType
 
 ''' <summary>
 ''' DL21 注文書・見積依頼書発行。条件 (MDL_DL21_001.m_Joken) で伝票を検索し (F1)、チェックした伝票の
-''' 明細を読み込んで発行済にする (F10)。印刷設定 (共有設定) は発行時に保存する。
+''' 明細を読み込み、注文書・見積依頼書を印刷して発行済にする (F10)。印刷設定 (共有設定) は発行時に保存する。
 ''' </summary>
 Public Class FRM_DL21_001
     Inherits FRM_COM01_001
@@ -15,7 +15,7 @@ Public Class FRM_DL21_001
         txtTekiyou, txtHinCd, txtHinNm, txtBikou, txtInpman, txtComment As Ctl_GcColorText
     Private txtHtuYmdFr, txtHtuYmdTo, txtNoukiYmdFr, txtNoukiYmdTo, txtChgYmdFr, txtChgYmdTo As Ctl_GcColorDate
     Private cboMark, cboSurDecZero, cboTankaDecZero As Ctl_GcColorCombo
-    Private chkChumonNotPrintTnkKin, chkIraiNotPrintNebiki, chkSyuyakuOn, chkInjiHinCd As Ctl_ColorCheck
+    Private chkChumonNotPrintTnkKin, chkIraiNotPrintNebiki, chkSyuyakuOn, chkInjiHinCd, chkPreview As Ctl_ColorCheck
     Private spdDenpyo, spdMeisai As FpSpread
     Private m_ds As New DataSet
 
@@ -60,6 +60,7 @@ Public Class FRM_DL21_001
             cboSurDecZero = Put(New Ctl_GcColorCombo, "数量 小数0", 1, 8)
             cboTankaDecZero = Put(New Ctl_GcColorCombo, "単価 小数0", 2, 8)
             txtComment = Put(New Ctl_GcColorText, "コメント", 0, 9, 560)
+            chkPreview = Put(New Ctl_ColorCheck With {.Text = "印刷プレビューあり", .Checked = True}, "", 2, 9, 230)
             cboMark.AddList("全て", "0") : cboMark.AddList("マーク有り", "1") : cboMark.AddList("マーク無し", "2")
             For Each cbo As Ctl_GcColorCombo In {cboSurDecZero, cboTankaDecZero}
                 cbo.AddList("なし", "0") : cbo.AddList("印刷する", "1") : cbo.AddList("印刷しない", "2")
@@ -201,7 +202,7 @@ Public Class FRM_DL21_001
         Return 0
     End Function
 
-    ' 発行: チェックした伝票の明細を読み込み、発行済にする
+    ' 発行: チェックした伝票の明細を読み込み、印刷して発行済にする
     Protected Overrides Sub SubF10Syori()
         Dim msgText As String = ""
         Try
@@ -217,6 +218,7 @@ Public Class FRM_DL21_001
             SetKyoyu()
             MDL_DL21_001.WriteUnyo_Kyoyu()
             If MDL_DL21_001.GetData_Meisai(m_ds, msgText) < 0 Then Exit Try
+            If MDL_DL21_001.PrintJikko_DL21(Me, chkPreview.Checked, msgText) < 0 Then Exit Try
             If MDL_DL21_001.m_Joken.Tyohyo = MDL_DL21_001.enmTyohyo.Chyumon Then
                 If MDL_DL21_001.UpdateFl_DENHA_FL(msgText) < 0 Then Exit Try
             Else

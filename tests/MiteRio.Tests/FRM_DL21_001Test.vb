@@ -22,7 +22,7 @@ Public Class FRM_DL21_001Test
         ' 1001: 商品 2 行、合計行 (伝区 091)、消費税行 (行No 999)。1004: 商品と値引 (伝区 012)
         For Each r In {({1001, 1, 11, "001H1"}), ({1001, 2, 11, "001H2"}), ({1001, 3, 91, ""}), ({1001, 999, 11, "TAX"}),
                        ({1002, 1, 11, "001H3"}), ({1003, 1, 11, "001H1"}), ({1004, 1, 11, "001H1"}), ({1004, 2, 12, ""})}
-            Db.Exec("INSERT INTO D22_HTU_BD (KAISYA_CD, HDATA_NO, LINE_NO, DENKU_CD, HIN_CD, HIN_NM1, SUR) VALUES (@p0, @p1, @p2, @p3, @p4, 'N' || @p4, 1)",
+            Db.Exec("INSERT INTO D22_HTU_BD (KAISYA_CD, HDATA_NO, LINE_NO, DENKU_CD, HIN_CD, HIN_NM1, SUR, TANKA, KIN) VALUES (@p0, @p1, @p2, @p3, @p4, 'N' || @p4, 1, @p2 * 150, @p2 * 150)",
                     gstrKaiCd, r(0), r(1), r(2), r(3))
         Next
     End Sub
@@ -56,6 +56,7 @@ Public Class FRM_DL21_001Test
         Dim frm = CType(Activator.CreateInstance(StartUp.FindForm("DL21")), FRM_DL21_001)
         frm.Show()
         Fld(Of Ctl_GcColorText)(frm, "txtSirskNm").Text = "ミテ001"
+        Fld(Of Ctl_ColorCheck)(frm, "chkPreview").Checked = False
         Return frm
     End Function
 
@@ -110,17 +111,39 @@ Public Class FRM_DL21_001Test
         End Using
     End Sub
 
+    ' 印刷した頁 (伝票ごと) の セル → 値
+    Private Shared Function Printed(ByVal PI_Doc As String, ParamArray PI_Cells As String()) As String()()
+        Using wb As New ClosedXML.Excel.XLWorkbook(MDL_DL21_001.m_XlsxReport1.GetDocument(PI_Doc).FilePath)
+            Return wb.Worksheets.Select(Function(ws) PI_Cells.Select(Function(c) ws.Cell(c).GetFormattedString().Trim).ToArray()).ToArray()
+        End Using
+    End Function
+
     <Fact>
-    Public Sub IssueMarksChosenOrdersAndShowsTheirLines()
+    Public Sub IssuePrintsChosenOrdersWithTheirLinesAndMarksThem()
+        gKetaTANKA_SYOSU_DISP = 2
+        IO.File.Delete(IO.Path.Combine(gstrPrintOutDirNm, "注文書_2.png"))
         Using frm = NewForm()
             Run(frm, frm.btnF1)
+            Fld(Of FpSpread)(frm, "spdDenpyo").ActiveSheet.Cells(0, 0).Value = True       '1002
             Fld(Of FpSpread)(frm, "spdDenpyo").ActiveSheet.Cells(1, 0).Value = True       '1001
-            Assert.Equal({"1 件を発行しました（明細 2 行）"}, Run(frm, frm.btnF10))
+            Assert.Equal({"2 件を発行しました（明細 3 行）"}, Run(frm, frm.btnF10))
             Assert.Equal("1,0", Flags(1001))
-            Assert.Equal("0,0", Flags(1002))
-            Assert.Equal({"1", "2"}, Listed(frm, "spdMeisai", 1))       '合計行と消費税行は読まない
-            Assert.Equal({"001H1", "001H2"}, Listed(frm, "spdMeisai", 2))
-            Assert.Equal({"1002"}, Listed(frm))                          '発行済は未発行の一覧から消える
+            Assert.Equal("1,0", Flags(1002))
+            Assert.Equal({"1", "1", "2"}, Listed(frm, "spdMeisai", 1))       '合計行と消費税行は読まない
+            Assert.Equal({"001H3", "001H1", "001H2"}, Listed(frm, "spdMeisai", 2))
+            Assert.Empty(Listed(frm))                                         '発行済は未発行の一覧から消える
+            '伝票ごとの頁: 発注No、仕入先、明細 (品名の後に品番、単価、金額)
+            Assert.Equal({({"1002", "ミテ001仕入先2", "N001H3 001H3", "150", "150", ""}), ({"1001", "ミテ001仕入先1", "N001H1 001H1", "150", "150", "N001H2 001H2"})},
+                         Printed("注文書", "B11", "A4", "B20", "E20", "F20", "B21"))
+            Assert.True(IO.File.Exists(IO.Path.Combine(gstrPrintOutDirNm, "注文書_2.png")))
+
+            '単価・金額を印刷しない
+            Fld(Of Ctl_ColorCheck)(frm, "chkChumonNotPrintTnkKin").Checked = True
+            Fld(Of Ctl_ColorRadio)(frm, "radHakkoAll").Checked = True
+            Run(frm, frm.btnF1)
+            Fld(Of FpSpread)(frm, "spdDenpyo").ActiveSheet.Cells(1, 0).Value = True       '1001
+            Run(frm, frm.btnF10)
+            Assert.Equal({({"1001", "N001H1 001H1", "", "", "N001H2 001H2", "", ""})}, Printed("注文書", "B11", "B20", "E20", "F20", "B21", "E21", "F21"))
         End Using
     End Sub
 
