@@ -74,9 +74,10 @@ Partial Public Module FK01
         Return 0
     End Function
 
-    ' 起動したプログラムの画面を C14_ACTIVE_PG に載せ (表示時)、閉じたら消す (StartUp が呼ぶ)
+    ' 起動したプログラムの画面を C14_ACTIVE_PG に載せ (表示時)、閉じたら消す (StartUp が呼ぶ)。
+    ' Load の中で閉じた画面 (FK26) にも Mono は Shown を出すので、閉じた画面は載せない
     Public Sub FK01_EntryActivePg(ByVal PI_Form As Form)
-        AddHandler PI_Form.Shown, Sub() EntryActivePg(PI_Form.Handle.ToInt64())
+        AddHandler PI_Form.Shown, Sub() If Not PI_Form.IsDisposed Then EntryActivePg(PI_Form.Handle.ToInt64())
         AddHandler PI_Form.FormClosed, Sub() gcnnMain.RunSql("DELETE FROM C14_ACTIVE_PG WHERE KAISYA_CD = @p0 AND PG_ID = @p1 AND TANID = @p2", 0, gstrKaiCd, gstrPgID, gstrTanmatu)
     End Sub
 

@@ -136,6 +136,18 @@ Public Class FRM_FK26_SEIQTest
         Assert.Equal("請求先 T005X の 2024/05/31 締の請求データがありません。", strErr)
     End Sub
 
+    ' 起動 FK26 は Load の中でメッセージを出して閉じる: 起動処理の登録 (表示時) は閉じた画面に触れない
+    <Fact>
+    Public Sub StartThatClosesInLoadEndsWithoutError()
+        tmr.Start()
+        Using frm As New FK26
+            FK01_EntryActivePg(frm)
+            frm.Show()
+            Assert.True(frm.IsDisposed)
+        End Using
+        Assert.Single(msgs)
+    End Sub
+
     ' 売上行のダブルクリック: 権限なし・表示中・他の端末で起動中は起動しない
     <Fact>
     Public Sub DoubleClickOnSalesLineChecksPermissionAndRunningPrograms()
