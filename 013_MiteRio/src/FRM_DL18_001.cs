@@ -743,7 +743,7 @@ namespace MiteRio
                             wObj.Cell("**現場消費税", 0, m_SeiqNow.cy).Attr.Format = "#,##0";
                             wObj.Cell("**現場消費税", 0, m_SeiqNow.cy).Value = SubToksk2.keiZei;
                         }
-                        else if (m_SeiqNow.tokskKeiZei != 0m)
+                        else if (m_SeiqNow.seqskKeiZei != 0m)
                         {
                             wObj.Cell("**現場消費税", 0, m_SeiqNow.cy).Attr.Format = "#,##0";
                             wObj.Cell("**現場消費税", 0, m_SeiqNow.cy).Value = SubToksk2.keiZei;
@@ -751,7 +751,7 @@ namespace MiteRio
                         wObj.Cell("**現場合計", 0, m_SeiqNow.cy).Attr.Format = "#,##0";
                         // The total includes tax under the same rule. For example, net 10,000 and
                         // tax 1,000 give 11,000, or 10,000 when tax is not shown.
-                        if (m_SeiqNow.tokskTaxProcFl == FKDef.genmTaxProcFl.GyoSoto || m_SeiqNow.tokskKeiZei != 0m)
+                        if (m_SeiqNow.tokskTaxProcFl == FKDef.genmTaxProcFl.GyoSoto || m_SeiqNow.seqskKeiZei != 0m)
                         {
                             wObj.Cell("**現場合計", 0, m_SeiqNow.cy).Value = SubToksk2.keiNuki + SubToksk2.keiZei;
                         }
@@ -798,7 +798,7 @@ namespace MiteRio
                             wObj.Cell("**現場消費税", 0, m_SeiqNow.cy).Value = SubToksk2.List_GenbaZei[ig];
                         }
                         wObj.Cell("**現場合計", 0, m_SeiqNow.cy).Attr.Format = "#,##0";
-                        if (m_SeiqNow.tokskTaxProcFl == FKDef.genmTaxProcFl.GyoSoto || m_SeiqNow.tokskKeiZei != 0m)
+                        if (m_SeiqNow.tokskTaxProcFl == FKDef.genmTaxProcFl.GyoSoto || m_SeiqNow.seqskKeiZei != 0m)
                         {
                             wObj.Cell("**現場合計", 0, m_SeiqNow.cy).Value = SubToksk2.List_GenbaZeioff[ig] + SubToksk2.List_GenbaZei[ig];
                         }

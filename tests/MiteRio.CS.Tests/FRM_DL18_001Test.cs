@@ -53,21 +53,19 @@ namespace MiteRio.CS.Tests
 
         public void Dispose() => tmr.Dispose();
 
-        static void Run(FRM_DL18_001 frm, string syori) =>
-            typeof(FRM_DL18_001).GetMethod(syori, BindingFlags.Instance | BindingFlags.NonPublic).Invoke(frm, null);
-
         // 締日の一覧を出し、PI_Cds の請求先だけ選んで、控えなしで印刷する
         static FRM_DL18_001 Issue(Action<FRM_DL18_001> PI_Set, params string[] PI_Cds)
         {
             var frm = new FRM_DL18_001();
+            frm.Show();
             frm.txtSimeYmd.Value = new DateTime(2024, 6, 30);
-            Run(frm, "SubF5Syori");
+            frm.btnF5.PerformClick();
             for (int r = 0; r < frm.spdList_Sheet1.RowCount; r++)
                 frm.spdList_Sheet1.Cells[r, 0].Value = PI_Cds.Contains(frm.spdList_Sheet1.Cells[r, 1].Text);
             frm.chkInsatuOn2.Checked = false;
             frm.chkPreview.Checked = false;
             PI_Set?.Invoke(frm);
-            Run(frm, "SubF10Syori");
+            frm.btnF10.PerformClick();
             return frm;
         }
 
@@ -137,6 +135,34 @@ namespace MiteRio.CS.Tests
                 Assert.Equal(new[] { "T013A", "T013B" }, new[] { pages[0].Cells["A6"], pages[0].Cells["A7"] });
                 Assert.Equal("11,080", pages[0].Cells["I6"]);
                 Assert.Equal("T013C", pages[5].Cells["B5"]);
+            }
+        }
+
+        // 請求毎外税の請求先: 鑑の得意先行・現場行の合計は消費税を含む
+        [Fact]
+        public void CoverRowsOfATaxPerInvoiceCustomerCarryTaxInTheirTotals()
+        {
+            string k = FK01.gstrKaiCd;
+            Db.Exec("DELETE FROM M33_GENBA WHERE KAISYA_CD = @p0 AND TOKSK_CD = 'T013D'", k);
+            Db.Exec("INSERT INTO M32_TOKSK (KAISYA_CD, TOKSK_CD, TOKSK_NM1, TOKSK_KM, SEQSK_CD, TAX_PROC_FL) VALUES (@p0, 'T013D', '西建設', 'ﾆｼ', 'T013D', 0), (@p0, 'T013E', '西工務店', 'ﾆｼ', 'T013D', 0)", k);
+            Db.Exec("INSERT INTO M33_GENBA (KAISYA_CD, TOKSK_CD, GENBA_CD, GENBA_NM1) VALUES (@p0, 'T013D', 'G1', '札幌駅前工事'), (@p0, 'T013D', 'G2', '旭川倉庫')", k);
+            Db.Exec("INSERT INTO LU10_SEIQ (KAISYA_CD, SEQSK_CD, SIME_YMD, EIG_TNT_CD, URI_KIN, IKKATUZEI, KONZAN) VALUES (@p0, 'T013D', @p1, '0131', 18700, 1700, 18700)", k, SIME);
+            Db.Exec("INSERT INTO D11_URI_HD (KAISYA_CD, DATA_NO, DEN_NO, DEN_YMD, SIME_YMD, SEQSK_CD, TOKSK_CD, GENBA_CD, TAX_PROC_FL) VALUES " +
+                    "(@p0, 130011, 130011, '20240610', @p1, 'T013D', 'T013D', 'G1', 0), (@p0, 130012, 130012, '20240611', @p1, 'T013D', 'T013D', 'G2', 0), (@p0, 130013, 130013, '20240612', @p1, 'T013D', 'T013E', '', 0)", k, SIME);
+            Db.Exec("INSERT INTO D12_URI_BD (KAISYA_CD, DATA_NO, MEI_SEQ, LINE_NO, HIN_NM1, SUR, TANKA, KIN, ZEIOFF, IKKATUZEI, KAZEI_CD, ZEIRIT) VALUES " +
+                    "(@p0, 130011, 1, 1, 'ロープ', 1, 10000, 10000, 10000, 1000, '13', 10), (@p0, 130012, 1, 1, 'シート', 1, 5000, 5000, 5000, 500, '13', 10), (@p0, 130013, 1, 1, 'コーン', 1, 2000, 2000, 2000, 200, '13', 10)", k);
+            using (var frm = Issue(null, "T013D"))
+            {
+                var c = Pages(frm)[0].Cells;
+                string Row(string caption)
+                {
+                    var r = c.First(x => x.Value == caption).Key.Substring(1);
+                    return string.Join("/", new[] { "E", "F", "G" }.Select(col => c.TryGetValue(col + r, out var v) ? v : ""));
+                }
+                Assert.Equal("15,000/1,500/16,500", Row("【西建設】"));
+                Assert.Equal("10,000/1,000/11,000", Row("<札幌駅前工事 合計 >"));
+                Assert.Equal("5,000/500/5,500", Row("<旭川倉庫 合計 >"));
+                Assert.Equal("2,000/200/2,200", Row("【西工務店】"));
             }
         }
 
