@@ -173,13 +173,12 @@ Public Class CLS_D11_Uri
 
     '============================================================================================
     '[機能]      出荷で作る売上伝票 1 件を採番して追加する (ヘッダ・明細・回収予定)。PI_CanCommit ならこの中で確定する。
-    '            締日が請求先の請求締切日以前なら PO_SaiWrnMsg に請求済みの警告
+    '            締日が請求先の請求締切日以前なら PO_SaiWrnMsg に請求済みの警告を足す (出荷で作る伝票ごと)
     '[戻り値]    C_NORMAL  C_ERROR (PO_ErrMsg)
     '============================================================================================
     Public Function InsertOneDenpyo_Syukka(ByRef PI_UriHd As gtypUriHd, ByVal PI_MntYmd As String, ByVal PI_CanCommit As Boolean,
                                            ByRef PO_ErrMsg As String, ByRef PO_SaiWrnMsg As String) As Integer
         PO_ErrMsg = ""
-        PO_SaiWrnMsg = ""
         If PI_CanCommit AndAlso m_Com01.BeginTrans() <> Com01Def.Com01Err.Success Then
             PO_ErrMsg = "トランザクションの開始に失敗しました。"
             Return C_ERROR
@@ -220,7 +219,7 @@ Public Class CLS_D11_Uri
         Dim ds As New DataSet
         If m_Com01.ExecuteAdapter("SELECT SEIQ_SIM_YMD FROM M32_TOKSK WHERE KAISYA_CD = @p0 AND TOKSK_CD = @p1 AND SEIQ_SIM_YMD <> '' AND SEIQ_SIM_YMD >= @p2",
                                   ds, "", PI_UriHd.KAISYA_CD, PI_UriHd.SEQSK_CD, Com06_99toDD(PI_UriHd.SIME_YMD)) = Com01Def.Com01Err.Success Then
-            PO_SaiWrnMsg = Com06.ToYMDFormat(CStr(ds.Tables(0).Rows(0)(0)), Com06.FORMAT_DATE_TYPE.SLASH_YMD) & "の請求締切済みです。" & vbCrLf &
+            PO_SaiWrnMsg &= If(PO_SaiWrnMsg <> "", vbCrLf, "") & Com06.ToYMDFormat(CStr(ds.Tables(0).Rows(0)(0)), Com06.FORMAT_DATE_TYPE.SLASH_YMD) & "の請求締切済みです。" & vbCrLf &
                            "（売上伝票No＝" & PI_UriHd.DEN_NO & "　再度請求締切処理を行って下さい。）"
         End If
         Return C_NORMAL

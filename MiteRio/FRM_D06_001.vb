@@ -153,12 +153,19 @@ Public Class FRM_D06_001
     End Sub
 
     '============================================================================================
-    '[機能]      再出荷・出荷取消で削除する売上伝票についての警告 (PO_WrnMsg) とエラー (PO_ErrMsg) を作る
+    '[機能]      再出荷・出荷取消で削除する売上伝票についての警告 (PO_WrnMsg) とエラー (PO_ErrMsg) を作る。
+    '            出荷済の明細がある受注は出荷できない (再出荷で作り直す)
     '[戻り値]    0:処理できる (警告は確認)  -255:処理できない・エラー (PO_ErrMsg)
     '============================================================================================
     Friend Function FncMakeWrnErrMsg(ByVal PI_Syori As enmSyori, ByRef PO_WrnMsg As String, ByRef PO_ErrMsg As String) As Integer
         PO_WrnMsg = "" : PO_ErrMsg = ""
-        If PI_Syori = enmSyori.Syukka Then Return 0
+        If PI_Syori = enmSyori.Syukka Then
+            Select Case FncCountSyukkaZumi(PO_ErrMsg)
+                Case 0 : Return 0
+                Case Is > 0 : PO_ErrMsg = "この受注は出荷済みです。出荷し直すときは再出荷 (F6) してください。"
+            End Select
+            Return -255
+        End If
         Dim lst As List(Of CLS_D11_Uri.gtypUriHd) = Nothing
         Dim strErr As String = "", blnKakutei As Boolean = False
         If g_clsUri.GetDenpyoList_Jyu(m_JDataNo, lst, PO_ErrMsg) <> C_NORMAL Then Return -255
@@ -179,7 +186,16 @@ Public Class FRM_D06_001
     Friend Function FncSyukka(ByVal PI_Syori As enmSyori, ByRef PO_ErrMsg As String, ByRef PO_SaiWrnMsg As String) As Integer
         Dim intUriHanDataNo As Integer = 0
         PO_ErrMsg = "" : PO_SaiWrnMsg = ""
-        If PI_Syori = enmSyori.Syukka Then Return SyukkaProc(m_JDataNo, m_StartYmd, False, intUriHanDataNo, True, PO_ErrMsg, PO_SaiWrnMsg)
+        If PI_Syori = enmSyori.Syukka Then
+            Dim intSyukka As Integer = SyukkaProc(m_JDataNo, m_StartYmd, False, intUriHanDataNo, True, PO_ErrMsg, PO_SaiWrnMsg)
+            If intSyukka <> C_NORMAL Then Return intSyukka
+            '読めた明細が無ければ何も書かれていない
+            Select Case FncCountSyukkaZumi(PO_ErrMsg)
+                Case Is > 0 : Return C_NORMAL
+                Case 0 : PO_ErrMsg = "出荷する明細がありません。"
+            End Select
+            Return C_ERROR
+        End If
         If gcnnMain.BeginTrans() <> Com01Def.Com01Err.Success Then
             PO_ErrMsg = "トランザクションの開始に失敗しました。"
             Return -255
@@ -208,6 +224,16 @@ Public Class FRM_D06_001
         Finally
             If intRtn = C_NORMAL Then gcnnMain.Commit() Else gcnnMain.RollBack()
         End Try
+    End Function
+
+    ' 表示中の受注の出荷済の明細の数。-255 = エラー (PO_ErrMsg)
+    Private Function FncCountSyukkaZumi(ByRef PO_ErrMsg As String) As Integer
+        Dim ds As New DataSet
+        If gcnnMain.ExecuteAdapter("SELECT COUNT(*) FROM D07_JYU_BD WHERE KAISYA_CD = @p0 AND JDATA_NO = @p1 AND SYUKKA_FL = @p2", ds, "", gstrKaiCd, m_JDataNo, CInt(FKDef.genmSyukkaFl.All)) < 0 Then
+            PO_ErrMsg = "受注データの読み込みに失敗しました。"
+            Return -255
+        End If
+        Return CInt(ds.Tables(0).Rows(0)(0))
     End Function
 
 End Class

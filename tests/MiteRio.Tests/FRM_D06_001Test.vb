@@ -34,8 +34,10 @@ Public Class FRM_D06_001Test
         Dim frm As New FRM_D06_001
         frm.Show()
         Application.DoEvents()
-        Dim err As String = ""
-        Assert.Equal(0, frm.FncReadJyu(PI_JDataNo, err))
+        Dim txt As Control = frm.Controls.Find("txtJDataNo", True)(0)
+        txt.Text = CStr(PI_JDataNo)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(txt, {New KeyEventArgs(Keys.Enter)})
+        Assert.Contains("受注No", frm.Controls.Find("lblHd", True)(0).Text)
         Return frm
     End Function
 
@@ -50,17 +52,18 @@ Public Class FRM_D06_001Test
         Return String.Join(" ", PI_Values)
     End Function
 
-    Private Function Ship(ByVal frm As FRM_D06_001, ByVal PI_Syori As FRM_D06_001.enmSyori, Optional ByRef PO_SaiWrn As String = "") As Integer
-        Dim err As String = ""
-        Dim rtn As Integer = frm.FncSyukka(PI_Syori, err, PO_SaiWrn)
-        Assert.Equal("", err)
-        Return rtn
+    ' F キーのボタンを押し、出たメッセージを返す (確認には「はい」)
+    Private Function Press(ByVal PI_Btn As Button) As List(Of String)
+        Using dlg As New Modal(PI_MsgResult:=DialogResult.Yes)
+            PI_Btn.PerformClick()
+            Return dlg.Messages
+        End Using
     End Function
 
     <Fact>
     Public Sub ShipMakesShipmentsSlipsWithTaxAndClosingDateAndFlags()
         Using frm = Open()
-            Assert.Equal(0, Ship(frm, FRM_D06_001.enmSyori.Syukka))
+            Assert.Equal({"出荷しました。"}, Press(frm.btnF5))
         End Using
         Dim syukka = Rows("SELECT SYUKKA_DATA_NO, HIN_CD, SYUKKA_SUR, DENKU_CD FROM D08_SYUKKA WHERE JDATA_NO = 16901 ORDER BY JMEI_SEQ")
         Assert.Equal(2, syukka.Count)
@@ -79,31 +82,46 @@ Public Class FRM_D06_001Test
     End Sub
 
     <Fact>
-    Public Sub ReShipAfterAChangeWarnsAndRebuildsTheSlips()
+    Public Sub ReShipAfterAChangeWarnsAndRebuildsTheSlipsNamingEachBilledSlip()
         Using frm = Open()
-            Ship(frm, FRM_D06_001.enmSyori.Syukka)
+            Press(frm.btnF5)
         End Using
         Db.Exec("UPDATE D07_JYU_BD SET TANKA = 900 WHERE JDATA_NO = 16901 AND JMEI_SEQ = 2; UPDATE M32_TOKSK SET SEIQ_SIM_YMD = '20240520' WHERE TOKSK_CD = '016T1'")
+        Dim msgs As List(Of String)
         Using frm = Open()
-            Dim wrn As String = "", err As String = "", saiWrn As String = ""
-            Assert.Equal(0, frm.FncMakeWrnErrMsg(FRM_D06_001.enmSyori.SaiSyukka, wrn, err))
-            Assert.StartsWith("2024/05/20の請求締切済みです。", wrn)
-            Assert.Equal(0, Ship(frm, FRM_D06_001.enmSyori.SaiSyukka, saiWrn))
-            Assert.Contains("請求締切済み", saiWrn)
+            msgs = Press(frm.btnF6)
         End Using
-        Assert.Equal(2, Rows("SELECT * FROM D11_URI_HD WHERE JDATA_NO = 16901").Count)       '前の伝票は消えて作り直し
+        Assert.Equal(2, msgs.Count)
+        Assert.StartsWith("2024/05/20の請求締切済みです。", msgs(0))                         '確認
+        Assert.StartsWith("再出荷しました。", msgs(1))
+        Dim hd = Rows("SELECT DEN_NO FROM D11_URI_HD WHERE JDATA_NO = 16901 ORDER BY DEN_NO")
+        Assert.Equal(2, hd.Count)                                                               '前の伝票は消えて作り直し
+        For Each dr As DataRow In hd
+            Assert.Contains("（売上伝票No＝" & CStr(dr!DEN_NO).Trim & "　再度請求締切処理を行って下さい。）", msgs(1))
+        Next
         Assert.Equal(2, Rows("SELECT * FROM D08_SYUKKA WHERE JDATA_NO = 16901").Count)
         Assert.Equal(2700D, CDec(Rows("SELECT KIN FROM D12_URI_BD WHERE JDATA_NO = 16901 AND JMEI_SEQ = 2")(0)(0)))
     End Sub
 
     <Fact>
-    Public Sub AnOrderWithNothingToShipChangesNothing()
+    Public Sub AnOrderWithNothingToShipChangesNothingAndSaysSo()
         Using frm = Open(16902)
-            Assert.Equal(0, Ship(frm, FRM_D06_001.enmSyori.Syukka))
+            Assert.Equal({"出荷する明細がありません。"}, Press(frm.btnF5))
         End Using
         Assert.Equal(0, Rows("SELECT * FROM D08_SYUKKA WHERE JDATA_NO = 16902").Count)
         Assert.Equal(0, Rows("SELECT * FROM D11_URI_HD WHERE JDATA_NO = 16902").Count)
         Assert.Equal("0 0", J(Rows("SELECT SYUKKA_FL FROM D07_JYU_BD WHERE JDATA_NO = 16902")(0)(0), Rows("SELECT CNTER FROM D06_JYU_HD WHERE JDATA_NO = 16902")(0)(0)))
+    End Sub
+
+    <Fact>
+    Public Sub ShipAgainIsRefusedAndPointsToReShip()
+        Using frm = Open()
+            Press(frm.btnF5)
+            Assert.Equal({"この受注は出荷済みです。出荷し直すときは再出荷 (F6) してください。"}, Press(frm.btnF5))
+        End Using
+        Assert.Equal(2, Rows("SELECT * FROM D08_SYUKKA WHERE JDATA_NO = 16901").Count)
+        Assert.Equal(2, Rows("SELECT * FROM D11_URI_HD WHERE JDATA_NO = 16901").Count)
+        Assert.Equal(-5D, CDec(Rows("SELECT SUM(SUR) FROM R31_SOUKO_HIN WHERE HIN_CD LIKE '016H%'")(0)(0)))
     End Sub
 
     <Fact>
@@ -122,7 +140,7 @@ Public Class FRM_D06_001Test
     Public Sub SlipTaxPerSlipGetsOneTaxLineWithoutShipment()
         Db.Exec("UPDATE D06_JYU_HD SET TAX_PROC_FL = 1 WHERE JDATA_NO = 16901")
         Using frm = Open()
-            Assert.Equal(0, Ship(frm, FRM_D06_001.enmSyori.Syukka))
+            Assert.Equal({"出荷しました。"}, Press(frm.btnF5))
         End Using
         Dim tax = Rows("SELECT B.IKKATUZEI, B.SYUKKA_DATA_NO, B.MEI_SEQ FROM D12_URI_BD AS B INNER JOIN D11_URI_HD AS H ON H.DATA_NO = B.DATA_NO " &
                        "WHERE H.JDATA_NO = 16901 AND B.DENKU_CD = '961' ORDER BY B.DATA_NO")
@@ -134,7 +152,7 @@ Public Class FRM_D06_001Test
     Public Sub SalesAreBookedWhenRentalBookingIsOff()
         g_UriAraikaeFl_Rental = False
         Using frm = Open()
-            Assert.Equal(0, Ship(frm, FRM_D06_001.enmSyori.Syukka))
+            Assert.Equal({"出荷しました。"}, Press(frm.btnF5))
         End Using
         Dim hd = Rows("SELECT B.HIN_CD FROM D12_URI_BD AS B INNER JOIN D11_URI_HD AS H ON H.DATA_NO = B.DATA_NO WHERE H.JDATA_NO = 16901")
         Assert.Equal("016H2", Assert.Single(hd.Cast(Of DataRow)())!HIN_CD)
@@ -144,7 +162,7 @@ Public Class FRM_D06_001Test
     Public Sub PerSlipCustomerGetsACollectionScheduleInItsRange()
         Db.Exec("UPDATE M32_TOKSK SET SIME_TYPE = 2 WHERE TOKSK_CD = '016T1'; INSERT INTO M23_KAISYU (KAISYA_CD, KAISYU_CD, GYO_NO, KIN_TO, KAISYU_SYU_FL_1) VALUES (@p0, 'T6', 1, 3000, 0), (@p0, 'T6', 2, 99999999, 1)", gstrKaiCd)
         Using frm = Open()
-            Assert.Equal(0, Ship(frm, FRM_D06_001.enmSyori.Syukka))
+            Assert.Equal({"出荷しました。"}, Press(frm.btnF5))
         End Using
         Dim r13 = Rows("SELECT GYO_NO, KAISYU_KIN, KAISYU_YMD FROM R13_KAISYU_YOTEI WHERE SEQSK_CD = '016T1' ORDER BY KAISYU_KIN")
         Assert.Equal("1 2640 20240510", J(r13(0)!GYO_NO, r13(0)!KAISYU_KIN, r13(0)!KAISYU_YMD))   '都度締: 締日は売上日
@@ -154,14 +172,12 @@ Public Class FRM_D06_001Test
     <Fact>
     Public Sub CancelIsRefusedAfterBillingIsConfirmed()
         Using frm = Open()
-            Ship(frm, FRM_D06_001.enmSyori.Syukka)
+            Press(frm.btnF5)
         End Using
         Db.Exec("UPDATE M32_TOKSK SET SEIQ_KAKUTEI_YMD = '20240520' WHERE TOKSK_CD = '016T1'")
         Using frm = Open()
-            Dim wrn As String = "", err As String = ""
-            Assert.Equal(-255, frm.FncMakeWrnErrMsg(FRM_D06_001.enmSyori.Torikesi, wrn, err))
-            Assert.Equal("2024/05/20の請求確定済みのため、出荷取消はできません。", err)
-            Assert.Equal(0, frm.FncMakeWrnErrMsg(FRM_D06_001.enmSyori.SaiSyukka, wrn, err))   '再出荷は確定を見ない
+            Assert.Equal({"2024/05/20の請求確定済みのため、出荷取消はできません。"}, Press(frm.btnF9))
+            Assert.Equal({"再出荷しました。"}, Press(frm.btnF6))            '再出荷は確定を見ない
         End Using
     End Sub
 
