@@ -177,13 +177,15 @@ namespace MiteRio
             if (FK01.gstrKidoMode == "即時修正" && FK01.gstrKidoDataNo != "") OpenDenpyo(Convert.ToInt32(FK01.gstrKidoDataNo), MyMode.Edit_2);
         }
 
-        // F8/F9: 伝票Noの入力へ
+        // F8/F9: 前の伝票の表示を消して伝票Noの入力へ
         private void SubModeEdit_1(MyMode PI_Mode)
         {
             HensuuClear_On_DataInput();
             m_UriNew.Initialize();
             m_Target = new typTarget { MEMO = "" };
-            foreach (Control c in pnlKey.Controls) if (c is GrapeCity.Win.Editors.EditBase) c.Text = "";
+            Com09.ClearInput(pnlKey, pnlHd, lblMemo, lblZeiSum_Title, txtZeiSum, lblGokeiKin);
+            btnMemo.Text = "メモ 無";
+            btnMemo.BackColor = CtlDef.btnColorMemoOff;
             spdMeisai_Sheet1.RowCount = 0;
             SubChangeMode(PI_Mode);
             txtDenNo.Focus();

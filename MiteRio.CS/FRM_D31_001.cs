@@ -8,7 +8,7 @@ using FarPoint.Win.Spread;
 namespace MiteRio
 {
     /// <summary>
-    /// 仕入伝票入力 (program D31): F7 新規 (採番、仕入先の入力で初期値)、F8 修正・F9 削除 (伝票Noの入力)。
+    /// 仕入伝票入力 (program D31): F7 新規 (採番、仕入先の入力で初期値、発注Noの入力でその発注の内容)、F8 修正・F9 削除 (伝票Noの入力)。
     /// フォーカスのある項目・明細の列の説明を下に出す。保存は無い。
     /// </summary>
     public partial class FRM_D31_001 : FRM_COM01_001
@@ -146,6 +146,7 @@ namespace MiteRio
             foreach (Control c in new Control[] { btnMemo, txtZeiSum, btnF5, btnF6, btnF7, btnF8, btnF9, btnF10, btnF11, btnF12 })
                 c.Enter += (s, e) => ShowSetumei(((Control)s).Name);
             txtSirskCd.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter && m_Mode == MyMode.Add_1) SubModeAdd_2(); };
+            txtHtuNo.KeyDown += (s, e) => { if (e.KeyCode == Keys.Enter && m_Mode == MyMode.Add_1 && txtHtuNo.Text.Trim() != "") SubModeAdd_2(); };
             btnF7.Text = "新規"; btnF8.Text = "修正"; btnF9.Text = "削除";
             ResumeLayout(false);
         }
@@ -180,7 +181,7 @@ namespace MiteRio
             m_Tanto.Initialize();
         }
 
-        // キー項目 (伝票No・仕入先) のチェック。仕入先マスタから締日・担当者などを得る
+        // キー項目 (伝票No・発注No・仕入先) のチェック。発注Noがあればその発注を読み、仕入先マスタから締日・担当者などを得る
         private int ErrCheck_Add_1(ref Control PO_ErrCtl, ref string PO_Err)
         {
             if (m_Saiban.SAIBANHOU == FKDef.genmSaibanHou.Nyuryoku && !int.TryParse(txtDenNo.Text.Trim(), out int L_DenNo))
@@ -189,6 +190,8 @@ namespace MiteRio
                 PO_Err = "伝票Noを入力して下さい。";
                 return -255;
             }
+            m_Target.HDATA_NO = 0;
+            if (txtHtuNo.Text.Trim() != "" && ReadHtu(ref PO_ErrCtl, ref PO_Err) != 0) return -255;
             var ds = new DataSet();
             var L_Rtn = FK01.gcnnMain.ExecuteAdapter("SELECT SIRSK_NM1, SIRSK_NM2, SIME_TYPE, SIME_YMD1, HONKET_MD, EIG_TNT_CD, GOTANTOU, GENKAKE_FL, SIHSK_CD FROM M42_SIRSK " +
                                                      "WHERE KAISYA_CD = @p0 AND SIRSK_CD = @p1", ref ds, "SIRSK", FK01.gstrKaiCd, txtSirskCd.Text.Trim());
@@ -213,22 +216,66 @@ namespace MiteRio
             return 0;
         }
 
+        // 発注No の発注 (D21_HTU_HD・D22_HTU_BD) を m_Target.HDATA_NO と m_SirNew に読み、仕入先と税処理区分をその発注のものにする。
+        // 明細は合計行 (伝区 091) と消費税行 (行No gunyTAX_LAST_LINE_NO) を除く
+        private int ReadHtu(ref Control PO_ErrCtl, ref string PO_Err)
+        {
+            var ds = new DataSet();
+            var L_Rtn = FK01.gcnnMain.ExecuteAdapter("SELECT HDATA_NO, SIRSK_CD, TAX_PROC_FL, TAN_CD, GOTANTOU, NOUNYU_CD, NOUNYU_NM1, NOUNYU_NM2, POST_NO, ADR1, ADR2, TELNO, TEKI_NM, MEMO " +
+                                                     "FROM D21_HTU_HD WHERE KAISYA_CD = @p0 AND LTRIM(RTRIM(HTU_NO)) = @p1 AND HTU_STATE = 2", ref ds, "HD", FK01.gstrKaiCd, txtHtuNo.Text.Trim());
+            if (L_Rtn == Com01Def.Com01Err.Success)
+                L_Rtn = FK01.gcnnMain.ExecuteAdapter("SELECT DENKU_CD, HIN_CD, HIN_NM1, TANI_NM, BIKOU, SUR, TANKA, KIN FROM D22_HTU_BD WHERE KAISYA_CD = @p0 AND HDATA_NO = @p1 " +
+                                                     "AND DENKU_CD <> 91 AND LINE_NO <> @p2 ORDER BY LINE_NO", ref ds, "BD", FK01.gstrKaiCd, ds.Tables["HD"].Rows[0]["HDATA_NO"], FK01.gunyTAX_LAST_LINE_NO);
+            if (L_Rtn < 0 || ds.Tables["HD"].Rows.Count == 0)
+            {
+                PO_ErrCtl = txtHtuNo;
+                PO_Err = L_Rtn < 0 ? "発注データの読み込みに失敗しました。" : "発注No[" + txtHtuNo.Text.Trim() + "]の発注はありません。";
+                return -255;
+            }
+            DataRow hd = ds.Tables["HD"].Rows[0];
+            m_Target.HDATA_NO = Convert.ToInt32(hd["HDATA_NO"]);
+            txtSirskCd.Text = hd["SIRSK_CD"].ToString();
+            SetSelectedIndex_CboTaxProcFl((FKDef.genmTaxProcFl)Convert.ToInt32(hd["TAX_PROC_FL"]));
+            m_SirNew.TAN_CD = hd["TAN_CD"].ToString();
+            m_SirNew.GOTANTOU = hd["GOTANTOU"].ToString();
+            m_SirNew.NOUNYU_CD = hd["NOUNYU_CD"].ToString();
+            m_SirNew.NOUNYU_NM1 = hd["NOUNYU_NM1"].ToString();
+            m_SirNew.NOUNYU_NM2 = hd["NOUNYU_NM2"].ToString();
+            m_SirNew.POST_NO = hd["POST_NO"].ToString();
+            m_SirNew.ADR1 = hd["ADR1"].ToString();
+            m_SirNew.ADR2 = hd["ADR2"].ToString();
+            m_SirNew.TELNO = hd["TELNO"].ToString();
+            m_SirNew.TEKI_NM = hd["TEKI_NM"].ToString();
+            m_SirNew.MEMO = hd["MEMO"].ToString();
+            foreach (DataRow dr in ds.Tables["BD"].Rows)
+                m_SirNew.Bd.Add(new typSirBd { DENKU_CD = dr["DENKU_CD"].ToString(), HIN_CD = dr["HIN_CD"].ToString(), HIN_NM1 = dr["HIN_NM1"].ToString(), TANI_NM = dr["TANI_NM"].ToString(),
+                                               BIKOU = dr["BIKOU"].ToString(), SUR = Convert.ToDecimal(dr["SUR"]), TANKA = Convert.ToDecimal(dr["TANKA"]), KIN = Convert.ToDecimal(dr["KIN"]) });
+            return 0;
+        }
+
         private void SetSelectedIndex_CboTaxProcFl(FKDef.genmTaxProcFl PI_Fl)
         {
             for (int i = 0; i < cboTaxProcFl.Items.Count; i++)
                 if ((string)cboTaxProcFl.Items[i].Tag == ((int)PI_Fl).ToString()) cboTaxProcFl.SelectedIndex = i;
         }
 
-        // 入力モードに合わせて入力可否を切り替える
+        // 入力モードに合わせて入力可否を切り替える。キーの入力に戻るときは前の伝票の表示を消す
         private void SubChangeMode(MyMode PI_Mode)
         {
             m_Mode = PI_Mode;
             bool L_Key = PI_Mode != MyMode.Add_2;
+            if (L_Key)
+            {
+                Com09.ClearInput(pnlHd, lblMemo, lblZeiSum_Title, txtZeiSum, lblGokeiKin);
+                btnMemo.Text = "メモ 無";
+                btnMemo.BackColor = CtlDef.btnColorMemoOff;
+                spdMeisai_Sheet1.RowCount = 0;
+            }
             pnlKey.Enabled = L_Key;
             pnlHd.Enabled = !L_Key;
             for (int c = 0; c < spdMeisai_Sheet1.ColumnCount; c++) spdMeisai_Sheet1.Columns[c].Locked = L_Key;
             txtDenNo.Enabled = PI_Mode != MyMode.Add_1 || m_Saiban.SAIBANHOU == FKDef.genmSaibanHou.Nyuryoku;
-            txtHtuNo.TabStop = txtHtuNo.Enabled = txtSirskCd.Enabled = cboTaxProcFl.Enabled = PI_Mode == MyMode.Add_1;
+            txtHtuNo.Enabled = txtSirskCd.Enabled = cboTaxProcFl.Enabled = PI_Mode == MyMode.Add_1;
             lblMode.Text = PI_Mode == MyMode.Edit_1 ? "修正" : PI_Mode == MyMode.Delete_1 ? "削除" : "新規";
         }
 

@@ -53,15 +53,15 @@ namespace MiteRio.CS.Tests
         {
             var txt = Get<Control>(frm, "txtDenNo");
             txt.Text = denNo;
-            Call(frm, "txtDenNo_KeyDown", txt, new KeyEventArgs(Keys.Enter));
+            typeof(Control).GetMethod("OnKeyDown", F).Invoke(txt, new object[] { new KeyEventArgs(Keys.Enter) });
         }
 
         [Fact]
-        public void EditModeShowsHeaderLinesSlipTypesAndTotalsAsStored()
+        public void EditModeShowsHeaderLinesSlipTypesAndTotalsAsStoredUntilAnotherNumberIsAskedFor()
         {
             using (var frm = Open())
             {
-                Call(frm, "SubF8Syori");
+                frm.btnF8.PerformClick();
                 EnterDenNo(frm, "11901");
                 Assert.Equal("修正", Get<Label>(frm, "lblMode").Text);
                 Assert.Equal("011T1", Get<Control>(frm, "txtTokskCd").Text);
@@ -78,6 +78,11 @@ namespace MiteRio.CS.Tests
                 Assert.Equal("6,600", Get<Label>(frm, "lblGokeiKin").Text);  //税抜 6,000 + 外税 600
                 Assert.True(Get<Panel>(frm, "pnlHd").Enabled);
                 Assert.False(sht.Columns[3].Locked);
+                frm.btnF8.PerformClick();                                 //次の伝票Noへ: 前の伝票の表示は消える
+                foreach (var name in new[] { "txtTokskCd", "txtDenYmd", "txtGenbaNm1", "txtKenmei", "lblGokeiKin", "lblMemo" })
+                    Assert.Equal("", Get<Control>(frm, name).Text);
+                Assert.Null(Get<Ctl_GcColorNum>(frm, "txtZeiSum").Value);
+                Assert.Equal(0, sht.RowCount);
             }
         }
 
@@ -91,7 +96,7 @@ namespace MiteRio.CS.Tests
                 Assert.Equal("照会", Get<Label>(frm, "lblMode").Text);
                 Assert.False(Get<Panel>(frm, "pnlHd").Enabled);
                 Assert.True(Get<SheetView>(frm, "spdMeisai_Sheet1").Columns[3].Locked);
-                Call(frm, "SubF9Syori");
+                frm.btnF9.PerformClick();
                 EnterDenNo(frm, "11901");
                 Assert.Equal("削除", Get<Label>(frm, "lblMode").Text);
                 Assert.Equal("011T1", Get<Control>(frm, "txtTokskCd").Text);
