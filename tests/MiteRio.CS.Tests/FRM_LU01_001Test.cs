@@ -47,11 +47,12 @@ namespace MiteRio.CS.Tests
         {
             using (var frm = new FRM_LU01_001())
             {
+                frm.Show();
                 frm.txtDenYmdFr.Value = new DateTime(2024, 7, 1);
                 frm.txtDenYmdTo.Value = DateTime.ParseExact(PI_To, "yyyyMMdd", null);
                 frm.txtHyoji.Text = PI_Hyoji;
                 PI_Set?.Invoke(frm);
-                typeof(FRM_LU01_001).GetMethod("SubF5Syori", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(frm, null);
+                frm.btnF5.PerformClick();
                 var sht = frm.spdList_Sheet1;
                 var lst = new List<string> { string.Join(" | ", Enumerable.Range(0, sht.ColumnCount).Select(c => sht.Columns[c].Label)) };
                 lst.AddRange(Enumerable.Range(0, sht.RowCount).Select(r => string.Join(" | ", Enumerable.Range(0, sht.ColumnCount).Select(c => sht.Cells[r, c].Text))));

@@ -153,7 +153,7 @@ namespace MiteRio.CS.Tests
             Assert.Equal("二郎", Sht.Cells[r, 22].Text);                               // 担当者の略名
             Assert.Equal("T20N", Sht.Cells[r, 27].Text);                              // 請求先は自分
             Sht.SetActiveCell(0, 3);
-            Call("SubF11Syori");                                                      // T20A を新規行へ複写
+            frm.btnF11.PerformClick();                                                      // T20A を新規行へ複写
             int c = Sht.RowCount - 2;
             Assert.Equal("青山建設", Sht.Cells[c, 3].Text);
             Input(c, 2, "T20D");
@@ -174,7 +174,7 @@ namespace MiteRio.CS.Tests
                 d.DialogResult = DialogResult.OK;
                 return true;
             };
-            Call("SubF11Syori");
+            frm.btnF11.PerformClick();
             Assert.Equal("新規", Get<Label>("lblMode").Text);
             frm.btnF5.PerformClick();
             Wait();
@@ -186,7 +186,7 @@ namespace MiteRio.CS.Tests
         public void DeletesInDetailAndInList()
         {
             Call("ShowKobetuPanel", "T20B");
-            Call("SubF9Syori");
+            frm.btnF9.PerformClick();
             Assert.Equal("表示中の得意先を削除してもよろしいですか？", msgs[0]);
             Assert.Null(DbVal("T20B", "CD"));
             Assert.Equal("", Get<Ctl_GcColorText>("txtCd").Text);

@@ -72,7 +72,7 @@ Public Class FRM_DL10_001Test
             frm.txtBukaCd.CdCheck()
             Assert.Equal("工事部", frm.lblBukaNm.Text)
             frm.chkSokudenPreviewOn.Checked = False
-            Modal.CallMethod(frm, "btnOk_Click", Nothing, Nothing)
+            Modal.CallMethod(frm, "OnKeyDown", New KeyEventArgs(Keys.F5))
             Assert.Equal(DialogResult.OK, frm.DialogResult)
         End Using
         Assert.Equal({"1002", "B10"}, {MDL_DL10_001.m_Joken.JyuNoFr, MDL_DL10_001.m_Joken.BukaCd})

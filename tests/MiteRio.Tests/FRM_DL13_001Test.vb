@@ -38,7 +38,7 @@ Public Class FRM_DL13_001Test
     End Sub
 
     Private Shared Sub Key(ByVal frm As FRM_DL13_001, ByVal PI_Ctl As String, ByVal PI_Key As Keys)
-        Modal.CallMethod(frm, PI_Ctl & "_KeyDown", Modal.GetMember(frm, "_" & PI_Ctl), New KeyEventArgs(PI_Key))
+        Modal.CallMethod(Modal.GetMember(frm, "_" & PI_Ctl), "OnKeyDown", New KeyEventArgs(PI_Key))
     End Sub
 
     ' 得意先・現場・日付を入れた画面 (出力は引取確認書だけ、プレビューなし)
@@ -70,17 +70,17 @@ Public Class FRM_DL13_001Test
             Assert.Equal("現場 花子", frm.lblGotantou.Text)
             ' 担当者の無い現場はご担当者が得意先のものに戻り、無いコードは消える
             frm.txtGenbaCd.Text = "999"
-            Modal.CallMethod(frm, "txtGenbaCd_Validating", frm.txtGenbaCd, Nothing)
+            Modal.CallMethod(frm.txtGenbaCd, "OnValidating", New System.ComponentModel.CancelEventArgs())
             Assert.Equal("", frm.lblGenbaNm1.Text)
             frm.txtGenbaCd.Text = "000802"
             Key(frm, "txtGenbaCd", Keys.Enter)
             Assert.Equal("", frm.lblGotantou.Text)
             frm.txtGenbaCd.Text = ""
-            Modal.CallMethod(frm, "txtGenbaCd_Validating", frm.txtGenbaCd, Nothing)
+            Modal.CallMethod(frm.txtGenbaCd, "OnValidating", New System.ComponentModel.CancelEventArgs())
             Assert.Equal("山田 太郎", frm.lblGotantou.Text)
             frm.txtTokskCd.Text = "T008X"
             frm.txtTokskCd.Modified = True
-            Modal.CallMethod(frm, "txtTokskCd_Validating", frm.txtTokskCd, Nothing)
+            Modal.CallMethod(frm.txtTokskCd, "OnValidating", New System.ComponentModel.CancelEventArgs())
             Assert.Equal("", frm.txtTokskNm1.Text)
             Assert.Equal("", frm.txtTanCd.Text)
         End Using
@@ -114,7 +114,7 @@ Public Class FRM_DL13_001Test
         Using frm As New FRM_DL13_002
             Assert.True(CType(Modal.GetMember(frm, "radSurDecInjiSpace"), RadioButton).Checked)
             CType(Modal.GetMember(frm, "radSurDecInjiZero"), RadioButton).Checked = True
-            Modal.CallMethod(frm, "btnOk_Click", Nothing, Nothing)
+            Modal.CallMethod(frm, "OnKeyDown", New KeyEventArgs(Keys.F5))
             Assert.Equal(DialogResult.OK, frm.DialogResult)
         End Using
         Dim v As String = "", s As String = ""
@@ -136,7 +136,7 @@ Public Class FRM_DL13_001Test
             frm.txtMemo1.Text = "第2ゲート"
             frm.txtMemo3.Text = "午前中"
             MDL_DL13_001.m_Joken.SurInjiDecZero = MDL_DL13_001.enmInjiDecimalZero.Nasi
-            Modal.CallMethod(frm, "SubF10Syori")
+            frm.btnF10.PerformClick()
             Assert.True(File.Exists(Path.Combine(gstrPrintOutDirNm, "引取確認書_1.png")))
             Assert.True(File.Exists(Path.Combine(gstrPrintOutDirNm, "引取伝票 兼 検収確認書_1.png")))
 
@@ -146,7 +146,7 @@ Public Class FRM_DL13_001Test
                                        lstPreview.Add(f.Text)
                                        f.Close()
                                    End Sub)
-                Modal.CallMethod(frm, "SubF10Syori")
+                frm.btnF10.PerformClick()
                 Assert.Empty(dlg.Messages)
             End Using
             Assert.Equal({"引取確認書", "引取伝票 兼 検収確認書"}, lstPreview)
@@ -170,7 +170,7 @@ Public Class FRM_DL13_001Test
     Public Sub CustomerWithNothingOutstandingSaysSo()
         Using dlg As New Modal(PI_MsgResult:=DialogResult.Yes)
             Using frm = NewForm("T008B", "")
-                Modal.CallMethod(frm, "SubF10Syori")
+                frm.btnF10.PerformClick()
             End Using
             Assert.Equal({"指定された得意先は引取書種類が「不要」に設定されていますがよろしいですか？", "指定された得意先・現場には返却残がありません"}, dlg.Messages)
         End Using
@@ -181,7 +181,7 @@ Public Class FRM_DL13_001Test
     Public Sub EmptyCustomerCodeStops()
         Using dlg As New Modal()
             Using frm = NewForm("", "")
-                Modal.CallMethod(frm, "SubF10Syori")
+                frm.btnF10.PerformClick()
                 Assert.Same(frm.txtTokskCd, frm.ActiveControl)
             End Using
             Assert.Equal({"得意先を指定してください"}, dlg.Messages)
@@ -244,7 +244,7 @@ Public Class FRM_DL13_001Test
             Dim cells As New List(Of String)
             For Each kbn In {MDL_DL13_001.enmInjiDecimalZero.Zero, MDL_DL13_001.enmInjiDecimalZero.Space, MDL_DL13_001.enmInjiDecimalZero.Nasi}
                 MDL_DL13_001.m_Joken.SurInjiDecZero = kbn
-                Modal.CallMethod(frm, "SubF10Syori")
+                frm.btnF10.PerformClick()
                 Using wb As New XLWorkbook(MDL_DL13_001.m_XlsxReport1.GetDocument("引取確認書").FilePath)
                     cells.Add(wb.Worksheet(1).Cell("C20").GetFormattedString())
                     cells.Add(wb.Worksheet(1).Cell("C21").GetFormattedString())
@@ -254,7 +254,7 @@ Public Class FRM_DL13_001Test
 
             frm.txtGenbaCd.Text = "000802"
             Key(frm, "txtGenbaCd", Keys.Enter)
-            Modal.CallMethod(frm, "SubF10Syori")
+            frm.btnF10.PerformClick()
             Dim doc = MDL_DL13_001.m_XlsxReport1.GetDocument("引取確認書")
             Assert.Equal(2, doc.Pages.Length)
             Using wb As New XLWorkbook(doc.FilePath)

@@ -58,8 +58,11 @@ Public Class FRM_DR53_001Test
     Private Function Txt(ByVal PI_Name As String) As String
         Return Ctl(Of Control)(PI_Name).Text
     End Function
-    Private Sub Run(ByVal PI_Method As String, ParamArray PI_Args As Object())
-        m_frm.GetType().GetMethod(PI_Method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(m_frm, PI_Args)
+    ' 一覧のセルをクリックする
+    Private Sub ClickCell(ByVal PI_Row As Integer, ByVal PI_Col As Integer)
+        Dim spd As FpSpread = Ctl(Of FpSpread)("spd1")
+        Dim rc As Drawing.Rectangle = spd.GetCellRectangle(0, 0, PI_Row, PI_Col)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(spd, {New MouseEventArgs(MouseButtons.Left, 1, rc.X + 2, rc.Y + 2, 0)})
         Application.DoEvents()
     End Sub
     Private Sub Key(ByVal PI_Ctl As Control, ByVal PI_Key As Keys)
@@ -148,7 +151,7 @@ Public Class FRM_DR53_001Test
         Assert.Equal("修正後", Txt("lblLogFl"))
         Assert.Equal("2024/05/03", Txt("lblKensyuYmd"))
         Assert.Equal("", Sheet().Cells(0, 7).Value)
-        Run("SubMoveBtnSyori", Ctl(Of Button)("btnMoveFirst"))
+        Ctl(Of Button)("btnMoveFirst").PerformClick()
         Assert.Equal("1", Txt("lblRirekiPos"))
         Assert.Equal("新規", Txt("lblLogFl"))
         Assert.Equal("メモ 無", Txt("btnMemo"))
@@ -179,7 +182,7 @@ Public Class FRM_DR53_001Test
                                        strLoss = f.lblHinNm.Text & "/" & f.lblTanka.Text & "/" & f.lblBikou.Text
                                        f.Close()
                                    End Sub)
-        Run("spd1_EnterCell", Ctl(Of Control)("spd1"), New EnterCellEventArgs(0, 7))
+        ClickCell(0, 7)
         Ctl(Of Button)("btnEditor").PerformClick()
         Assert.Equal("足場板 滅失/3,200.00/紛失", strLoss)
 
@@ -190,7 +193,7 @@ Public Class FRM_DR53_001Test
                                        strBnr = f.m_SeibiInfo.SeibiBnrNm
                                        f.Close()
                                    End Sub)
-        Run("spd1_EnterCell", Ctl(Of Control)("spd1"), New EnterCellEventArgs(0, 10))
+        ClickCell(0, 10)
         Ctl(Of Button)("btnEditor_Seibi").PerformClick()
         Assert.Equal("足場整備", strBnr)
         Assert.Equal({"溶接補修", "塗装"}, lstSeibi.ConvertAll(Function(s) s.HIN_NM))

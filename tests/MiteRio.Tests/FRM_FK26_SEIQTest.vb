@@ -152,7 +152,9 @@ Public Class FRM_FK26_SEIQTest
     <Fact>
     Public Sub DoubleClickOnSalesLineChecksPermissionAndRunningPrograms()
         Using frm = Open()
-            Dim dbl = Sub() frm.GetType().GetMethod("spd1_CellDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {frm.spd1, New CellClickEventArgs(7, 4, False, False, MouseButtons.Left)})
+            frm.Show()
+            Dim rc As Drawing.Rectangle = frm.spd1.GetCellRectangle(0, 0, 7, 4)
+            Dim dbl = Sub() Modal.CallMethod(frm.spd1, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, rc.X + 2, rc.Y + 2, 0))
             Dim rows = Function()
                            Dim ds As New DataSet
                            gcnnMain.ExecuteAdapter("SELECT TANID || ':' || HWND AS R FROM C14_ACTIVE_PG WHERE KAISYA_CD = @p0 AND PG_ID = 'D11' ORDER BY TANID", ds, "", gstrKaiCd)

@@ -55,7 +55,7 @@ Public Class FRM_LG04_001Test
     End Function
 
     ' 処理を実行し、出た MessageBox の文言を集めて閉じる (Mono の MessageBoxForm)
-    Private Shared Function Run(ByVal frm As Form, ByVal PI_Method As String, ParamArray PI_Args As Object()) As List(Of String)
+    Private Shared Function Run(ByVal frm As Object, ByVal PI_Method As String, ParamArray PI_Args As Object()) As List(Of String)
         Dim lst As New List(Of String)
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
@@ -68,7 +68,7 @@ Public Class FRM_LG04_001Test
                              End Sub
         tmr.Start()
         Try
-            frm.GetType().GetMethod(PI_Method, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, PI_Args)
+            frm.GetType().GetMethod(PI_Method, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(frm, PI_Args)
         Finally
             tmr.Dispose()
         End Try
@@ -78,7 +78,7 @@ Public Class FRM_LG04_001Test
     Private Shared Function Search(ByVal frm As Form, ByVal PI_Fr As Integer, ByVal PI_To As Integer) As List(Of String)
         Fld(Of Ctl_GcColorDate)(frm, "txtKikanFr").Text = Ymd(PI_Fr)
         Fld(Of Ctl_GcColorDate)(frm, "txtKikanTo").Text = Ymd(PI_To)
-        Return Run(frm, "btnSearch_Click", Nothing, EventArgs.Empty)
+        Return Run(Fld(Of Button)(frm, "btnSearch"), "PerformClick")
     End Function
 
     Private Shared Function NewForm() As FRM_LG04_001

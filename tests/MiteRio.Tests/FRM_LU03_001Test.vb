@@ -42,14 +42,11 @@ Public Class FRM_LU03_001Test
     ' 9 月の見積で F キーの処理を実行する
     Private Shared Function Open() As FRM_LU03_001
         Dim frm As New FRM_LU03_001
+        frm.Show()
         frm.txtDenYmdFr.Value = New Date(2024, 9, 1)
         frm.txtDenYmdTo.Value = New Date(2024, 9, 30)
         Return frm
     End Function
-
-    Private Shared Sub Run(ByVal frm As FRM_LU03_001, ByVal PI_Syori As String)
-        GetType(FRM_LU03_001).GetMethod(PI_Syori, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing)
-    End Sub
 
     Private Shared Function Lines(ByVal frm As FRM_LU03_001, ParamArray PI_Cols As Integer()) As String()
         Dim sht = frm.spdList_Sheet1
@@ -59,12 +56,12 @@ Public Class FRM_LU03_001Test
     <Fact>
     Public Sub ListsQuotationLinesByDateCustomerAndConditions()
         Using frm = Open()
-            Run(frm, "SubF5Syori")
+            frm.btnF5.PerformClick()
             ' 得意先別見積明細表: 得意先略名, 現場名１, 見積No, 見積日, …, 品名 (列 6), 数量, 単価, 金額 (列 10)、失注は出さない
             Assert.Equal({"西建設|M1901|2024/09/01|ハウス|60,000", "西建設|M1901|2024/09/01|ロープ|5,000", "中央工務店|M1902|2024/09/05|ロープ|3,000"}, Lines(frm, 0, 2, 3, 6, 10))
             frm.txtTokskCdFr.Text = "T019B"
             frm.chkSittyu.Checked = True
-            Run(frm, "SubF5Syori")
+            frm.btnF5.PerformClick()
             Assert.Equal({"中央工務店|M1902"}, Lines(frm, 0, 2))
         End Using
         Assert.Empty(msgs)
@@ -74,7 +71,7 @@ Public Class FRM_LU03_001Test
     Public Sub TotalsByTheirKeysWithSubtotals()
         Using frm = Open()
             frm.chkGokei.Checked = True
-            Run(frm, "SubF5Syori")
+            frm.btnF5.PerformClick()
             Assert.Equal({" |西建設|7|65,000|10,000|75,000|32,000", " |計|7|65,000|10,000|75,000|32,000", "計||7|65,000|10,000|75,000|32,000",
                           " |中央工務店|3|3,000|0|3,000|1,200", " |計|3|3,000|0|3,000|1,200", "計||3|3,000|0|3,000|1,200", "||10|68,000|10,000|78,000|33,200"},
                          Lines(frm, 0, 1, 3, 4, 5, 6, 7))
@@ -91,13 +88,14 @@ Public Class FRM_LU03_001Test
             frm.chkMukou.Checked = False
             frm.chkSittyu.Checked = True
             frm.chkGokei.Checked = True
-            Run(frm, "SubF6Syori")
+            frm.btnF6.PerformClick()
             frm.cboJoken.Text = "T019条件2"
-            Run(frm, "SubF6Syori")
+            frm.btnF6.PerformClick()
         End Using
         Using frm As New FRM_LU03_001
+            frm.Show()
             frm.cboJoken.Text = "T019条件"
-            Run(frm, "SubF7Syori")
+            frm.btnF7.PerformClick()
             Assert.Equal({False, False, False, True, True}, {frm.chkNyukoji.Checked, frm.chkSyukkoji.Checked, frm.chkMukou.Checked, frm.chkSittyu.Checked, frm.chkGokei.Checked})
             Assert.Equal("T019A", frm.txtTokskCdFr.Text)
             Assert.Contains("T019条件2", frm.cboJoken.Items.Cast(Of Object).Select(Function(o) CStr(o)))
@@ -112,7 +110,7 @@ Public Class FRM_LU03_001Test
     Public Sub ExportWritesTheLinesTheModuleBuilds()
         Using frm = Open()
             frm.chkSittyu.Checked = True
-            Run(frm, "SubF10Syori")
+            frm.btnF10.PerformClick()
             Dim lines = IO.File.ReadAllLines(frm.m_strExportFile, Text.Encoding.GetEncoding(932))
             Assert.Equal("MDATA_NO,LINE_NO,MIT_NO,DEN_YMD,TOKSK_CD,TOKSK_RM,HIN_CD,HIN_NM1,SUR,TANKA,KIN", lines(0))
             Assert.Equal({"""190101"",""1"",""M1901""", """190101"",""2"",""M1901""", """190102"",""1"",""M1902""", """190103"",""1"",""M1903"""},
@@ -125,7 +123,7 @@ Public Class FRM_LU03_001Test
         Using frm = Open()
             frm.txtTokskCdFr.Text = "T019Z"
             frm.txtTokskCdTo.Text = "T019Z"
-            Run(frm, "SubF5Syori")
+            frm.btnF5.PerformClick()
             Assert.Equal(0, frm.spdList_Sheet1.RowCount)
         End Using
         Assert.Equal({"該当するデータがありません。"}, msgs.ToArray())
