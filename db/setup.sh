@@ -7,8 +7,15 @@ ini() { sed -n "/^\[DB\]/,/^\[/p" MiteRio/MiteRio.ini | sed -n "s/^$1=//p" | tr 
 db=$(ini Database); user=$(ini User); pass=$(ini Password)
 ver=$(ls /usr/lib/postgresql | sort -n | tail -1)
 pg_lsclusters -h | grep -q "^$ver main" || pg_createcluster "$ver" main >/dev/null
-pg_ctlcluster "$ver" main start 2>/dev/null || true
-until su postgres -c "psql -qAt -c 'select 1'" >/dev/null 2>&1; do sleep 1; done
+log=/var/log/postgresql/postgresql-$ver-main.log
+# A cluster that a stopped machine left unable to start is made anew: it holds only what this script loads.
+if ! pg_ctlcluster "$ver" main status >/dev/null 2>&1 && ! pg_ctlcluster "$ver" main start; then
+    tail -5 "$log" || true
+    pg_dropcluster --stop "$ver" main || rm -rf "/var/lib/postgresql/$ver/main" "/etc/postgresql/$ver/main"
+    pg_createcluster --start "$ver" main >/dev/null
+fi
+for i in $(seq 60); do timeout 10 su postgres -c "psql -qAt -c 'select 1'" >/dev/null 2>&1 && break; sleep 1; done
+timeout 10 su postgres -c "psql -qAt -c 'select 1'" >/dev/null || { echo "PostgreSQL does not answer"; tail -20 "$log"; exit 1; }
 su postgres -c "psql -qAt -c \"select 1 from pg_roles where rolname='$user'\"" | grep -q 1 \
     || su postgres -c "psql -q -c \"create role $user login password '$pass'\""
 su postgres -c "psql -qAt -c \"select 1 from pg_database where datname='$db'\"" | grep -q 1 \
