@@ -23,6 +23,8 @@ Public Class FRM_LG04_001Test
             Db.Exec("DELETE FROM " & t & " WHERE JDATA_NO BETWEEN 1701 AND 1799")
         Next
         Db.Exec("DELETE FROM D13_HENKYAK WHERE SYUKKA_DATA_NO = 1701")
+        Db.Exec("DELETE FROM D01_MIT_HD WHERE MDATA_NO BETWEEN 1701 AND 1799")
+        Db.Exec("DELETE FROM D02_MIT_BD WHERE MDATA_NO BETWEEN 1701 AND 1799")
         Db.Exec("DELETE FROM M42_SIRSK WHERE SIRSK_CD LIKE '017%'")
         Db.Exec("DELETE FROM M32_TOKSK WHERE TOKSK_CD LIKE '017%'")
         Db.Exec("DELETE FROM M52_HIN WHERE HIN_CD LIKE '017%'")
@@ -43,6 +45,11 @@ Public Class FRM_LG04_001Test
         Next
         Db.Exec("INSERT INTO D08_SYUKKA (KAISYA_CD, SYUKKA_DATA_NO, JDATA_NO, JMEI_SEQ) VALUES (@p0, 1701, 1704, 1)", gstrKaiCd)
         Db.Exec("INSERT INTO D13_HENKYAK (KAISYA_CD, SYUKKA_DATA_NO, HENK_YMD, HENK_SUR) VALUES (@p0, 1701, @p1, 1)", gstrKaiCd, Ymd(-1))
+        ' 見積 (見積状態 1:見積、0:失注 は出ない)
+        Db.Exec("INSERT INTO D01_MIT_HD (KAISYA_CD, MDATA_NO, MIT_NO, HAIT_YMD, HAIT_TIME, TOKSK_CD, JIGYOU_CD, MIT_STATE) VALUES (@p0, 1701, 'M1701', @p1, '10:00', '017T1', 'Q1', 1), (@p0, 1702, 'M1702', @p1, '10:00', '017T1', 'Q1', 0)",
+                gstrKaiCd, Ymd(-2))
+        Db.Exec("INSERT INTO D02_MIT_BD (KAISYA_CD, MDATA_NO, MMEI_SEQ, GYO_SYU_FL, SIRSK_CD, HIN_CD, HIN_NM1, HENK_YMD) VALUES (@p0, 1701, 1, 0, '017S2', '017H2', 'N017H2', @p1), (@p0, 1702, 1, 0, '017S2', '017H2', 'N017H2', @p1)",
+                gstrKaiCd, Ymd(3))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -109,12 +116,14 @@ Public Class FRM_LG04_001Test
             Assert.Equal({"017S1 東京リース||",
                           "受注残|J1701|2,3,4,5,6,7", "予約|J1702|" & String.Join(",", Enumerable.Range(9, 7)),
                           "017S2 大阪機材||",
-                          "出荷済|J1703|" & String.Join(",", Enumerable.Range(0, 7)), "返却済|J1704|1,2,3,4"}, Rows(frm))
+                          "出荷済|J1703|" & String.Join(",", Enumerable.Range(0, 7)), "返却済|J1704|1,2,3,4", "見積|M1701|3,4,5,6,7,8"}, Rows(frm))
             Assert.Equal(Color.Khaki, sht.Rows(0).BackColor)
             Assert.Equal(Color.Pink, sht.Cells(1, 8).BackColor)
             Assert.Equal(Color.SandyBrown, sht.Cells(2, 1).BackColor)
             Assert.Equal(Color.Gold, sht.Cells(4, 6).BackColor)
             Assert.Equal(Color.LightBlue, sht.Cells(5, 7).BackColor)
+            Assert.Equal(Color.Aqua, sht.Cells(6, 1).BackColor)
+            Assert.Equal(Color.Aqua, sht.Cells(6, 6 + 3).BackColor)
             Assert.Equal("1701", sht.Cells(1, 0).Text)
             Assert.Equal("山田建設", sht.Cells(1, 5).Text)
             Assert.True(frm.btnF10.Enabled)
@@ -167,6 +176,7 @@ Public Class FRM_LG04_001Test
             Assert.Equal("山田建設", ws.Cell("F11").GetText)
             Assert.Equal(Color.Pink.ToArgb, ws.Cell(11, 7 + 2).Style.Fill.BackgroundColor.Color.ToArgb)
             Assert.Equal("返却済", ws.Cell("B15").GetText)
+            Assert.Equal("見積", ws.Cell("B16").GetText)
         End Using
     End Sub
 
