@@ -13,7 +13,7 @@ namespace MiteRio
 {
     /// <summary>
     /// 商品登録 (M52) の画面部品と主処理: 一覧 (spdMaster、F10 表示) と、一覧の行を編集する個別の入力欄、
-    /// F6 で行を追加 (SpdAddRow)、F5 で追加・変更した行を登録する。
+    /// F6 で行を追加 (SpdAddRow)、F5 で追加・変更した行を登録し、削除にチェックした行を削除する。
     /// </summary>
     public partial class FRM_M52_001 : FRM_COM01_001
     {
@@ -146,6 +146,9 @@ namespace MiteRio
             chkKariHjoFl.CheckedChanged += chkKariHjoFl_CheckedChanged;
             txtHinBnrCd1.Validated += (s, e) => { txtHinBnrCd1.CdCheck(); KobetuChanged(lblHinBnrNm1); };
             spdMaster.EnterCell += (s, e) => { if (e.Row != m_curRow) ShowKobetu(e.Row); ShowSetumei(e.Row, e.Column); };
+            // 削除のチェックをつけ外しした行も変更した行にする (F5 で登録)
+            spdMaster.MouseUp += (s, e) => { if (spdMaster.ActiveSheet.ActiveColumnIndex == 2) KobetuChanged(spdMaster); };
+            spdMaster.KeyUp += (s, e) => { if (e.KeyCode == Keys.Space && spdMaster.ActiveSheet.ActiveColumnIndex == 2) KobetuChanged(spdMaster); };
 
             pnl1.Controls.Add(pnlKobetu);
             pnl1.Controls.Add(lblSetumei);
@@ -241,12 +244,13 @@ namespace MiteRio
             return 0;
         }
 
-        // 一覧は個別の入力欄で編集する (一覧のセルは入力不可)
+        // 一覧は個別の入力欄で編集する (一覧のセルは削除のチェックのほかは入力不可)
         private int SetSpdCellLock(int PI_FirstRow, int PI_LastRow, ref string PO_ErrMsg)
         {
             PO_ErrMsg = "";
             SheetView sv = spdMaster.ActiveSheet;
             SpdComm.SetCellState(ref sv, PI_FirstRow, 0, PI_LastRow, sv.ColumnCount - 1, SpdComm.genmCellState.UnEditable_Skip);
+            SpdComm.SetCellState(ref sv, PI_FirstRow, 2, PI_LastRow, 2, SpdComm.genmCellState.Editable_Skip);
             return 0;
         }
 
@@ -395,7 +399,7 @@ namespace MiteRio
             if (m_mode != MyMode.KobetuAdd) SubChangeMode(MyMode.KobetuEditChanged);
         }
 
-        // 登録: 追加・変更した行を１トランザクションで登録し、読み直す
+        // 登録: 追加・変更した行の登録と削除にチェックした行の削除を１トランザクションで行い、読み直す
         protected override void SubF5Syori()
         {
             string strMsg = "";
@@ -413,8 +417,10 @@ namespace MiteRio
                 blnTrn = true;
                 for (int r = 0; r < sv.RowCount; r++)
                 {
-                    if (Convert.ToString(sv.Cells[r, 0].Value) != "1") continue;
-                    if (sv.Cells[r, 3].Text.Trim() == "") { strMsg = "商品ｺｰﾄﾞを入力して下さい。"; ctlErr = txtCd; }
+                    bool blnDel = Conversions.ToBoolean(sv.Cells[r, 2].Value), blnNew = sv.Cells[r, 105].Text == "";
+                    if (blnDel ? blnNew : Convert.ToString(sv.Cells[r, 0].Value) != "1") continue;     // 削除は登録済みの行 (未登録の行は登録しない)
+                    if (blnDel) { }     // 削除する行は入力を確かめない
+                    else if (sv.Cells[r, 3].Text.Trim() == "") { strMsg = "商品ｺｰﾄﾞを入力して下さい。"; ctlErr = txtCd; }
                     else if (sv.Cells[r, 6].Text.Trim() == "") { strMsg = "品名を入力して下さい。"; ctlErr = txtNm1; }
                     else if (sv.Cells[r, 4].Text.Trim() == "") { strMsg = FK01.gstrHIN_BNR1 + "を入力して下さい。"; ctlErr = txtHinBnrCd1; }
                     if (strMsg != "")
@@ -433,8 +439,8 @@ namespace MiteRio
                         dr[dc] = dc.DataType == typeof(string) ? (object)s : v is bool b ? (b ? 1 : 0) : Convert.ChangeType(s == "" ? "0" : s.Replace(",", ""), dc.DataType);
                     }
                     dr["INPMAN"] = FK01.gstrInpMan;
-                    bool blnNew = sv.Cells[r, 105].Text == "";
-                    if ((blnNew ? MDL_M52_Main.m_clsHin.FncInsert(dr, false, ref strMsg) : MDL_M52_Main.m_clsHin.FncUpdate(dr, false, ref strMsg)) < 0) return;
+                    if ((blnDel ? MDL_M52_Main.m_clsHin.FncDelete(dr, false, ref strMsg) : blnNew ? MDL_M52_Main.m_clsHin.FncInsert(dr, false, ref strMsg)
+                        : MDL_M52_Main.m_clsHin.FncUpdate(dr, false, ref strMsg)) < 0) return;
                 }
                 FK01.gcnnMain.Commit();
                 blnTrn = false;

@@ -47,7 +47,13 @@ Public Class CLS_M52_Hin
         Return FncKousin(PI_Row, False, PI_CanCommit, PO_ErrMsg)
     End Function
 
-    Private Function FncKousin(ByVal PI_Row As DataRow, ByVal PI_Add As Boolean, ByVal PI_CanCommit As Boolean, ByRef PO_ErrMsg As String) As Integer
+    ' 商品を削除する (更新と同じく更新回数 CNTER を照合する)
+    Public Function FncDelete(ByVal PI_Row As DataRow, ByVal PI_CanCommit As Boolean, ByRef PO_ErrMsg As String) As Integer
+        Return FncKousin(PI_Row, False, PI_CanCommit, PO_ErrMsg, True)
+    End Function
+
+    Private Function FncKousin(ByVal PI_Row As DataRow, ByVal PI_Add As Boolean, ByVal PI_CanCommit As Boolean, ByRef PO_ErrMsg As String,
+                               Optional ByVal PI_Del As Boolean = False) As Integer
         Dim blnTrn As Boolean = False
         Dim strCd As String = CStr(PI_Row("HIN_CD"))
         Dim strKey As String = "(商品マスタ　商品コード[" & strCd & "])"
@@ -98,6 +104,10 @@ Public Class CLS_M52_Hin
                     strSql &= ", " & lstCol(i) & " = @p" & (i + 4)
                 Next
                 strSql &= " WHERE KAISYA_CD = @p0 AND HIN_CD = @p1"
+                If PI_Del Then
+                    strSql = "DELETE FROM M52_HIN WHERE KAISYA_CD = @p0 AND HIN_CD = @p1"
+                    lstVal.RemoveRange(2, lstVal.Count - 2)
+                End If
             End If
             Select Case m_Com01.RunSql(strSql, 0, lstVal.ToArray())
                 Case Com01Def.Com01Err.Ok
@@ -105,7 +115,7 @@ Public Class CLS_M52_Hin
                     PO_ErrMsg = "他の端末または他の処理で同じ主キーをもつデータが登録されたため登録できませんでした。" & strKey
                     Return -100
                 Case Else
-                    PO_ErrMsg = "商品マスタの" & If(PI_Add, "追加", "更新") & "に失敗しました。" & strKey
+                    PO_ErrMsg = "商品マスタの" & If(PI_Add, "追加", If(PI_Del, "削除", "更新")) & "に失敗しました。" & strKey
                     Return -255
             End Select
             If blnTrn Then

@@ -60,6 +60,18 @@ namespace MiteRio.CS.Tests
             frm.ActiveControl = Get<Control>(name);
             Application.DoEvents();
         }
+        void Spd(string on, EventArgs e)
+        {
+            typeof(Control).GetMethod(on, F).Invoke(Get<FpSpread>("spdMaster"), new object[] { e });
+            Application.DoEvents();
+        }
+        void ClickCell(int r, int c)
+        {
+            var rc = Get<FpSpread>("spdMaster").GetCellRectangle(0, 0, r, c);
+            var e = new MouseEventArgs(MouseButtons.Left, 1, rc.X + 2, rc.Y + 2, 0);
+            Spd("OnMouseDown", e);
+            Spd("OnMouseUp", e);
+        }
 
         [Fact]
         public void ListsProducts()
@@ -147,6 +159,32 @@ namespace MiteRio.CS.Tests
             Assert.Equal(1, row[2]);
             Assert.Equal("T1", row[3]);
             Assert.Equal("T5", row[4]);
+        }
+
+        [Fact]
+        public void DeletesTickedProductWithChangeCounterCheck()
+        {
+            Db.Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM, HIN_BNR_CD1, JIGYOU_CD, TRK_YMD, MNT_YMD) " +
+                    "VALUES (@p0, 'T21B', 'クランプ', 'T21', 'T5', '2026/12/01 09:00:00', '2026/12/01 09:00:00')", FK01.gstrKaiCd);
+            frm.btnF10.PerformClick();
+            Sht.SetActiveCell(0, 61);
+            Spd("OnKeyDown", new KeyEventArgs(Keys.Space));                          // 削除のほかのチェックは一覧で変えられない
+            Assert.False((bool)Sht.Cells[0, 61].Value);
+            ClickCell(1, 2);                                                         // T21B の削除にチェック
+            Assert.True((bool)Sht.Cells[1, 2].Value);
+            Db.Exec("UPDATE M52_HIN SET CNTER = CNTER + 1 WHERE HIN_CD = 'T21B'");   // 読んだ後に他の端末が更新
+            frm.btnF5.PerformClick();
+            Assert.StartsWith("他の端末または他の処理から更新処理が行われています。", Assert.Single(msgs));
+            frm.btnF10.PerformClick();
+            ClickCell(1, 2);
+            frm.btnF5.PerformClick();
+            Assert.Single(msgs);
+            Assert.Equal(1, Sht.RowCount);
+            Assert.Equal("T21A", Sht.Cells[0, 3].Text);                              // チェックしない商品は残る
+            var ds = new DataSet();
+            FK01.gcnnMain.ExecuteAdapter("SELECT HIN_CD FROM M52_HIN WHERE HIN_CD IN ('T21A', 'T21B')", ref ds, "");
+            Assert.Equal(1, ds.Tables[0].Rows.Count);
+            Assert.Equal("T21A", ds.Tables[0].Rows[0][0]);
         }
     }
 }
