@@ -37,6 +37,7 @@ namespace MiteRio
         private enmTaisyo m_curTaisyo = enmTaisyo.Itiran;
         private List<CLS_M32_Toksk.gtypToksk> m_tokskData = new List<CLS_M32_Toksk.gtypToksk>();
         private CLS_M32_Toksk.gtypToksk m_kobetu;       // 個別に表示中の得意先 (画面に無い項目はこの値のまま登録する)
+        private string m_kobetuJigyou = "";             // 個別に表示中の得意先の登録済みの事業所
         private MyMode m_mode;
         private string m_kousinMsg = "";                // 登録処理のエラー (完了時に表示)
         private int m_kousinRow = -1;                   // 登録に失敗した一覧の行
@@ -63,9 +64,10 @@ namespace MiteRio
             txtBikou, txtBikou2, txtBikou3, txtGotantou, txtTokskKbn1, txtIraininNm, txtJidoBankCd, txtJidoBankNm, txtJidoSitenCd, txtJidoSitenNm,
             txtJidoKozaNo, txtJidoMeigi, txtYayoiHjo, txtSeqskCd;
         private Ctl_ColorCheck chkOyaFl;
-        private Ctl_GcColorCombo cboNyukinGrpKbn, cboSimeType, cboTaxProcFl, cboGenkakeFl;
+        private Ctl_GcCdBox txtEigTntCd, txtKaisyuCd1;
+        private Ctl_GcColorCombo cboNyukinGrpKbn, cboSimeType, cboTaxProcFl, cboGenkakeFl, cboJigyou;
         private Ctl_GcColorNum txtYsn_t_gak, txtYsn_r_gak, txtTkaKakeRate, txtTkaKakeRateRent, txtTegataSite, txtHosyoNissu;
-        private Label lblMntYmd, lblInpman, lblCnter, lblSeqskRm;
+        private Label lblMntYmd, lblInpman, lblCnter, lblSeqskRm, lblEigTntRm;
 
         public FRM_M32_001()
         {
@@ -190,6 +192,10 @@ namespace MiteRio
             cboSimeType = new Ctl_GcColorCombo { DropDownStyle = ComboBoxStyle.DropDownList };
             cboTaxProcFl = new Ctl_GcColorCombo { DropDownStyle = ComboBoxStyle.DropDownList };
             cboGenkakeFl = new Ctl_GcColorCombo { DropDownStyle = ComboBoxStyle.DropDownList };
+            cboJigyou = new Ctl_GcColorCombo { DropDownStyle = ComboBoxStyle.DropDownList };
+            lblEigTntRm = new Label();
+            txtEigTntCd = new Ctl_GcCdBox { MaxLength = 4, ImeMode = Off, orgTargetMaster = Ctl_GcCdBox.CdBoxMstType.Tanto, orgLabelRm = lblEigTntRm, orgNeedValidCheck = true };
+            txtKaisyuCd1 = new Ctl_GcCdBox { MaxLength = 4, ImeMode = Off, orgTargetMaster = Ctl_GcCdBox.CdBoxMstType.Kaisyu };
             foreach (var kv in KobetuCombos())
                 foreach (var v in kv.Value.lst) kv.Key.AddList(v.NM, v.VAL);
             cboNyukinGrpKbn = new Ctl_GcColorCombo { MaxLength = 10 };
@@ -200,7 +206,8 @@ namespace MiteRio
             object[] items = {
                 "ｺｰﾄﾞ", txtCd, "名称１", txtNm1, "名称２", txtNm2, "敬称", txtKeisyoNm, "略名", txtRm, "カナ", txtKm,
                 "郵便番号", txtPostNo, "住所１", txtAdr1, "住所２", txtAdr2, "電話番号", txtTelno, "FAX", txtFaxno, "メール", txtMail,
-                "URL", txtUrl, "先方担当者", txtGotantou, "", chkOyaFl, "請求先", txtSeqskCd, "", lblSeqskRm, "締切形式", cboSimeType,
+                "URL", txtUrl, "先方担当者", txtGotantou, "営業担当", txtEigTntCd, "", lblEigTntRm, "事業所", cboJigyou,
+                "", chkOyaFl, "請求先", txtSeqskCd, "", lblSeqskRm, "締切形式", cboSimeType, "回収方法", txtKaisyuCd1,
                 "税処理区分", cboTaxProcFl, "現掛区分", cboGenkakeFl, "入金ｸﾞﾙｰﾌﾟ", cboNyukinGrpKbn, "手形ｻｲﾄ", txtTegataSite,
                 "与信常備限度額", txtYsn_t_gak, "与信臨時限度額", txtYsn_r_gak, "保証日数", txtHosyoNissu,
                 "販売単価掛率", txtTkaKakeRate, "ﾚﾝﾀﾙ単価掛率", txtTkaKakeRateRent, "得意先区分1", txtTokskKbn1,
@@ -237,7 +244,7 @@ namespace MiteRio
             string strMsg = "";
             try
             {
-                if (MDL_M32_Main.Init(ref strMsg) < 0 || FK04.FK04_SetCombo_Jigyou(true, ref strMsg, cboItiranJigyou) < 0
+                if (MDL_M32_Main.Init(ref strMsg) < 0 || FK04.FK04_SetCombo_Jigyou(true, ref strMsg, cboItiranJigyou, cboJigyou) < 0
                     || FK04.FK04_SetCombo_NyukinGrp(false, ref strMsg, cboNyukinGrpKbn) < 0 || SetSpdDefine() < 0)
                 {
                     SubChangeMode(MyMode.InitErr);
@@ -526,7 +533,6 @@ namespace MiteRio
         {
             m_kobetu = new CLS_M32_Toksk.gtypToksk();
             m_kobetu.Initialize(true);
-            m_kobetu.EIG_TNT_CD = FK01.gstrInpMan;
             m_kobetu.JIGYOU_CD = FK01.gstrInpJigyou;
             m_kobetu.TAX_PROC_FL = FK01.gunyZEI_KEISAN_TOKSK == FKDef.genmZeiKeisan.GyoSoto ? FKDef.genmTaxProcFl.GyoSoto
                                  : FK01.gunyZEI_KEISAN_TOKSK == FKDef.genmZeiKeisan.Nasi ? FKDef.genmTaxProcFl.Nasi : FKDef.genmTaxProcFl.SeiqSoto;
@@ -558,6 +564,7 @@ namespace MiteRio
             else
             {
                 m_kobetu = MDL_M32_Main.m_clsToksk.myData;
+                m_kobetuJigyou = m_kobetu.JIGYOU_CD.Trim();
                 SetKobetu(m_kobetu);
                 lblMntYmd.Text = m_kobetu.MNT_YMD;
                 lblInpman.Text = m_kobetu.INPMAN;
@@ -571,7 +578,7 @@ namespace MiteRio
         private Dictionary<Control, string> KobetuFields() => new Dictionary<Control, string> {
             { txtCd, "CD" }, { txtNm1, "NM1" }, { txtNm2, "NM2" }, { txtKeisyoNm, "KEISYO_NM" }, { txtRm, "RM" }, { txtKm, "KM" },
             { txtPostNo, "POST_NO" }, { txtAdr1, "ADR1" }, { txtAdr2, "ADR2" }, { txtTelno, "TELNO" }, { txtFaxno, "FAXNO" }, { txtMail, "MAIL" },
-            { txtUrl, "URL" }, { txtGotantou, "GOTANTOU" }, { txtSeqskCd, "SEQSK_CD" }, { cboNyukinGrpKbn, "NYUKIN_GRP_KBN" },
+            { txtUrl, "URL" }, { txtGotantou, "GOTANTOU" }, { txtEigTntCd, "EIG_TNT_CD" }, { txtKaisyuCd1, "KAISYU_CD1" }, { txtSeqskCd, "SEQSK_CD" }, { cboNyukinGrpKbn, "NYUKIN_GRP_KBN" },
             { txtTegataSite, "TEGATA_SITE" }, { txtYsn_t_gak, "YSN_T_GAK" }, { txtYsn_r_gak, "YSN_R_GAK" }, { txtHosyoNissu, "HOSYO_NISSU" },
             { txtTkaKakeRate, "TKA_KAKE_RATE" }, { txtTkaKakeRateRent, "TKA_KAKE_RATE_RENT" }, { txtTokskKbn1, "TOKSK_KBN1" },
             { txtBikou, "BIKOU" }, { txtBikou2, "BIKOU2" }, { txtBikou3, "BIKOU3" }, { txtYayoiHjo, "YAYOI_HJO" }, { txtIraininNm, "IRAININ_NM" },
@@ -588,6 +595,8 @@ namespace MiteRio
             foreach (var kv in KobetuFields())
                 kv.Key.Text = Conversions.ToString(typeof(CLS_M32_Toksk.gtypToksk).GetField(kv.Value).GetValue(PI_Toksk)).Trim();
             chkOyaFl.Checked = PI_Toksk.OYA_FL == FKDef.genmOyaFl.Oya;
+            cboJigyou.SelectedIndex = FK04.FK04_GetComboSelectIndex(cboJigyou, PI_Toksk.JIGYOU_CD, false, -1, 0);
+            txtEigTntCd.CdCheck();
             foreach (var kv in KobetuCombos())
                 FK04.FK04_GetComboSelectIndex(kv.Key, Convert.ToInt32(typeof(CLS_M32_Toksk.gtypToksk).GetField(kv.Value.fld).GetValue(PI_Toksk)).ToString(), true, -1, 0);
         }
@@ -609,6 +618,7 @@ namespace MiteRio
                 fi.SetValue(obj, Enum.ToObject(fi.FieldType, Conversions.ToInteger(kv.Key.SelectedItem.Tag)));
             }
             m_kobetu = (CLS_M32_Toksk.gtypToksk)obj;
+            if (cboJigyou.SelectedItem != null) m_kobetu.JIGYOU_CD = Convert.ToString(cboJigyou.SelectedItem.Tag);
             // 締日は都度なら 0、月締に変えたら末日 (99)
             if (simeType != m_kobetu.SIME_TYPE) m_kobetu.SIME_YMD1 = m_kobetu.SIME_TYPE == FKDef.genmSimeType.Tudo ? 0 : 99;
             m_kobetu.OYA_FL = chkOyaFl.Checked ? FKDef.genmOyaFl.Oya : FKDef.genmOyaFl.Ko;
@@ -636,6 +646,7 @@ namespace MiteRio
                 }
                 if (m_kobetu.NM1 == "") { strMsg = "得意先名を入力して下さい。"; ctlErr = txtNm1; return -255; }
                 if (m_kobetu.RM == "") { strMsg = "得意先略名を入力して下さい。"; ctlErr = txtRm; return -255; }
+                if (m_kobetu.EIG_TNT_CD == "") { strMsg = "営業担当者を入力して下さい。"; ctlErr = txtEigTntCd; return -255; }
                 if (!chkOyaFl.Checked)
                 {
                     ctlErr = txtSeqskCd;
@@ -659,6 +670,16 @@ namespace MiteRio
                 ctlErr = cboSimeType;
                 foreach (var err in MDL_M32_Main.m_clsToksk.FncErrCheck(ref m_kobetu, ref strMsg)) strMsg += err.ErrMsg + "\r\n";
                 if (strMsg != "") return -255;
+                // 他事業所のデータは役割が許すときだけ (新規は入力した事業所、修正は登録済みの事業所で見る)
+                string strJigyou = m_mode == MyMode.KobetuAdd ? m_kobetu.JIGYOU_CD.Trim() : m_kobetuJigyou;
+                ctlErr = cboJigyou;
+                if (FK01.gstrInpYaku != FKDef.genmYaku.OtherJigyoOK && strJigyou != "" && strJigyou != FK01.gstrInpJigyou.Trim())
+                {
+                    strMsg = "他事業所データの変更権限がないので" + (m_mode == MyMode.KobetuAdd ? "登録" : "変更") + "できません";
+                    return -255;
+                }
+                ctlErr = txtKaisyuCd1;
+                if (chkOyaFl.Checked && m_kobetu.SIME_TYPE == FKDef.genmSimeType.Tuki && m_kobetu.KAISYU_CD1 == "") { strMsg = "締日１の回収方法を指定してください"; return -255; }
                 ctlErr = null;
                 return 0;
             }

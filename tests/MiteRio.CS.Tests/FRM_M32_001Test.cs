@@ -142,6 +142,38 @@ namespace MiteRio.CS.Tests
         }
 
         [Fact]
+        public void DetailAddNeedsSalesStaffOwnOfficeAndCollectionMethod()
+        {
+            frm.btnF8.PerformClick();                                                       // 空の個別画面
+            var txtCd = Get<Ctl_GcColorText>("txtCd");
+            txtCd.Text = "T20V";
+            typeof(Control).GetMethod("OnKeyDown", F).Invoke(txtCd, new object[] { new KeyEventArgs(Keys.Enter) });
+            Assert.Equal("新規", Get<Label>("lblMode").Text);
+            Get<Ctl_GcColorText>("txtNm1").Text = "港運輸";
+            Get<Ctl_GcColorText>("txtRm").Text = "港";
+            frm.btnF5.PerformClick();
+            Wait();
+            Get<Ctl_GcCdBox>("txtEigTntCd").Text = "T20";                                 // 入力者を営業担当にしない
+            var cboJigyou = Get<Ctl_GcColorCombo>("cboJigyou");
+            FK04.FK04_GetComboSelectIndex(cboJigyou, "T2", true, -1, 0);
+            frm.btnF5.PerformClick();
+            Wait();
+            FK04.FK04_GetComboSelectIndex(cboJigyou, FK01.gstrInpJigyou, true, -1, 0);
+            frm.btnF5.PerformClick();
+            Wait();
+            Assert.Equal(new[] { "営業担当者を入力して下さい。", "他事業所データの変更権限がないので登録できません", "締日１の回収方法を指定してください" }, msgs);
+            Assert.Same(Get<Ctl_GcCdBox>("txtKaisyuCd1"), frm.ActiveControl);
+            Assert.Null(DbVal("T20V", "CD"));
+            Get<Ctl_GcCdBox>("txtKaisyuCd1").Text = "T20";
+            frm.btnF5.PerformClick();
+            Wait();
+            Assert.Equal(3, msgs.Count);
+            Assert.Equal("T20", DbVal("T20V", "KAISYU_CD1"));
+            Assert.Equal("T20", DbVal("T20V", "EIG_TNT_CD"));
+            Assert.Equal("二郎", Get<Label>("lblEigTntRm").Text);                          // 読み直して担当者の略名を出す
+        }
+
+        [Fact]
         public void AddsInListAndCopiesInListAndDetail()
         {
             ShowList("T20");
