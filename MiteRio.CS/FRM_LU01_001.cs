@@ -39,7 +39,8 @@ namespace MiteRio
             for (int i = 1; i <= 3; i++)
             {
                 cboKey[i] = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(96 + (i - 1) * 130, 36), Width = 120 };
-                cboKey[i].Items.AddRange(C_KEYS.Cast<object>().ToArray());
+                // キー 1 に空白は出さない (MDL_LU01_001.GetData の ORDER BY はキー 1 があるものとして書く)
+                cboKey[i].Items.AddRange(C_KEYS.Skip(i == 1 ? 1 : 0).Cast<object>().ToArray());
                 pnl.Controls.Add(cboKey[i]);
             }
             cboKey[1].SelectedItem = "得意先";
@@ -69,6 +70,7 @@ namespace MiteRio
             {
                 Cursor = Cursors.WaitCursor;
                 spdList_Sheet1.RowCount = 0;
+                spdList_Sheet1.ColumnCount = 0;     // 前回の列 (見出し・書式) を残さない
                 Mdl.m_Joken.Initialize();
                 Mdl.m_Joken.DenYmdFr = txtDenYmdFr.Value?.ToString("yyyyMMdd") ?? "";
                 Mdl.m_Joken.DenYmdTo = txtDenYmdTo.Value?.ToString("yyyyMMdd") ?? "";

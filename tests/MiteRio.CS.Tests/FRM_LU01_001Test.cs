@@ -73,6 +73,18 @@ namespace MiteRio.CS.Tests
         }
 
         [Fact]
+        public void FirstSortKeyOffersNoBlankAndLaterKeysMayBeBlank()
+        {
+            Assert.Equal(new[] { "品名", "ロープ", "コーン", "安全帯", "シート" }, List("品名", f =>
+            {
+                Assert.DoesNotContain("", f.cboKey[1].Items.Cast<string>());
+                f.cboKey[1].SelectedItem = "売上日";
+                f.cboKey[2].SelectedItem = "";
+            }).ToArray());
+            Assert.Empty(msgs);
+        }
+
+        [Fact]
         public void TaxIncludedAmountsBySlipOrByLine()
         {
             // 伝票単位: 税抜 + 一括税 (内税の伝票は金額のまま)、行単位: 税抜 + 行の税
