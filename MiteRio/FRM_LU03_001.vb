@@ -12,8 +12,6 @@ Public Class FRM_LU03_001
 
     Private Const C_TITLE As String = "見積明細表"
     Private Shared ReadOnly C_DEFAULT As String() = {"得意先別見積明細表", "商品別見積明細表", "担当者別見積明細表", "見積明細表(２行形式)", "見積合計表"}
-    ' 出力する列 (FK12 の列の選択)
-    Private Shared ReadOnly C_EXPORT_COL As String() = {"H.MIT_NO", "H.DEN_YMD", "H.TOKSK_CD", "TK.TOKSK_RM", "B.HIN_CD", "B.HIN_NM1", "B.SUR", "B.TANKA", "B.KIN"}
 
     Friend cboJoken As New ComboBox With {.Location = New Point(96, 8), .Width = 250}
     Friend txtDenYmdFr As New Ctl_GcColorDate With {.Location = New Point(96, 36), .Size = New Size(110, 22)}
@@ -188,7 +186,7 @@ Public Class FRM_LU03_001
         Next
     End Sub
 
-    ' 合計: キーの名称と数量・金額・粗利
+    ' 合計: キーの名称 (名称の無いキーと総合計の見出しはコード) と数量・金額・粗利
     Private Sub ShowGokei(ByVal PI_dt As DataTable)
         Dim cols As String() = {"KEY1_NM", "KEY2_NM", "KEY3_NM", "SUR", "NORMAL_KIN", "KIHON_KIN", "TARGET_KIN", "ARARI", "ARARI_RITU"}
         Dim labels As String() = {MDL_LU03_001.m_Joken.Key(1), MDL_LU03_001.m_Joken.Key(2), MDL_LU03_001.m_Joken.Key(3), "数量", "金額", "基本料", "合計金額", "粗利", "粗利率"}
@@ -201,6 +199,7 @@ Public Class FRM_LU03_001
             If c >= 3 Then spdList_Sheet1.Columns(c).HorizontalAlignment = CellHorizontalAlignment.Right
             For r As Integer = 0 To PI_dt.Rows.Count - 1
                 Dim v As Object = PI_dt.Rows(r)(cols(c))
+                If c < 3 AndAlso v.ToString.Trim = "" Then v = PI_dt.Rows(r)("KEY" & (c + 1) & "_CD")
                 spdList_Sheet1.Cells(r, c).Value = If(c >= 3 AndAlso c <= 7, Format(v, "#,##0.##"), v)
             Next
         Next
@@ -227,15 +226,15 @@ Public Class FRM_LU03_001
         If strMsg <> "" Then MessageBox.Show(strMsg, C_TITLE, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
     End Sub
 
-    ''' <summary>出力: 条件の見積明細 (出力の列) を一時フォルダの 見積明細表.csv (Shift-JIS) に書く</summary>
+    ''' <summary>出力: 条件の見積明細を出力設定 (FRM_LU03_002) で選んだ列と並びで一時フォルダの 見積明細表.csv (Shift-JIS) に書く</summary>
     Protected Overrides Sub SubF10Syori()
         Dim strMsg As String = ""
         Dim ds As New DataSet
         Try
+            Using frm As New FRM_LU03_002
+                If frm.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            End Using
             ReadJoken()
-            gusrFK12_ColSelect = C_EXPORT_COL.Select(Function(s) New gtypFK12_ColSelect With {.SqlColNm = s}).ToArray()
-            gintFK12_SortCol = {"H.MIT_NO", "", ""}
-            gstrFK12_SortType = {"ASC", "", ""}
             If MDL_LU03_001.GetExportData(ds, strMsg) < 0 Then Exit Sub
             Dim dt As DataTable = ds.Tables(0)
             If dt.Rows.Count = 0 Then

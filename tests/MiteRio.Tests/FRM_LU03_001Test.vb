@@ -23,6 +23,7 @@ Public Class FRM_LU03_001Test
                 "(@p0, 190101, 1, 0, 1, '192', 'P1', 'ハウス', 2, 30000, 60000, 60000, 40000), (@p0, 190101, 1, 1, 1, '192', 'P1', '基本料', 2, 5000, 10000, 10000, 0)," &
                 "(@p0, 190101, 2, 0, 2, '192', 'S1', 'ロープ', 5, 1000, 5000, 5000, 3000), (@p0, 190102, 1, 0, 1, '192', 'S1', 'ロープ', 3, 1000, 3000, 3000, 1800)," &
                 "(@p0, 190103, 1, 0, 1, '192', 'S2', 'コーン', 10, 500, 5000, 5000, 2000)", gstrKaiCd)
+        gusrFK12_ColSelect = {}     ' 出力設定は前回の選択で開くので、初回 (全列、見積No 順) から
         tmr.Start()
     End Sub
 
@@ -72,9 +73,18 @@ Public Class FRM_LU03_001Test
         Using frm = Open()
             frm.chkGokei.Checked = True
             frm.btnF5.PerformClick()
-            Assert.Equal({" |西建設|7|65,000|10,000|75,000|32,000", " |計|7|65,000|10,000|75,000|32,000", "計||7|65,000|10,000|75,000|32,000",
-                          " |中央工務店|3|3,000|0|3,000|1,200", " |計|3|3,000|0|3,000|1,200", "計||3|3,000|0|3,000|1,200", "||10|68,000|10,000|78,000|33,200"},
-                         Lines(frm, 0, 1, 3, 4, 5, 6, 7))
+            ' 名称の無いキー (現場マスタの無い現場、見積No) はコードで、総合計の行は見出しで
+            Assert.Equal({"T019A.|西建設|M1901|7|65,000|10,000|75,000|32,000", "T019A.|計||7|65,000|10,000|75,000|32,000", "計|||7|65,000|10,000|75,000|32,000",
+                          "T019B.|中央工務店|M1902|3|3,000|0|3,000|1,200", "T019B.|計||3|3,000|0|3,000|1,200", "計|||3|3,000|0|3,000|1,200",
+                          "＊" & gstrKaiRyk & "計＊|||10|68,000|10,000|78,000|33,200"},
+                         Lines(frm, 0, 1, 2, 3, 4, 5, 6, 7))
+            ' 見積合計表 (キー 見積No のみ)
+            frm.cboJoken.Text = "見積合計表"
+            frm.btnF7.PerformClick()
+            frm.txtDenYmdFr.Value = New Date(2024, 9, 1)
+            frm.txtDenYmdTo.Value = New Date(2024, 9, 30)
+            frm.btnF5.PerformClick()
+            Assert.Equal({"M1901|75,000", "M1902|3,000", "＊" & gstrKaiRyk & "計＊|78,000"}, Lines(frm, 0, 6))
         End Using
     End Sub
 
@@ -110,11 +120,38 @@ Public Class FRM_LU03_001Test
     Public Sub ExportWritesTheLinesTheModuleBuilds()
         Using frm = Open()
             frm.chkSittyu.Checked = True
-            frm.btnF10.PerformClick()
+            Using New Modal(Sub(f) Modal.CallMethod(f, "OnKeyDown", New KeyEventArgs(Keys.F5)))
+                frm.btnF10.PerformClick()
+            End Using
             Dim lines = IO.File.ReadAllLines(frm.m_strExportFile, Text.Encoding.GetEncoding(932))
             Assert.Equal("MDATA_NO,LINE_NO,MIT_NO,DEN_YMD,TOKSK_CD,TOKSK_RM,HIN_CD,HIN_NM1,SUR,TANKA,KIN", lines(0))
             Assert.Equal({"""190101"",""1"",""M1901""", """190101"",""2"",""M1901""", """190102"",""1"",""M1902""", """190103"",""1"",""M1903"""},
                          lines.Skip(1).Select(Function(l) String.Join(",", l.Split(","c).Take(3))).ToArray())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ExportTakesTheChosenColumnsAndSortKeys()
+        Using frm = Open(), dlg As New Modal(Sub(f)
+                                                 Dim d = CType(f, FRM_LU03_002)
+                                                 For Each chk In d.chkCol : chk.Checked = False : Next
+                                                 Modal.CallMethod(d, "OnKeyDown", New KeyEventArgs(Keys.F5))
+                                                 d.chkCol(2).Checked = True       ' 得意先ｺｰﾄﾞ
+                                                 d.chkCol(8).Checked = True       ' 金額
+                                                 d.cboSortCol(0).SelectedIndex = 3
+                                                 d.cboSortType(0).SelectedIndex = 1
+                                                 d.cboSortCol(1).SelectedIndex = 1    ' 見積No (出力しない列)
+                                                 Modal.CallMethod(d, "OnKeyDown", New KeyEventArgs(Keys.F5))
+                                                 d.cboSortCol(1).SelectedIndex = 9
+                                                 Modal.CallMethod(d, "OnKeyDown", New KeyEventArgs(Keys.F5))
+                                             End Sub)
+            tmr.Stop()      ' メッセージは出た順に dlg で受ける
+            frm.chkSittyu.Checked = True
+            frm.btnF10.PerformClick()
+            ' 得意先ｺｰﾄﾞ 降順、金額 昇順 (同じ金額は見積の順)
+            Assert.Equal({"MDATA_NO,LINE_NO,TOKSK_CD,KIN", """190102"",""1"",""T019B"",""3000""", """190101"",""2"",""T019A"",""5000""", """190103"",""1"",""T019A"",""5000""", """190101"",""1"",""T019A"",""60000"""},
+                         IO.File.ReadAllLines(frm.m_strExportFile, Text.Encoding.GetEncoding(932)))
+            Assert.Equal({"出力する列を選んでください。", "並びは出力する列から、重ならないように選んでください。", frm.m_strExportFile & " に出力しました。"}, dlg.Messages.ToArray())
         End Using
     End Sub
 
