@@ -500,6 +500,12 @@ namespace FarPoint.Win.Spread
             return true;
         }
 
+        /// <summary>The active cell's row was removed: the edit ends as when the user leaves the cell.</summary>
+        internal void ActiveRowRemoved(SheetView s)
+        {
+            if (s == active) LeaveCell?.Invoke(this, new LeaveCellEventArgs());
+        }
+
         void ToggleCheck(int row, int col)
         {
             var s = active;

@@ -199,14 +199,19 @@ Public Class FRM_DR53_001Test
         Assert.Equal({"溶接補修", "塗装"}, lstSeibi.ConvertAll(Function(s) s.HIN_NM))
     End Sub
 
+    ' 明細のボタンは、次の伝票で明細の行が消えると消える
     <Fact>
     Public Sub F6ReturnsToKeyEntry()
         Open()
-        TypeDenNo("014103")
+        TypeDenNoPickFirst("014101")
+        ClickCell(0, 7)
+        Assert.True(Ctl(Of Button)("btnEditor").Visible)
         Key(m_frm, Keys.F6)
         Assert.False(Ctl(Of GroupBox)("grpHd").Visible)
         Assert.False(Ctl(Of Panel)("pnlRireki").Visible)
         Assert.True(Ctl(Of Control)("txtDenNo").Enabled)
+        TypeDenNo("014103")                 ' 明細の無い伝票
+        Assert.False(Ctl(Of Button)("btnEditor").Visible)
     End Sub
 
     <Fact>
