@@ -32,7 +32,7 @@ Public Class FRM_COM01_Preview
         m_PrinterNm = PI_PrinterNm
         Text = PI_DocNm
         Size = New Size(900, 700)
-        StartPosition = FormStartPosition.CenterParent
+        StartPosition = FormStartPosition.Manual
         Dim pnlTop As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 34}
         pnlTop.Controls.AddRange(New Control() {btnPrev, btnNext, lblPage, btnPrint, btnClose})
         Dim pnlPage As New Panel With {.Dock = DockStyle.Fill, .AutoScroll = True, .BackColor = Color.DimGray}
@@ -115,6 +115,15 @@ Public Class FRM_COM01_Preview
     Private Shared Function LocalPath(PI_Path As String) As String
         Return PI_Path.Replace("\"c, IO.Path.DirectorySeparatorChar)
     End Function
+
+    ' 親画面 (無ければ画面) の中央に出し、画面からはみ出す分は画面の内へ寄せる (印刷・閉じるに手が届くように)
+    Protected Overrides Sub OnLoad(e As EventArgs)
+        Dim rcScr As Rectangle = Screen.FromControl(Me).WorkingArea
+        Dim rcOwn As Rectangle = If(Owner Is Nothing, rcScr, Owner.Bounds)
+        Location = New Point(Math.Max(rcScr.Left, Math.Min(rcOwn.Left + (rcOwn.Width - Width) \ 2, rcScr.Right - Width)),
+                             Math.Max(rcScr.Top, Math.Min(rcOwn.Top + (rcOwn.Height - Height) \ 2, rcScr.Bottom - Height)))
+        MyBase.OnLoad(e)
+    End Sub
 
     Protected Overrides Sub OnFormClosed(e As FormClosedEventArgs)
         If picPage.Image IsNot Nothing Then picPage.Image.Dispose()
