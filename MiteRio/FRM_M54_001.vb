@@ -74,6 +74,12 @@ Public Class FRM_M54_001
         spdTnk.Controls.Add(txtTanka)
         AddHandler spdTnk.EnterCell, Sub(s, e) ShowEditor(e.Row, e.Column)
         AddHandler spdTnk.LeaveCell, Sub(s, e) HideEditor()
+        ' 現在セルのままのクリック (EnterCell が来ない) でも入力欄を出す
+        AddHandler spdTnk.MouseUp, Sub(s, e)
+                                       If m_intRow < 0 AndAlso spdTnk.GetCellRectangle(0, 0, sv.ActiveRowIndex, sv.ActiveColumnIndex).Contains(e.Location) Then
+                                           ShowEditor(sv.ActiveRowIndex, sv.ActiveColumnIndex)
+                                       End If
+                                   End Sub
         AddHandler txtTanka.KeyDown, Sub(s, e)
                                          If e.KeyCode <> Keys.Enter Then Return
                                          e.Handled = True

@@ -52,11 +52,15 @@ Public Class FRM_M54_001Test
         End Get
     End Property
 
-    ' 一覧の単価セルに入力する
+    ' 一覧の単価セルをクリックして単価を入れ、Enter で確定する
     Private Sub Input(ByVal PI_Row As Integer, ByVal PI_Col As Integer, ByVal PI_Val As Decimal)
-        GetType(FRM_M54_001).GetMethod("ShowEditor", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, {PI_Row, PI_Col})
+        Dim rc As Drawing.Rectangle = frm.spdTnk.GetCellRectangle(0, 0, PI_Row, PI_Col)
+        Dim e As New MouseEventArgs(MouseButtons.Left, 1, rc.X + 2, rc.Y + 2, 0)
+        GetType(Control).GetMethod("OnMouseDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm.spdTnk, {e})
+        GetType(Control).GetMethod("OnMouseUp", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm.spdTnk, {e})
+        Assert.True(frm.txtTanka.Visible)
         frm.txtTanka.Value = PI_Val
-        GetType(FRM_M54_001).GetMethod("HideEditor", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm, Nothing)
+        GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm.txtTanka, {New KeyEventArgs(Keys.Enter)})
     End Sub
 
     Private Function Prices() As String
@@ -99,6 +103,9 @@ Public Class FRM_M54_001Test
         Input(0, 4, 900D)
         frm.btnF5.PerformClick()
         Assert.Equal("T54M1=900/3 T54M2=280/0", Prices())
+        Input(0, 4, 880D)           ' 読み直しても現在セルのまま: クリックで入力欄が開く
+        frm.btnF5.PerformClick()
+        Assert.Equal("T54M1=880/4 T54M2=280/0", Prices())
     End Sub
 
     <Fact>
