@@ -130,6 +130,11 @@ namespace MiteRio.CS.Tests
             Get<Button>("btnHyoji").PerformClick();
             Assert.Equal(new[] { "T6B:単管", ":" }, Rows());
             Assert.True(Get<Ctl_GcCdBox>("txtHinBnrCd1").ReadOnly);
+            Input(1, 2, "T6C");                                                       // 別の親の下にあるコード
+            Input(1, 3, "単管2");
+            Save();
+            Assert.Empty(msgs);
+            Assert.Equal(new[] { "T6B:単管", "T6C:単管2", ":" }, Rows());
             Get<RadioButton>("radHnBnr3").Checked = true;
             Get<Ctl_GcCdBox>("txtHinBnrCd1").Text = "T6A";
             Get<Button>("btnHyoji").PerformClick();
