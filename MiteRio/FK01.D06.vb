@@ -17,7 +17,7 @@ Partial Public Module FK01
     Public Function FK01_ReadSysUnyo(ByRef PO_ErrMsg As String) As Integer
         Dim strVal As String = "", s1 As String = "", s2 As String = "", s3 As String = ""
         For Each strKey As String In {"KESSAN_MD", "KAISI_YMD", "SYUKKA_URI_YMD", "TAX_LAST_LINE_NO", "ZEI_CD", "HIN_BNR1", "HIN_BNR2", "HIN_BNR3", "INP_TAN_KBN", "USE_SOUKO",
-                                      "KAIKEI_SOFT", "FB_HIKI_NYUKIN_OPTION", "ZEI_KEISAN_TOKSK", "HOSYO_SEQ_KBN_INI", "GENKA_HOU", "TANA_HOU", "KAZEI_URI_CD", "KAZEI_SIR_CD"}
+                                      "KAIKEI_SOFT", "FB_HIKI_NYUKIN_OPTION", "ZEI_KEISAN_TOKSK", "HOSYO_SEQ_KBN_INI", "GENKA_HOU", "TANA_HOU", "KAZEI_URI_CD", "KAZEI_SIR_CD", "TANKA_SYOSU_DISP"}
             Select Case FK01_GetUnyoInfoOne("C15", "", strKey, strVal, PO_ErrMsg, s1, s2, s3)
                 Case 0
                     Select Case strKey
@@ -39,6 +39,7 @@ Partial Public Module FK01
                         Case "KAZEI_SIR_CD" : gunyKAZEI_SIR_CD = strVal.Trim
                         Case "INP_TAN_KBN" : gunyINP_TAN_KBN = CType(CInt(Val(strVal)), FKDef.genmInpTanKbn)
                         Case "USE_SOUKO" : gunyUSE_SOUKO = CType(CInt(Val(strVal)), FKDef.genmKyokaKbn)
+                        Case "TANKA_SYOSU_DISP" : gKetaTANKA_SYOSU_DISP = CInt(Val(strVal))
                     End Select
                 Case 15
                 Case Else
