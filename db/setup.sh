@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Starts the local PostgreSQL and creates the role and database of MiteRio/MiteRio.ini, with the
-# SQL Server stand-in (stubs/SqlServer/tsql.sql), the schema and the start rows.
+# SQL Server stand-in (stubs/SqlServer/tsql.sql), the schema and the start rows. `--fresh` drops the database first.
 set -euo pipefail
 cd "$(dirname "$0")/.."
 ini() { sed -n "/^\[DB\]/,/^\[/p" MiteRio/MiteRio.ini | sed -n "s/^$1=//p" | tr -d '\r'; }
@@ -18,6 +18,7 @@ for i in $(seq 60); do timeout 10 su postgres -c "psql -qAt -c 'select 1'" >/dev
 timeout 10 su postgres -c "psql -qAt -c 'select 1'" >/dev/null || { echo "PostgreSQL does not answer"; tail -20 "$log"; exit 1; }
 su postgres -c "psql -qAt -c \"select 1 from pg_roles where rolname='$user'\"" | grep -q 1 \
     || su postgres -c "psql -q -c \"create role $user login password '$pass'\""
+[ "${1:-}" != --fresh ] || su postgres -c "dropdb --if-exists $db"
 su postgres -c "psql -qAt -c \"select 1 from pg_database where datname='$db'\"" | grep -q 1 \
     || su postgres -c "createdb -O $user $db"
 for f in stubs/SqlServer/tsql.sql db/schema.sql db/data.sql; do
