@@ -131,6 +131,7 @@ Public Class FRM_LU03_001
         Try
             Cursor = Cursors.WaitCursor
             spdList_Sheet1.RowCount = 0
+            spdList_Sheet1.ColumnCount = 0      ' 前回の列 (見出し・書式) を残さない
             ReadJoken()
             If MDL_LU03_001.m_Joken.SyukeiGokei Then
                 MDL_LU03_001.m_frmSyori = New FRM_COM09_001(Me, True, {"集計中"})
@@ -242,10 +243,11 @@ Public Class FRM_LU03_001
                 Exit Sub
             End If
             m_strExportFile = Path.Combine(gstrMyTmpDirNm, C_TITLE & ".csv")
+            ' 先頭の MDATA_NO, LINE_NO は DISTINCT で明細を分けるための列なので書かない
             Using sw As New StreamWriter(m_strExportFile, False, Encoding.GetEncoding(932))
-                sw.WriteLine(String.Join(",", dt.Columns.Cast(Of DataColumn).Select(Function(col) col.ColumnName.ToUpper())))
+                sw.WriteLine(String.Join(",", dt.Columns.Cast(Of DataColumn).Skip(2).Select(Function(col) col.ColumnName.ToUpper())))
                 For Each dr As DataRow In dt.Rows
-                    sw.WriteLine(String.Join(",", dr.ItemArray.Select(Function(v) """" & CStr(If(IsDBNull(v), "", v)).Replace("""", """""") & """")))
+                    sw.WriteLine(String.Join(",", dr.ItemArray.Skip(2).Select(Function(v) """" & CStr(If(IsDBNull(v), "", v)).Replace("""", """""") & """")))
                 Next
             End Using
             strMsg = m_strExportFile & " に出力しました。"

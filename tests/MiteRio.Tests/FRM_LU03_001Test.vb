@@ -85,6 +85,14 @@ Public Class FRM_LU03_001Test
             frm.txtDenYmdTo.Value = New Date(2024, 9, 30)
             frm.btnF5.PerformClick()
             Assert.Equal({"M1901|75,000", "M1902|3,000", "＊" & gstrKaiRyk & "計＊|78,000"}, Lines(frm, 0, 6))
+            ' 続けて明細の表示: 品名 (列 6) は合計表の右寄せを引き継がない
+            frm.cboJoken.Text = "得意先別見積明細表"
+            frm.btnF7.PerformClick()
+            frm.txtDenYmdFr.Value = New Date(2024, 9, 1)
+            frm.txtDenYmdTo.Value = New Date(2024, 9, 30)
+            frm.btnF5.PerformClick()
+            Assert.Equal("品名", frm.spdList_Sheet1.Columns(6).Label)
+            Assert.Equal(FarPoint.Win.Spread.CellHorizontalAlignment.General, frm.spdList_Sheet1.Columns(6).HorizontalAlignment)
         End Using
     End Sub
 
@@ -124,9 +132,9 @@ Public Class FRM_LU03_001Test
                 frm.btnF10.PerformClick()
             End Using
             Dim lines = IO.File.ReadAllLines(frm.m_strExportFile, Text.Encoding.GetEncoding(932))
-            Assert.Equal("MDATA_NO,LINE_NO,MIT_NO,DEN_YMD,TOKSK_CD,TOKSK_RM,HIN_CD,HIN_NM1,SUR,TANKA,KIN", lines(0))
-            Assert.Equal({"""190101"",""1"",""M1901""", """190101"",""2"",""M1901""", """190102"",""1"",""M1902""", """190103"",""1"",""M1903"""},
-                         lines.Skip(1).Select(Function(l) String.Join(",", l.Split(","c).Take(3))).ToArray())
+            Assert.Equal("MIT_NO,DEN_YMD,TOKSK_CD,TOKSK_RM,HIN_CD,HIN_NM1,SUR,TANKA,KIN", lines(0))
+            Assert.Equal({"""M1901"",""ハウス""", """M1901"",""ロープ""", """M1902"",""ロープ""", """M1903"",""コーン"""},
+                         lines.Skip(1).Select(Function(l) l.Split(","c)(0) & "," & l.Split(","c)(5)).ToArray())
         End Using
     End Sub
 
@@ -149,7 +157,7 @@ Public Class FRM_LU03_001Test
             frm.chkSittyu.Checked = True
             frm.btnF10.PerformClick()
             ' 得意先ｺｰﾄﾞ 降順、金額 昇順 (同じ金額は見積の順)
-            Assert.Equal({"MDATA_NO,LINE_NO,TOKSK_CD,KIN", """190102"",""1"",""T019B"",""3000""", """190101"",""2"",""T019A"",""5000""", """190103"",""1"",""T019A"",""5000""", """190101"",""1"",""T019A"",""60000"""},
+            Assert.Equal({"TOKSK_CD,KIN", """T019B"",""3000""", """T019A"",""5000""", """T019A"",""5000""", """T019A"",""60000"""},
                          IO.File.ReadAllLines(frm.m_strExportFile, Text.Encoding.GetEncoding(932)))
             Assert.Equal({"出力する列を選んでください。", "並びは出力する列から、重ならないように選んでください。", frm.m_strExportFile & " に出力しました。"}, dlg.Messages.ToArray())
         End Using
