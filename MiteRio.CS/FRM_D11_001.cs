@@ -414,6 +414,8 @@ namespace MiteRio
             bool L_Edit = PI_Mode == MyMode.Add_2 || (PI_Mode == MyMode.Edit_2 && m_Kengen.Edit);
             pnlKey.Enabled = L_Key;
             pnlHd.Enabled = L_Edit;
+            //受注伝票で変更不可にした配達日付・配達時間は、伝票を替えるときに戻す
+            if (L_Key) txtHaitYmd.Enabled = txtHaitTime.Enabled = true;
             for (int c = 0; c < spdMeisai_Sheet1.ColumnCount; c++) spdMeisai_Sheet1.Columns[c].Locked = !(L_Edit && m_GamenKyoka.EditValue);
             txtDenNo.Enabled = PI_Mode != MyMode.Add_1;
             btnF6.Enabled = L_Data;

@@ -115,6 +115,8 @@ namespace MiteRio
             spdMaster.EnterCell += (s, e) => ShowEditor(e.Row, e.Column);
             spdMaster.LeaveCell += (s, e) => HideEditor(false);
             spdMaster.MouseUp += (s, e) => CheckCellClicked();
+            // 現在セルのままのクリック (EnterCell が来ない) でも入力欄を出す
+            spdMaster.MouseUp += (s, e) => { if (m_curEditor == null && spdMaster.GetCellRectangle(0, 0, m_sht.ActiveRowIndex, m_sht.ActiveColumnIndex).Contains(e.Location)) ShowEditor(m_sht.ActiveRowIndex, m_sht.ActiveColumnIndex); };
             spdMaster.KeyUp += (s, e) => { if (e.KeyCode == Keys.Space) CheckCellClicked(); };
             bgWorkerKousin = new BackgroundWorker();
             bgWorkerKousin.DoWork += bgWorkerKousin_DoWork;

@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
 using System.Drawing;
+using System.Linq;
 using System.Windows.Forms;
 using FarPoint.Win.Spread;
 using FarPoint.Win.Spread.CellType;
@@ -370,7 +371,9 @@ namespace MiteRio
                     else ctl.Text = s;
                 }
                 txtCd.ReadOnly = sv.Cells[PI_Row, 105].Text != "";
-                SubChangeMode(Convert.ToString(sv.Cells[PI_Row, 0].Value) == "1" ? (txtCd.ReadOnly ? MyMode.KobetuEditChanged : MyMode.KobetuAdd) : MyMode.KobetuEdit);
+                // 変更のない行でも、ほかに追加・変更した行があれば「変更あり」のまま (F5 で登録できる)
+                SubChangeMode(Convert.ToString(sv.Cells[PI_Row, 0].Value) == "1" ? (txtCd.ReadOnly ? MyMode.KobetuEditChanged : MyMode.KobetuAdd)
+                    : Enumerable.Range(0, sv.RowCount).Any(r => Convert.ToString(sv.Cells[r, 0].Value) == "1") ? MyMode.KobetuEditChanged : MyMode.KobetuEdit);
             }
             finally
             {

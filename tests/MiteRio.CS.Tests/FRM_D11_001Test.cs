@@ -32,7 +32,7 @@ namespace MiteRio.CS.Tests
 
         public void Dispose()
         {
-            Db.Exec("DELETE FROM D12_URI_BD WHERE DATA_NO = 11901; DELETE FROM D11_URI_HD WHERE DATA_NO = 11901; DELETE FROM M32_TOKSK WHERE TOKSK_CD LIKE '011T%'; " +
+            Db.Exec("DELETE FROM D12_URI_BD WHERE DATA_NO = 11901; DELETE FROM D11_URI_HD WHERE DATA_NO IN (11901, 11902); DELETE FROM M32_TOKSK WHERE TOKSK_CD LIKE '011T%'; " +
                     "DELETE FROM M30_KENGEN WHERE PG_ID = 'D11'");
             FK01.gstrKidoMode = FK01.gstrKidoDataNo = "";
         }
@@ -83,6 +83,23 @@ namespace MiteRio.CS.Tests
                     Assert.Equal("", Get<Control>(frm, name).Text);
                 Assert.Null(Get<Ctl_GcColorNum>(frm, "txtZeiSum").Value);
                 Assert.Equal(0, sht.RowCount);
+            }
+        }
+
+        [Fact]
+        public void SlipWithoutOrderAfterAnOrderSlipHasDeliveryDateAndTimeEditable()
+        {
+            Db.Exec("INSERT INTO D11_URI_HD (KAISYA_CD, DATA_NO, DEN_NO, JDATA_NO, DEN_YMD, SIME_YMD, SEQSK_CD, TOKSK_CD, TOKSK_NM1, TAX_PROC_FL, GENKAKE_FL, KEIJO_FL) " +
+                    "VALUES (@p0, 11902, 11902, 11902, '20240510', '20240520', '011T1', '011T1', '旧得意先', 1, 1, 1)", kai);
+            using (var frm = Open())
+            {
+                frm.btnF8.PerformClick();
+                EnterDenNo(frm, "11902");                                 //受注から作った伝票: 配達日・配達時間は変更不可
+                Assert.False(Get<Control>(frm, "txtHaitYmd").Enabled);
+                frm.btnF8.PerformClick();
+                EnterDenNo(frm, "11901");                                 //受注のない伝票
+                Assert.True(Get<Control>(frm, "txtHaitYmd").Enabled);
+                Assert.True(Get<Control>(frm, "txtHaitTime").Enabled);
             }
         }
 

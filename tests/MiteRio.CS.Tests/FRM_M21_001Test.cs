@@ -73,6 +73,18 @@ namespace MiteRio.CS.Tests
             Get<Control>("m_curEditor").Text = text;
             Call("HideEditor", false);
         }
+        void ClickCell(int r, int c)
+        {
+            var rc = Get<FpSpread>("spdMaster").GetCellRectangle(0, 0, r, c);
+            var e = new MouseEventArgs(MouseButtons.Left, 1, rc.X + 2, rc.Y + 2, 0);
+            foreach (var on in new[] { "OnMouseDown", "OnMouseUp" }) typeof(Control).GetMethod(on, F).Invoke(Get<FpSpread>("spdMaster"), new object[] { e });
+            Application.DoEvents();
+        }
+        void TypeEnter(string editor, string text)
+        {
+            Get<Control>(editor).Text = text;
+            typeof(Control).GetMethod("OnKeyDown", F).Invoke(Get<Control>(editor), new object[] { new KeyEventArgs(Keys.Enter) });
+        }
         void Save()
         {
             frm.btnF5.PerformClick();
@@ -148,6 +160,25 @@ namespace MiteRio.CS.Tests
             var ds = new System.Data.DataSet();
             FK01.gcnnMain.ExecuteAdapter("SELECT HIN_BNR_KBN, HIN_BNR_CD1, HIN_BNR_CD2 FROM M51_HIN_BNR WHERE HIN_BNR_CD = 'T6E'", ref ds, "");
             Assert.Equal(new object[] { "3", "T6A", "T6B" }, ds.Tables[0].Rows[0].ItemArray);
+        }
+
+        [Fact]
+        public void CodeTypedAfterClickingTheActiveBlankCellOfAnEmptyListIsSaved()
+        {
+            Get<RadioButton>("radHnBnr3").Checked = true;
+            Get<Ctl_GcCdBox>("txtHinBnrCd1").Text = "T6A";
+            Get<Ctl_GcCdBox>("txtHinBnrCd2").Text = "T6C";                           // 商品分類3のない商品分類2
+            Get<Button>("btnHyoji").PerformClick();
+            Assert.Equal(new[] { ":" }, Rows());
+            ClickCell(0, 2);                                                          // 現在セルの空行のコード
+            Assert.True(Get<Control>("txtItiranCd").Visible);
+            TypeEnter("txtItiranCd", "T6F");
+            TypeEnter("txtItiranNm", "5m");
+            Save();
+            Assert.Empty(msgs);
+            var ds = new System.Data.DataSet();
+            FK01.gcnnMain.ExecuteAdapter("SELECT HIN_BNR_NM, HIN_BNR_CD1, HIN_BNR_CD2 FROM M51_HIN_BNR WHERE HIN_BNR_KBN = '3' AND HIN_BNR_CD = 'T6F'", ref ds, "");
+            Assert.Equal(new object[] { "5m", "T6A", "T6C" }, ds.Tables[0].Rows[0].ItemArray);
         }
 
         [Fact]

@@ -162,6 +162,23 @@ namespace MiteRio.CS.Tests
         }
 
         [Fact]
+        public void ChangedRowStaysToSaveAfterClickingAnUnchangedRow()
+        {
+            Db.Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM, HIN_BNR_CD1, JIGYOU_CD, TRK_YMD, MNT_YMD) " +
+                    "VALUES (@p0, 'T21B', 'クランプ', 'T21', 'T5', '2026/12/01 09:00:00', '2026/12/01 09:00:00')", FK01.gstrKaiCd);
+            frm.btnF10.PerformClick();
+            Get<Ctl_GcColorText>("txtRm").Text = "単管改";                           // T21A の略名を変える
+            ClickCell(1, 3);                                                         // 変更のない T21B の行
+            Assert.Equal("クランプ", Get<Ctl_GcColorText>("txtNm1").Text);
+            Assert.Equal("変更あり", Get<Label>("lblMode").Text);
+            frm.btnF5.PerformClick();
+            Assert.Empty(msgs);
+            var ds = new DataSet();
+            FK01.gcnnMain.ExecuteAdapter("SELECT HIN_RM FROM M52_HIN WHERE HIN_CD = 'T21A'", ref ds, "");
+            Assert.Equal("単管改", ds.Tables[0].Rows[0][0]);
+        }
+
+        [Fact]
         public void DeletesTickedProductWithChangeCounterCheck()
         {
             Db.Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_NM, HIN_BNR_CD1, JIGYOU_CD, TRK_YMD, MNT_YMD) " +
