@@ -5,6 +5,7 @@ using System;
 using System.Collections.ObjectModel;
 using System.ComponentModel;
 using System.Drawing;
+using System.Reflection;
 using System.Text;
 using System.Windows.Forms;
 
@@ -187,9 +188,10 @@ namespace GrapeCity.Win.Editors
             string ok = Accept(ins, pre + suf);
             if (ok != ins)
             {
+                // a key refused whole leaves the text and the selection it replaced as they were
                 quiet = true;
-                try { Box.Text = pre + ok + suf; } finally { quiet = false; }
-                Box.SelectionStart = p + ok.Length;
+                try { Box.Text = ok == "" ? old : pre + ok + suf; } finally { quiet = false; }
+                if (ok == "") Box.Select(p, old.Length - p - s); else Box.SelectionStart = p + ok.Length;
             }
             last = Box.Text;
             if (last == old) return;
@@ -279,6 +281,9 @@ namespace GrapeCity.Win.Editors
             popup.Closed += (s, a) =>
             {
                 popup = null;
+                // Mono: Close() leaves the closed drop-down as the keyboard capture (only Dismiss releases it),
+                // so the keys typed afterwards went to the hidden list
+                typeof(ToolStrip).GetProperty("KeyboardActive", BindingFlags.Instance | BindingFlags.NonPublic)?.SetValue(s, false);
                 if (IsDisposed) return;
                 Box.Focus();
                 ShowValue();
