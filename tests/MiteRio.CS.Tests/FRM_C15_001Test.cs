@@ -103,18 +103,7 @@ namespace MiteRio.CS.Tests
             Db.Exec("INSERT INTO C15_UNYO (KAISYA_CD, PG_ID, TAN_CD, UNYO_KEY, KEY_NM, UNYO_VAL, BIKOU_1) VALUES (@p0, 'C15', '', 'KAISI_YMD', '運用開始日', '2024/04/01', '運用を始めた日'), " +
                     "(@p0, 'C15', '', 'BUGYO_I_KETA_KMK_CD', '', '4', '')", FK01.gstrKaiCd);
             var msgs = new List<string>();
-            var tMsg = typeof(Form).Assembly.GetType("System.Windows.Forms.MessageBox+MessageBoxForm");
-            var tmr = new System.Windows.Forms.Timer { Interval = 50 };
-            tmr.Tick += (s, e) =>
-            {
-                foreach (Form f in new List<Form>(Application.OpenForms.Cast()))
-                    if (f.GetType() == tMsg)
-                    {
-                        msgs.Add((string)tMsg.GetField("msgbox_text", BindingFlags.Instance | BindingFlags.NonPublic).GetValue(f));
-                        f.DialogResult = DialogResult.OK;
-                    }
-            };
-            tmr.Start();
+            var tmr = AnswerMessages(msgs);
             var frm = (FRM_COM01_001)Activator.CreateInstance(StartUp.FindForm("C15"));
             try
             {
@@ -128,10 +117,7 @@ namespace MiteRio.CS.Tests
                 Assert.Equal(4m, Field<Ctl_GcColorNum>(frm, "txtBUGYO_I_KETA_KMK_CD").Value);
                 Field<RadioButton>(frm, "RadioButton1").PerformClick();
                 // 消費税行の行No の設定値をクリックすると数値の入力欄が重なる。入れて F5
-                var spd = Field<FpSpread>(frm, "spdMain");
-                Rectangle rc = spd.GetCellRectangle(0, 0, 10, 3);
-                typeof(Control).GetMethod("OnMouseDown", BindingFlags.Instance | BindingFlags.NonPublic)
-                    .Invoke(spd, new object[] { new MouseEventArgs(MouseButtons.Left, 1, rc.X + 5, rc.Y + 5, 0) });
+                ClickCell(Field<FpSpread>(frm, "spdMain"), 10, 3);
                 Assert.Same(Field<Control>(frm, "txtItiranNum"), Field<Control>(frm, "m_curEditor"));
                 Field<Control>(frm, "txtItiranNum").Text = "50";
                 typeof(Control).GetMethod("OnKeyDown", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(frm, new object[] { new KeyEventArgs(Keys.F5) });
