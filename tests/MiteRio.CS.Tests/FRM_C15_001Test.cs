@@ -32,14 +32,6 @@ namespace MiteRio.CS.Tests
             Application.DoEvents();
         }
 
-        // 一覧のセルをクリックする
-        static void ClickCell(FpSpread spd, int PI_Row, int PI_Col)
-        {
-            Rectangle rc = spd.GetCellRectangle(0, 0, PI_Row, PI_Col);
-            typeof(Control).GetMethod("OnMouseDown", BindingFlags.Instance | BindingFlags.NonPublic)
-                .Invoke(spd, new object[] { new MouseEventArgs(MouseButtons.Left, 1, rc.X + 5, rc.Y + 5, 0) });
-        }
-
         // 開いたメッセージボックスの本文を残して閉じる
         static System.Windows.Forms.Timer AnswerMessages(List<string> PO_Msgs)
         {
@@ -117,7 +109,7 @@ namespace MiteRio.CS.Tests
                 Assert.Equal(4m, Field<Ctl_GcColorNum>(frm, "txtBUGYO_I_KETA_KMK_CD").Value);
                 Field<RadioButton>(frm, "RadioButton1").PerformClick();
                 // 消費税行の行No の設定値をクリックすると数値の入力欄が重なる。入れて F5
-                ClickCell(Field<FpSpread>(frm, "spdMain"), 10, 3);
+                Spread.ClickCell(Field<FpSpread>(frm, "spdMain"), 10, 3);
                 Assert.Same(Field<Control>(frm, "txtItiranNum"), Field<Control>(frm, "m_curEditor"));
                 Field<Control>(frm, "txtItiranNum").Text = "50";
                 typeof(Control).GetMethod("OnKeyDown", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(frm, new object[] { new KeyEventArgs(Keys.F5) });
@@ -153,7 +145,7 @@ namespace MiteRio.CS.Tests
                 frm.Show();
                 Wait(frm);
                 // 消費税行の行No の設定値をクリック (999 が選ばれる)、数値の欄が受け付けない x を打って Enter、F5
-                ClickCell(Field<FpSpread>(frm, "spdMain"), 10, 3);
+                Spread.ClickCell(Field<FpSpread>(frm, "spdMain"), 10, 3);
                 var txt = Field<Control>(frm, "txtItiranNum");
                 TypeChar('x');
                 Application.DoEvents();
@@ -199,7 +191,7 @@ namespace MiteRio.CS.Tests
                     switch (step++)
                     {
                         case 0:     // 得意先税計算の設定値をクリックし、▼で一覧を開く
-                            ClickCell(spd, 8, 3);
+                            Spread.ClickCell(spd, 8, 3);
                             foreach (Control c in cbo.Controls)
                                 if (!(c is TextBox)) typeof(Control).GetMethod("OnClick", flags).Invoke(c, new object[] { EventArgs.Empty });
                             break;
@@ -212,7 +204,7 @@ namespace MiteRio.CS.Tests
                             typeof(Control).GetMethod("OnMouseClick", flags).Invoke(lst, new object[] { me });
                             break;
                         case 2:     // 消費税行の行No の設定値をクリックして 5 を打つ
-                            ClickCell(spd, 10, 3);
+                            Spread.ClickCell(spd, 10, 3);
                             TypeChar('5');
                             break;
                         default:

@@ -73,13 +73,6 @@ namespace MiteRio.CS.Tests
             Get<Control>("m_curEditor").Text = text;
             Call("HideEditor", false);
         }
-        void ClickCell(int r, int c)
-        {
-            var rc = Get<FpSpread>("spdMaster").GetCellRectangle(0, 0, r, c);
-            var e = new MouseEventArgs(MouseButtons.Left, 1, rc.X + 2, rc.Y + 2, 0);
-            foreach (var on in new[] { "OnMouseDown", "OnMouseUp" }) typeof(Control).GetMethod(on, F).Invoke(Get<FpSpread>("spdMaster"), new object[] { e });
-            Application.DoEvents();
-        }
         void TypeEnter(string editor, string text)
         {
             Get<Control>(editor).Text = text;
@@ -170,7 +163,7 @@ namespace MiteRio.CS.Tests
             Get<Ctl_GcCdBox>("txtHinBnrCd2").Text = "T6C";                           // 商品分類3のない商品分類2
             Get<Button>("btnHyoji").PerformClick();
             Assert.Equal(new[] { ":" }, Rows());
-            ClickCell(0, 2);                                                          // 現在セルの空行のコード
+            Spread.ClickCell(Get<FpSpread>("spdMaster"), 0, 2);    // 現在セルの空行のコード
             Assert.True(Get<Control>("txtItiranCd").Visible);
             TypeEnter("txtItiranCd", "T6F");
             TypeEnter("txtItiranNm", "5m");

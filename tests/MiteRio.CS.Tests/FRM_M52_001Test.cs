@@ -65,13 +65,6 @@ namespace MiteRio.CS.Tests
             typeof(Control).GetMethod(on, F).Invoke(Get<FpSpread>("spdMaster"), new object[] { e });
             Application.DoEvents();
         }
-        void ClickCell(int r, int c)
-        {
-            var rc = Get<FpSpread>("spdMaster").GetCellRectangle(0, 0, r, c);
-            var e = new MouseEventArgs(MouseButtons.Left, 1, rc.X + 2, rc.Y + 2, 0);
-            Spd("OnMouseDown", e);
-            Spd("OnMouseUp", e);
-        }
 
         [Fact]
         public void ListsProducts()
@@ -168,7 +161,7 @@ namespace MiteRio.CS.Tests
                     "VALUES (@p0, 'T21B', 'クランプ', 'T21', 'T5', '2026/12/01 09:00:00', '2026/12/01 09:00:00')", FK01.gstrKaiCd);
             frm.btnF10.PerformClick();
             Get<Ctl_GcColorText>("txtRm").Text = "単管改";                           // T21A の略名を変える
-            ClickCell(1, 3);                                                         // 変更のない T21B の行
+            Spread.ClickCell(Get<FpSpread>("spdMaster"), 1, 3);    // 変更のない T21B の行
             Assert.Equal("クランプ", Get<Ctl_GcColorText>("txtNm1").Text);
             Assert.Equal("変更あり", Get<Label>("lblMode").Text);
             frm.btnF5.PerformClick();
@@ -187,13 +180,13 @@ namespace MiteRio.CS.Tests
             Sht.SetActiveCell(0, 61);
             Spd("OnKeyDown", new KeyEventArgs(Keys.Space));                          // 削除のほかのチェックは一覧で変えられない
             Assert.False((bool)Sht.Cells[0, 61].Value);
-            ClickCell(1, 2);                                                         // T21B の削除にチェック
+            Spread.ClickCell(Get<FpSpread>("spdMaster"), 1, 2);    // T21B の削除にチェック
             Assert.True((bool)Sht.Cells[1, 2].Value);
             Db.Exec("UPDATE M52_HIN SET CNTER = CNTER + 1 WHERE HIN_CD = 'T21B'");   // 読んだ後に他の端末が更新
             frm.btnF5.PerformClick();
             Assert.StartsWith("他の端末または他の処理から更新処理が行われています。", Assert.Single(msgs));
             frm.btnF10.PerformClick();
-            ClickCell(1, 2);
+            Spread.ClickCell(Get<FpSpread>("spdMaster"), 1, 2);
             frm.btnF5.PerformClick();
             Assert.Single(msgs);
             Assert.Equal(1, Sht.RowCount);
