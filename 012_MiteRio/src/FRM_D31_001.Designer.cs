@@ -543,7 +543,7 @@ namespace MiteRio
 						//伝票外税
 						lblZeiSum_Title.Text = "外税計";
 						lblZeiSum_Title.Visible = true;
-						tmp_74.ReadOnly = true;
+						tmp_74.ReadOnly = false;
 						tmp_74.SideButtons[0].Enabled = true;
 						tmp_74.Visible = true;
 						break;

@@ -97,6 +97,7 @@ namespace MiteRio.CS.Tests
                 Assert.Equal("足場板", sht.Cells[0, (int)FRM_D31_001.e_iRow.iSHOMEI].Value);
                 Assert.Equal(2500m, sht.Cells[1, (int)FRM_D31_001.e_iRow.iKINGAKU].Value);
                 Assert.Equal("5,500", Get<Label>(frm, "lblGokeiKin").Text);
+                Assert.False(Get<Ctl_GcColorNum>(frm, "txtZeiSum").ReadOnly);      //伝票外税: 外税計は訂正できる
             }
         }
 
