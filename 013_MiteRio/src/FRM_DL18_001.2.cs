@@ -866,7 +866,7 @@ namespace MiteRio
 
 							// With tax processing flag 2, the tax is shown in parentheses as text.
 							// Otherwise it is written as a number with a thousands format.
-							if (Conversions.ToInteger(m_drSeqsk["TAX_PROC_FL"]) == 2)
+							if (Conversions.ToInteger(PI_dr[i]["TAX_PROC_FL"]) == 2)
 							{
 								XlsxReport1.Cell("**消費税",0, cy).Value = "(" + Com06.ToCurrency(PI_dr[i]["IKKATUZEI"]) + ")";
 							}

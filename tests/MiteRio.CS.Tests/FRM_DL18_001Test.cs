@@ -128,12 +128,14 @@ namespace MiteRio.CS.Tests
         [Fact]
         public void PaymentGroupGetsASummaryPageBeforeItsInvoices()
         {
+            Db.Exec("UPDATE M32_TOKSK SET TAX_PROC_FL = 2 WHERE KAISYA_CD = @p0 AND TOKSK_CD = 'T013B'", FK01.gstrKaiCd);
             using (var frm = Issue(f => f.chkGokeiSeiqsyo.Checked = true, "T013A", "T013B", "T013C"))
             {
                 var pages = Pages(frm);
                 Assert.Equal(new[] { "合計請求書_1", "請求書_2", "請求明細_3", "請求書_4", "請求明細_5", "請求書_6", "請求明細_7" }, pages.Select(p => p.Sheet).ToArray());
                 Assert.Equal(new[] { "T013A", "T013B" }, new[] { pages[0].Cells["A6"], pages[0].Cells["A7"] });
                 Assert.Equal("11,080", pages[0].Cells["I6"]);
+                Assert.Equal(new[] { "1,080", "(200)" }, new[] { pages[0].Cells["H6"], pages[0].Cells["H7"] });   // 消費税: 伝票内税の請求先だけ括弧
                 Assert.Equal("T013C", pages[5].Cells["B5"]);
             }
         }
