@@ -39,7 +39,7 @@ namespace MiteRio
             for (int i = 1; i <= 3; i++)
             {
                 cboKey[i] = new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList, Location = new Point(96 + (i - 1) * 130, 36), Width = 120 };
-                // キー 1 に空白は出さない (MDL_LU01_001.GetData の ORDER BY はキー 1 があるものとして書く)
+                // キー 1 に空白は出さない
                 cboKey[i].Items.AddRange(C_KEYS.Skip(i == 1 ? 1 : 0).Cast<object>().ToArray());
                 pnl.Controls.Add(cboKey[i]);
             }

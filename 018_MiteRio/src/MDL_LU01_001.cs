@@ -86,14 +86,15 @@ namespace MiteRio
                             Mdl.m_Joken.Hyoji_1.RemoveAt(hynIdx);
                             Mdl.m_Joken.Hyoji_2.Clear();
                         }
-                        else if (Strings.StrComp(Mdl.m_Joken.Hyoji_1[hynIdx].JpnNm, "", CompareMethod.Binary) != 0 | Strings.StrComp(Mdl.m_Joken.Hyoji_2[hynIdx].JpnNm, "", CompareMethod.Binary) != 0)
+                        else if (Strings.StrComp(Mdl.m_Joken.Hyoji_1[hynIdx].JpnNm, "", CompareMethod.Binary) != 0 | (hynIdx < Mdl.m_Joken.Hyoji_2.Count && Strings.StrComp(Mdl.m_Joken.Hyoji_2[hynIdx].JpnNm, "", CompareMethod.Binary) != 0))
                         {
                             break;
                         }
                         else
                         {
                             Mdl.m_Joken.Hyoji_1.RemoveAt(hynIdx);
-                            Mdl.m_Joken.Hyoji_2.RemoveAt(hynIdx);
+                            if (hynIdx < Mdl.m_Joken.Hyoji_2.Count)
+                                Mdl.m_Joken.Hyoji_2.RemoveAt(hynIdx);
                         }
                     }
                 }
@@ -156,7 +157,7 @@ namespace MiteRio
                     // 2 takes the stored amount as it is.
                     if (Mdl.m_Joken.ZeiSyutuHou == FKDef.genmZeiSansyutu.Gyou)
                     {
-                        sbSQL.AppendLine(" (B.ZEIOFF + B.ZEI) AS KIN, ");
+                        sbSQL.AppendLine("CASE H.TAX_PROC_FL WHEN 2 THEN B.KIN ELSE (B.ZEIOFF + B.ZEI) END AS KIN, ");
                         sbSQL.AppendLine("CASE H.TAX_PROC_FL WHEN 2 THEN B.KIHON_KIN ELSE (B.KIHON_ZEIOFF+B.KIHON_ZEI) END AS KIHON_KIN,");
                     }
                     else
@@ -249,6 +250,7 @@ namespace MiteRio
                 // ColNm_Key and ColNm_KeyRm give the result columns the printout uses for grouping
                 // and for captions.
                 int ki = 1;
+                bool hasKey = false;
                 do
                 {
                     // An empty key clears the column names for that position. ColNm_KeyIsDate is
@@ -262,8 +264,9 @@ namespace MiteRio
                     else
                     {
                         // info:指定無しじゃなかったら","を付けとく
-                        if (ki != 1)
+                        if (hasKey)
                             sbSQL.Append(", ");
+                        hasKey = true;
 
                         // A key text that matches no case adds nothing to ORDER BY but still
                         // leaves the comma written above, and the old column names stay as they
@@ -280,7 +283,7 @@ namespace MiteRio
 
                             case "現場":
                                 {
-                                    sbSQL.Append("H.GENBA_CD ASC ");
+                                    sbSQL.Append("H.TOKSK_CD ASC , H.GENBA_CD ASC ");
                                     Mdl.m_Joken.ColNm_Key[ki] = "TOKSK_GENBA_CD";
                                     Mdl.m_Joken.ColNm_KeyRm[ki] = "GENBA_RM";
                                     break;
@@ -513,10 +516,9 @@ namespace MiteRio
                 }
                 while (ki <= 3);
                 // Always appended after the chosen keys so rows with equal key values keep a
-                // stable order by slip and line. The leading comma assumes key 1 was set; if
-                // Key[1] is empty and a later key is not, the later key is written without a
-                // comma, and if no key is set at all the clause starts "ORDER BY ,".
-                sbSQL.AppendLine(", H.DATA_NO ASC, B.LINE_NO ASC ");
+                // stable order by slip and line. The leading comma is written only when a key
+                // was appended before.
+                sbSQL.AppendLine((hasKey ? ", " : "") + "H.DATA_NO ASC, B.LINE_NO ASC ");
 
                 // SQL実行
                 if (FK01.gcnnMain.ExecuteAdapter(sbSQL.ToString(), ref PO_ds, "") < 0)

@@ -81,6 +81,8 @@ namespace MiteRio.CS.Tests
                 f.cboKey[1].SelectedItem = "売上日";
                 f.cboKey[2].SelectedItem = "";
             }).ToArray());
+            // 現場は得意先ごと (同じ現場ｺｰﾄﾞの得意先が交ざらない)
+            Assert.Equal(new[] { "得意先ｺｰﾄﾞ", "T018A", "T018A", "T018A", "T018B" }, List("得意先ｺｰﾄﾞ", f => f.cboKey[1].SelectedItem = "現場").ToArray());
             Assert.Empty(msgs);
         }
 
