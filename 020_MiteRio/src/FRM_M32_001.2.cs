@@ -428,7 +428,7 @@ namespace MiteRio
                             // Collects the accounting sub-code of each new row, together with its
                             // row index. The later sub-code checks then compare rows against each
                             // other.
-                            if (MDL_M32_Main.m_canUseYayoi || MDL_M32_Main.m_canUseBugyo_i)
+                            if (MDL_M32_Main.m_canUseYayoi || MDL_M32_Main.m_canUseBugyo_i || MDL_M32_Main.m_canUseDaijin)
                             {
                                 hjoCheck typhjo = new hjoCheck();
                                 if (MDL_M32_Main.m_canUseYayoi)
@@ -512,7 +512,7 @@ namespace MiteRio
 
                                 // Same sub-code collection as for new rows, so changed rows are
                                 // included in the cross-row sub-code checks.
-                                if (MDL_M32_Main.m_canUseYayoi || MDL_M32_Main.m_canUseBugyo_i)
+                                if (MDL_M32_Main.m_canUseYayoi || MDL_M32_Main.m_canUseBugyo_i || MDL_M32_Main.m_canUseDaijin)
                                 {
                                     hjoCheck typhjo = new hjoCheck();
                                     if (MDL_M32_Main.m_canUseYayoi)

@@ -284,6 +284,26 @@ namespace MiteRio.CS.Tests
             Assert.StartsWith("他の端末または他の処理から更新処理が行われています。", msgs[0]);
             Assert.Equal("北野工務店", DbVal("T20B", "NM1"));
         }
+
+        [Fact]
+        public void ListRejectsOneDaijinSubCodeOnTwoNewRows()
+        {
+            ShowList("T20");
+            MDL_M32_Main.m_canUseDaijin = true;                                         // 会計連動: 大臣
+            foreach (var cd in new[] { "T20N", "T20M" })
+            {
+                int r = Sht.RowCount - 1;
+                Input(r, 2, cd);
+                Input(r, 3, "新規商事");
+                Input(r, 21, "T20");
+                Input(r, 34, "T20");
+                Sht.Cells[r, 59].Text = "D1";
+            }
+            frm.btnF5.PerformClick();
+            Wait();
+            Assert.Equal(new[] { "大臣補助「D1」は他の得意先「T20N」で既に使用されています" }, msgs);
+            Assert.Null(DbVal("T20M", "CD"));
+        }
     }
 
     static class FormsExt
