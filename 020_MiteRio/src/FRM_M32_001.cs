@@ -137,6 +137,7 @@ namespace MiteRio
 					// goes straight into MDL_M32_Main.m_clsToksk.m_Joken, which GetToksk then
 					// reads. Initialize clears the previous search first, so filters left unset
 					// here do not carry over.
+					this.Invoke((MethodInvoker)delegate {
 					ref CLS_M32_Toksk.gtypSearch clsTokskJoken = ref MDL_M32_Main.m_clsToksk.m_Joken;
 					clsTokskJoken.Initialize();
 					
@@ -206,6 +207,7 @@ namespace MiteRio
 							clsTokskJoken.Nm_Like = txtJoken.Text;
 						}
 					}
+					});
 					
 
 					//得意先情報を一括取得
