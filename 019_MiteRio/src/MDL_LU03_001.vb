@@ -274,7 +274,7 @@ Module MDL_LU03_001
                                 m_Joken.ColNm_Key(i) = "TOKSK_CD"
                                 m_Joken.ColNm_KeyRm(i) = "TOKSK_RM"
                             Case "現場"
-                                strSQL.Append("H.GENBA_CD ASC ")
+                                strSQL.Append("H.TOKSK_CD ASC , H.GENBA_CD ASC ")
                                 m_Joken.ColNm_Key(i) = "TOKSK_GENBA_CD"
                                 m_Joken.ColNm_KeyRm(i) = "GENBA_RM"
                             Case "商品"

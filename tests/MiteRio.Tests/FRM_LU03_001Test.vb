@@ -64,6 +64,12 @@ Public Class FRM_LU03_001Test
             frm.chkSittyu.Checked = True
             frm.btnF5.PerformClick()
             Assert.Equal({"中央工務店|M1902"}, Lines(frm, 0, 2))
+            ' 並び 現場: 現場は得意先ごと (同じ現場ｺｰﾄﾞの得意先が交ざらない)
+            frm.txtTokskCdFr.Text = ""
+            frm.cboKey1.SelectedIndex = 2
+            frm.cboKey2.SelectedIndex = 1       ' 見積日
+            frm.btnF5.PerformClick()
+            Assert.Equal({"西建設|M1901", "西建設|M1901", "西建設|M1903", "中央工務店|M1902"}, Lines(frm, 0, 2))
         End Using
         Assert.Empty(msgs)
     End Sub
