@@ -185,19 +185,16 @@ namespace MiteRio
 				m_Target.Initialize();
 
 				//伝票Noをセット
-				var tmp_41 = txtDenNo;
-				tmp_41.Text = sDenNo;
-				tmp_41.Modified = false;
+				txtDenNo.Text = sDenNo;
+				txtDenNo.Modified = false;
 
 				//発注Noクリア
-				var tmp_42 = txtHtuNo;
-				tmp_42.Text = "";
-				tmp_42.Modified = false;
+				txtHtuNo.Text = "";
+				txtHtuNo.Modified = false;
 
 				//仕入先コードクリア
-				var tmp_43 = txtSirskCd;
-				tmp_43.Text = "";
-				tmp_43.Modified = false;
+				txtSirskCd.Text = "";
+				txtSirskCd.Modified = false;
 
 				//仕入先レコード初期化
 				m_Sirsk.Initialize();
@@ -260,19 +257,16 @@ namespace MiteRio
 					m_Target.Initialize();
 
 					//伝票Noをクリア
-					var tmp_41 = txtDenNo;
-					tmp_41.Text = "";
-					tmp_41.Modified = false;
+					txtDenNo.Text = "";
+					txtDenNo.Modified = false;
 
 					//発注Noクリア
-					var tmp_42 = txtHtuNo;
-					tmp_42.Text = "";
-					tmp_42.Modified = false;
+					txtHtuNo.Text = "";
+					txtHtuNo.Modified = false;
 
 					//仕入先コードクリア
-					var tmp_43 = txtSirskCd;
-					tmp_43.Text = "";
-					tmp_43.Modified = false;
+					txtSirskCd.Text = "";
+					txtSirskCd.Modified = false;
 
 					//仕入先レコード初期化
 					m_Sirsk.Initialize();
@@ -351,14 +345,12 @@ namespace MiteRio
 				chkKeijoFl.Checked = true;
 
 				//仕入日
-				var tmp_53 = txtDenYmd;
-				tmp_53.Text = m_KjnDate.DefaultDenYmd;
-				tmp_53.Modified = false;
+				txtDenYmd.Text = m_KjnDate.DefaultDenYmd;
+				txtDenYmd.Modified = false;
 
 				//入庫日
-				var tmp_54 = txtHaitYmd;
-				tmp_54.Text = txtDenYmd.Text;
-				tmp_54.Modified = false;
+				txtHaitYmd.Text = txtDenYmd.Text;
+				txtHaitYmd.Modified = false;
 
 				//画面に表示する締日の取得（仕入日から計算）
 				if (FK01.FK01_CalcSimeYmd(txtDenYmd.Text, ref m_Sirsk.SIME_TYPE, ref m_SimeYmdChkArgs.SIME_YMD, ref m_SimeYmdChkArgs.KET_MD, ref sSimeYmd) == 0) {
@@ -366,9 +358,8 @@ namespace MiteRio
 				}
 
 				//支払締日
-				var tmp_55 = txtSimeYmd;
-				tmp_55.Text = sSimeYmd;
-				tmp_55.Modified = false;
+				txtSimeYmd.Text = sSimeYmd;
+				txtSimeYmd.Modified = false;
 
 				if (m_Target.HDATA_NO == 0) {
 					//初期値を設定
@@ -393,18 +384,16 @@ namespace MiteRio
 
 
 					//乗せ変え
-					var _with3 = m_Tanto;
 					//担当者名称
-					lblTanRm.Text = _with3.TAN_RM.Trim();
+					lblTanRm.Text = m_Tanto.TAN_RM.Trim();
 					//事業名称
-					lblJigyouRm.Text = _with3.JIGYOU_RM;
+					lblJigyouRm.Text = m_Tanto.JIGYOU_RM;
 					//先方担当者
 					txtGotantou.Text = m_Sirsk.GOTANTOU.Trim();
 
 					//納入先コード
-					var tmp_56 = txtNounyuCd;
-					tmp_56.Text = "";
-					tmp_56.Modified = false;
+					txtNounyuCd.Text = "";
+					txtNounyuCd.Modified = false;
 					//納入先名１
 					txtNounyuNm1.Text = "";
 					//納入先名２
@@ -419,9 +408,8 @@ namespace MiteRio
 					txtTelNo.Text = "";
 
 					//摘要コード
-					var tmp_57 = txtTekiCd;
-					tmp_57.Text = "";
-					tmp_57.Modified = false;
+					txtTekiCd.Text = "";
+					txtTekiCd.Modified = false;
 					//摘要名
 					txtTekiNm.Text = "";
 
@@ -441,30 +429,27 @@ namespace MiteRio
 
 				} else {
 					//仕入伝票の内容を設定
-					var _with4 = m_SirNew;
 					//担当者
-					if (FK02.FK02_Search_Tanto(_with4.TAN_CD.Trim(), false, FK02.FK02Siyokbn.SiyoAll, "", "") < 0) {
+					if (FK02.FK02_Search_Tanto(m_SirNew.TAN_CD.Trim(), false, FK02.FK02Siyokbn.SiyoAll, "", "") < 0) {
 						return;
 					}
 					m_Tanto = FK02.gusrFK02_Tanto;
 
 					//乗せ変え
-					var _with5 = m_Tanto;
 					//担当者コード
-					txtTanCd.Text = _with5.TAN_CD.Trim();
+					txtTanCd.Text = m_Tanto.TAN_CD.Trim();
 					txtTanCd.Modified = false;
 					//担当者名称
-					lblTanRm.Text = _with5.TAN_RM.Trim();
+					lblTanRm.Text = m_Tanto.TAN_RM.Trim();
 					//事業名称
-					lblJigyouRm.Text = _with5.JIGYOU_RM;
+					lblJigyouRm.Text = m_Tanto.JIGYOU_RM;
 
 					//先方担当者
-					txtGotantou.Text = _with4.GOTANTOU;
+					txtGotantou.Text = m_SirNew.GOTANTOU;
 
 					//納入先コード
-					var tmp_59 = txtNounyuCd;
-					tmp_59.Text = "";
-					tmp_59.Modified = false;
+					txtNounyuCd.Text = "";
+					txtNounyuCd.Modified = false;
 					//納入先名１
 					txtNounyuNm1.Text = "";
 					//納入先名２
@@ -479,29 +464,29 @@ namespace MiteRio
 					txtTelNo.Text = "";
 
 					//納入先コード
-					txtNounyuCd.Text = _with4.NOUNYU_CD;
+					txtNounyuCd.Text = m_SirNew.NOUNYU_CD;
 					txtNounyuCd.Modified = false;
 					//納入先名１
-					txtNounyuNm1.Text = _with4.NOUNYU_NM1;
+					txtNounyuNm1.Text = m_SirNew.NOUNYU_NM1;
 					//納入先名２
-					txtNounyuNm2.Text = _with4.NOUNYU_NM2;
+					txtNounyuNm2.Text = m_SirNew.NOUNYU_NM2;
 					//郵便番号
-					txtPostNo.Text = _with4.POST_NO;
+					txtPostNo.Text = m_SirNew.POST_NO;
 					//納入先住所１
-					txtAdr1.Text = _with4.ADR1;
+					txtAdr1.Text = m_SirNew.ADR1;
 					//納入先住所２
-					txtAdr2.Text = _with4.ADR2;
+					txtAdr2.Text = m_SirNew.ADR2;
 					//電話番号
-					txtTelNo.Text = _with4.TELNO;
+					txtTelNo.Text = m_SirNew.TELNO;
 
 					//摘要コード
-					txtTekiCd.Text = _with4.TEKI_CD;
+					txtTekiCd.Text = m_SirNew.TEKI_CD;
 					txtTekiCd.Modified = false;
 					//摘要名
-					txtTekiNm.Text = _with4.TEKI_NM;
+					txtTekiNm.Text = m_SirNew.TEKI_NM;
 
 					//メモ
-					m_Target.MEMO = _with4.MEMO;
+					m_Target.MEMO = m_SirNew.MEMO;
 					if (string.Compare(m_Target.MEMO.Trim(), "", false) == 0) {
 						btnMemo.Text = "メモ 無";
 						btnMemo.BackColor = CtlDef.btnColorMemoOff;
@@ -533,9 +518,8 @@ namespace MiteRio
 				}
 
 				//合計の初期化
-				var tmp_74 = txtZeiSum;
-				tmp_74.Value = 0M;
-				tmp_74.Modified = false;
+				txtZeiSum.Value = 0M;
+				txtZeiSum.Modified = false;
 
 				switch (m_Target.TAX_PROC_FL) {
 					case FKDef.genmTaxProcFl.DenSoto:
@@ -543,23 +527,23 @@ namespace MiteRio
 						//伝票外税
 						lblZeiSum_Title.Text = "外税計";
 						lblZeiSum_Title.Visible = true;
-						tmp_74.ReadOnly = false;
-						tmp_74.SideButtons[0].Enabled = true;
-						tmp_74.Visible = true;
+						txtZeiSum.ReadOnly = false;
+						txtZeiSum.SideButtons[0].Enabled = true;
+						txtZeiSum.Visible = true;
 						break;
 					case FKDef.genmTaxProcFl.DenUti:
 						//伝票内税
 						lblZeiSum_Title.Text = "内税計";
 						lblZeiSum_Title.Visible = true;
-						tmp_74.ReadOnly = true;
-						tmp_74.SideButtons[0].Enabled = true;
-						tmp_74.Visible = true;
+						txtZeiSum.ReadOnly = true;
+						txtZeiSum.SideButtons[0].Enabled = true;
+						txtZeiSum.Visible = true;
 						break;
 					default:
 						lblZeiSum_Title.Text = "";
 						lblZeiSum_Title.Visible = false;
-						tmp_74.ReadOnly = true;
-						tmp_74.Visible = false;
+						txtZeiSum.ReadOnly = true;
+						txtZeiSum.Visible = false;
 						break;
 				}
 

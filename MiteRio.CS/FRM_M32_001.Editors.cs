@@ -786,12 +786,11 @@ namespace MiteRio
 				//削除
 				if (Conversions.ToBoolean(spdSheet.Cells[PI_Row, 1].Value))
 				{
-					var _with1 = spdMaster;
-					spdSheet = _with1.ActiveSheet;
+					spdSheet = spdMaster.ActiveSheet;
 					//変更のあった行の項目すべて変更変更不可
 					SpdComm.SetCellState(ref spdSheet, PI_Row, 2, PI_Row, spdSheet.ColumnCount - 1,
 					SpdComm.genmCellState.UnEditable_Skip);
-					_with1.ActiveSheet = spdSheet;
+					spdMaster.ActiveSheet = spdSheet;
 					spdSheet.Cells[PI_Row, 2, PI_Row, spdSheet.ColumnCount - 1].BackColor = SpdComm.spdDeathRowBackColor;
 					//行を黄色
 					spdSheet.RowHeader.Rows[this.m_curRow].BackColor = FK01.gcolorChangeRow;
