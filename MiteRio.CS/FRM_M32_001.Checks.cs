@@ -119,7 +119,7 @@ namespace MiteRio
                 // the finally block to re-enable it and show strErrMsg.
                 Enabled = false;
                 Cursor = Cursors.WaitCursor;
-                if (MDL_M32_Main.m_clsToksk.FncDelete((string)txtCd.Text, true, ref strErrMsg) < 0)
+                if (MDL_M32_Main.m_clsToksk.FncDelete(txtCd.Text, true, ref strErrMsg) < 0)
                 {
                     return;
                 }
@@ -394,7 +394,7 @@ namespace MiteRio
                             }
 
                             //大文字・小文字のはずし検索で未登録であること
-                            if ((i = MDL_M32_Main.m_clsToksk.CheckCd_Lower((string)sht.Cells[j, m_cdCol].Text, ref strErrMsg)) < 0)
+                            if ((i = MDL_M32_Main.m_clsToksk.CheckCd_Lower(sht.Cells[j, m_cdCol].Text, ref strErrMsg)) < 0)
                             {
                                 if (i == -100)
                                 {
@@ -422,7 +422,7 @@ namespace MiteRio
 
                             // Only non-deleted new rows are recorded, so a deleted duplicate row
                             // does not block a later row with that code.
-                            colName.Add((string)sht.Cells[j, m_cdCol].Text);
+                            colName.Add(sht.Cells[j, m_cdCol].Text);
 
 
                             // Collects the accounting sub-code of each new row, together with its

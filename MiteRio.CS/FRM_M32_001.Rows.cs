@@ -45,13 +45,13 @@ namespace MiteRio {
 				obj.Cells[pRow, 61].StyleName = C_STYLENAME_DELCHK;
 				obj.Cells[pRow, 5].Text = "御中";
 
-				string strCode = Conversions.ToString(0);
+				string strCode = "0";
 				obj.Cells[pRow, 48].Text = strCode;
 				obj.Cells[pRow, 49].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listTokskSyubetu, strCode);
-				strCode = Conversions.ToString(1);
+				strCode = "1";
 				obj.Cells[pRow, 25].Text = strCode;
 				obj.Cells[pRow, 26].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listSeqSiyoKbn, strCode);
-				obj.Cells[pRow, 28].Text = Conversions.ToString(0);
+				obj.Cells[pRow, 28].Text = "0";
 				obj.Cells[pRow, 30].Text = "99"; // 末日で初期化しておく
 				obj.Cells[pRow, 31].Text = "    ";
 				obj.Cells[pRow, 32].Text = "    ";
@@ -67,34 +67,34 @@ namespace MiteRio {
 					obj.Cells[pRow, 24].Text = cboItiranJigyou.SelectedItem.Text;
 				}
 
-				strCode = Conversions.ToString(1);
+				strCode = "1";
 				obj.Cells[pRow, 38].Text = strCode;
 				obj.Cells[pRow, 39].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listSekPrnFl, strCode);
-				strCode = Conversions.ToString(0);
+				strCode = "0";
 				obj.Cells[pRow, 40].Text = strCode;
 				obj.Cells[pRow, 41].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listKngHsuFl, strCode);
 
 				switch ((int)FK01.gunyZEI_KEISAN_TOKSK) {
 					case (int)FKDef.genmZeiKeisan.GyoSoto:
-						strCode = Conversions.ToString(4);// 請求時外税
+						strCode = "4";// 請求時外税
 						break;
 					case (int)FKDef.genmZeiKeisan.Nasi:
-						strCode = Conversions.ToString(9);// 非課税
+						strCode = "9";// 非課税
 						break;
 					default:
-						strCode = Conversions.ToString(0);// 請求時内税
+						strCode = "0";// 請求時内税
 						break;
 				}
 
 				obj.Cells[pRow, 42].Text = strCode;
 				obj.Cells[pRow, 43].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listTaxProcFl, strCode);
-				strCode = Conversions.ToString(0);
+				strCode = "0";
 				obj.Cells[pRow, 44].Text = strCode;
 				obj.Cells[pRow, 45].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listTaxHsuFl, strCode);
-				strCode = Conversions.ToString(1);
+				strCode = "1";
 				obj.Cells[pRow, 46].Text = strCode;
 				obj.Cells[pRow, 47].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listGenkakeFl, strCode);
-				strCode = Conversions.ToString(0);
+				strCode = "0";
 				obj.Cells[pRow, 50].Text = strCode;
 				obj.Cells[pRow, 51].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listTesuuryoFl, strCode);
 
@@ -118,33 +118,33 @@ namespace MiteRio {
 
 
 				//販売単価種類
-				strCode = Conversions.ToString(0);
+				strCode = "0";
 				obj.Cells[pRow, 79].Text = strCode;
 				obj.Cells[pRow, 80].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listTkaSyurui, strCode);
 				//販売単価掛率
 				obj.Cells[pRow, 81].Value = 100;
 
 				//ﾚﾝﾀﾙ単価種類
-				strCode = Conversions.ToString(0);
+				strCode = "0";
 				obj.Cells[pRow, 82].Text = strCode;
 				obj.Cells[pRow, 83].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listTkaSyuruiRent, strCode);
 				//ﾚﾝﾀﾙ単価掛率
 				obj.Cells[pRow, 84].Value = 100;
 
 				//納品書種類
-				strCode = Conversions.ToString(1);
+				strCode = "1";
 				obj.Cells[pRow, 85].Text = strCode;
 				obj.Cells[pRow, 86].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listNhnPrnFl, strCode);
 				//納品請求書種類
-				strCode = Conversions.ToString(1);
+				strCode = "1";
 				obj.Cells[pRow, 87].Text = strCode;
 				obj.Cells[pRow, 88].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listNhnSeqPrnFl, strCode);
 				//引取書種類
-				strCode = Conversions.ToString(1);
+				strCode = "1";
 				obj.Cells[pRow, 89].Text = strCode;
 				obj.Cells[pRow, 90].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listHikitoriPrnFl, strCode);
 				//検収報告書種類
-				strCode = Conversions.ToString(1);
+				strCode = "1";
 				obj.Cells[pRow, 91].Text = strCode;
 				obj.Cells[pRow, 92].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listKensyuPrnFl, strCode);
 
@@ -157,12 +157,12 @@ namespace MiteRio {
 				obj.Cells[pRow, 63].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listJidoHikiKozaFl, strCode);
 
 				//引落口座種別
-				strCode = Conversions.ToString(1);
+				strCode = "1";
 				obj.Cells[pRow, 68].Value = strCode;
 				obj.Cells[pRow, 69].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listJidoKozaSyu, strCode);
 
 				//使用区分
-				strCode = Conversions.ToString(1);
+				strCode = "1";
 				obj.Cells[pRow, 19].Text = strCode;
 				obj.Cells[pRow, 20].Text = MstDef.GetValListNm(ref MDL_M32_Main.m_listSiyoKbn, strCode);
 

@@ -78,14 +78,14 @@ public partial class FRM_M52_001 : FRM_COM01_001
 				// caught and shown in the message box.
 				sheetView.Cells[R_ALL, 29].Text = Conversions.ToString(cboItiranJigyou.SelectedItem.Tag);
 				sheetView.Cells[R_ALL, 30].Text = cboItiranJigyou.SelectedItem.Text;
-				strCD = Conversions.ToString(1);
+				strCD = "1";
 				sheetView.Cells[R_ALL, 14].Text = strCD;
 				sheetView.Cells[R_ALL, 15].Text = MstDef.GetValListNm(ref MDL_M52_Main.m_listZaikoYouhi, strCD);
 				sheetView.Cells[R_ALL, 24].Value = 0;
-				strCD = Conversions.ToString(2);
+				strCD = "2";
 				sheetView.Cells[R_ALL, 36].Text = strCD;
 				sheetView.Cells[R_ALL, 37].Text = MstDef.GetValListNm(ref MDL_M52_Main.m_listKngHsuFl, strCD);
-				strCD = Conversions.ToString(1);
+				strCD = "1";
 				sheetView.Cells[R_ALL, 38].Text = strCD;
 				sheetView.Cells[R_ALL, 39].Text = MstDef.GetValListNm(ref MDL_M52_Main.m_listKakerituYouhi, strCD);
 				// The cost method and stock valuation defaults come from shared FK01 settings,
@@ -102,11 +102,11 @@ public partial class FRM_M52_001 : FRM_COM01_001
 				strCD = FK01.gunyKAZEI_SIR_CD;
 				sheetView.Cells[R_ALL, 46].Text = strCD;
 				sheetView.Cells[R_ALL, 47].Text = MstDef.GetValListNm(ref MDL_M52_Main.m_listKazeiSir, strCD);
-				strCD = Conversions.ToString(0);
+				strCD = "0";
 				sheetView.Cells[R_ALL, 48].Text = strCD;
 				sheetView.Cells[R_ALL, 49].Text = MstDef.GetValListNm(ref MDL_M52_Main.m_listJisyaTasyaFl, strCD);
 				sheetView.Cells[R_ALL, 50].Value = 0;
-				strCD = Conversions.ToString(0);
+				strCD = "0";
 				sheetView.Cells[R_ALL, 51].Text = strCD;
 				sheetView.Cells[R_ALL, 52].Text = MstDef.GetValListNm(ref MDL_M52_Main.m_listIdleValidKbn, strCD);
 				sheetView.Cells[R_ALL, 53].Value = 0;
@@ -131,13 +131,13 @@ public partial class FRM_M52_001 : FRM_COM01_001
 				Ctl_GcColorCombo GcCbo = cboTanpinFl;
 				SetComboItem(ref MDL_M52_Main.m_listTanpinFl, ref GcCbo);
 				cboTanpinFl = GcCbo;
-				strCD = Conversions.ToString(0);
+				strCD = "0";
 				sheetView.Cells[R_ALL, 12].Text = strCD;
 				sheetView.Cells[R_ALL, 13].Text = MstDef.GetValListNm(ref MDL_M52_Main.m_listKizaiFl, strCD);
 				GcCbo = cboKizaiFl;
 				SetComboItem(ref MDL_M52_Main.m_listKizaiFl, ref GcCbo);
 				cboKizaiFl = GcCbo;
-				strCD = Conversions.ToString(1);
+				strCD = "1";
 				sheetView.Cells[R_ALL, 27].Text = strCD;
 				sheetView.Cells[R_ALL, 28].Text = MstDef.GetValListNm(ref MDL_M52_Main.m_listNouhinPrinFl, strCD);
 				GcCbo = cboNouhinPrinFl;
@@ -146,7 +146,7 @@ public partial class FRM_M52_001 : FRM_COM01_001
 				// Both check columns use the delete-check style and start cleared.
 				sheetView.Cells[R_ALL, 61].Value = false;
 				sheetView.Cells[R_ALL, 65].Value = false;
-				strCD = Conversions.ToString(1);
+				strCD = "1";
 				sheetView.Cells[R_ALL, 103].Text = strCD;
 				sheetView.Cells[R_ALL, 104].Text = MstDef.GetValListNm(ref MDL_M52_Main.m_listSiyoKbn, strCD);
 				// Locking runs only after every cell is filled. If it fails, Err_Description is
