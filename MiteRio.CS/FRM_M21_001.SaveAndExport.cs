@@ -564,7 +564,7 @@ namespace MiteRio
                     // ファイル名
                     sw.WriteLine(PI_FileNm);
                     sw.WriteLine(sheets);
-                    strStream = "2" + "\t" + "2" + "\t";
+                    strStream = "2\t2\t";
                     sw.WriteLine(strStream);
                     sw.WriteLine("\t\t");
                     sw.Close();
@@ -669,7 +669,7 @@ namespace MiteRio
                     // ファイル名
                     sw.WriteLine(PI_FileNm);
                     sw.WriteLine(4);
-                    strLine = "2" + "\t" + "2" + "\t" + "2" + "\t" + "2" + "\t" + "2" + "\t";
+                    strLine = "2\t2\t2\t2\t2\t";
                     sw.WriteLine(strLine);
                     sw.WriteLine("\t\t\t\t");
                     sw.Close();
