@@ -725,8 +725,7 @@ Module MDL_DL21_001
             '注文書  「 発行時 単価・金額を印刷しない」
             WW_STR = ""
             FK01_GetUnyoInfoOne("DL21", "", "CHUMON_NOT_PRINT_TNK_KIN", WW_STR, WW_Ret_Msg, "", "", "")
-            ' Anything but "1" sets False, which also replaces the True default of
-            ' Irai_NotPrint_Nebiki.
+            ' Anything but "1" sets False.
             If WW_STR = "1" Then
                 m_Joken.Chumon_NotPrint_TnkKin = True
             Else
@@ -736,10 +735,10 @@ Module MDL_DL21_001
             '見積依頼書  「 発行時 値引き行は印刷しない」
             WW_STR = ""
             FK01_GetUnyoInfoOne("DL21", "", "IRAI_NOT_PRINT_NEBIKI", WW_STR, WW_Ret_Msg, "", "", "")
-            If WW_STR = "1" Then
-                m_Joken.Irai_NotPrint_Nebiki = True
-            Else
+            If WW_STR = "0" Then
                 m_Joken.Irai_NotPrint_Nebiki = False
+            Else
+                m_Joken.Irai_NotPrint_Nebiki = True
             End If
 
             '祝 ONにて 依頼時 見積金額等を印刷  
@@ -781,7 +780,7 @@ Module MDL_DL21_001
             '品名の後に品番を印刷する
             WW_STR = ""
             FK01_GetUnyoInfoOne("DL21", "", "INJI_HIN_CD", WW_STR, WW_Ret_Msg, "", "", "")
-            ' The reverse of the flags above: only "0" turns it off, so any other value leaves the
+            ' Like the request discount flag: only "0" turns it off, so any other value leaves the
             ' product code printed.
             If WW_STR = "0" Then
                 m_Joken.InjiHinCd = False

@@ -172,6 +172,7 @@ Public Class FRM_DL21_001Test
         Using frm = NewForm()
             Assert.False(Fld(Of Ctl_ColorCheck)(frm, "chkChumonNotPrintTnkKin").Checked)
             Assert.True(Fld(Of Ctl_ColorCheck)(frm, "chkInjiHinCd").Checked)
+            Assert.True(Fld(Of Ctl_ColorCheck)(frm, "chkIraiNotPrintNebiki").Checked)
             Fld(Of Ctl_ColorCheck)(frm, "chkChumonNotPrintTnkKin").Checked = True
             Fld(Of Ctl_ColorCheck)(frm, "chkInjiHinCd").Checked = False
             Fld(Of Ctl_GcColorCombo)(frm, "cboSurDecZero").SelectedIndex = 1
