@@ -1160,10 +1160,12 @@ Public Class FRM_FK26_SEIQ
                 Exit Sub
             End If
 
-            If System.Diagnostics.Process.Start(WW_KidoolFilePath, WW_Args) Is Nothing Then
+            Dim WW_Proc As System.Diagnostics.Process = System.Diagnostics.Process.Start(WW_KidoolFilePath, WW_Args)
+            If WW_Proc Is Nothing Then
                 WW_MsgBuf = "プログラムの起動に失敗しました。" & vbCrLf & WW_MsgBuf
                 Exit Sub
             End If
+            WW_Proc.Dispose()
 
             ' Polls every 100 ms until the started program registers its window. After 51 misses
             ' (about 5 seconds) it gives up without a message.
