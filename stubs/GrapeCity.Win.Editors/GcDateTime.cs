@@ -201,8 +201,8 @@ namespace GrapeCity.Win.Editors.Fields
 {
     /// <summary>An input field of a GcDate/GcDateTime.</summary>
     public abstract class DateField { internal abstract Tok Tok { get; } }
+    public class DateHourField : DateField { internal override Tok Tok => Tok.Field('H'); }
     public class DateMinuteField : DateField { internal override Tok Tok => Tok.Field('m'); }
-    public class DateSecondField : DateField { internal override Tok Tok => Tok.Field('s'); }
     public class DateLiteralField : DateField
     {
         public string Text { get; set; } = "";
@@ -211,15 +211,15 @@ namespace GrapeCity.Win.Editors.Fields
 
     /// <summary>A display field of a GcDate/GcDateTime.</summary>
     public abstract class DateDisplayField { internal abstract Tok Tok { get; } }
+    public class DateHourDisplayField : DateDisplayField
+    {
+        public bool ShowLeadingZero { get; set; }
+        internal override Tok Tok => Tok.Field('H', ShowLeadingZero);
+    }
     public class DateMinuteDisplayField : DateDisplayField
     {
         public bool ShowLeadingZero { get; set; }
         internal override Tok Tok => Tok.Field('m', ShowLeadingZero);
-    }
-    public class DateSecondDisplayField : DateDisplayField
-    {
-        public bool ShowLeadingZero { get; set; }
-        internal override Tok Tok => Tok.Field('s', ShowLeadingZero);
     }
     public class DateLiteralDisplayField : DateDisplayField
     {
