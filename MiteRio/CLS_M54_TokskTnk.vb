@@ -278,8 +278,8 @@ Public Class CLS_M54_TokskTnk
                     PO_Struct.HIN_TNK_NUKI = 0
             End Select
 
-            ' The rental price type has no UriGenTka branch, so that type falls to Case Else and
-            ' yields 0 for the rental, daily and monthly prices.
+            ' A rental price type with no branch below falls to Case Else and yields 0 for the
+            ' rental, daily and monthly prices.
             Select Case (Me.m_tokTKA_SYURUI_RENT)
 
                 Case FKDef.genmTokskTkaSyurui.HyojunUri
@@ -306,6 +306,11 @@ Public Class CLS_M54_TokskTnk
                     PO_Struct.HIN_TNK_NUKI_RENT = (CDec(.Item("URI_TNK4_NUKI_RENT")) * CDec(intKakeRateRent)) / 100
                     PO_Struct.HIN_TNK_NUKI_HI = (CDec(.Item("URI_TNK4_NUKI_HI")) * CDec(intKakeRateRent)) / 100
                     PO_Struct.HIN_TNK_NUKI_TUKI = (CDec(.Item("URI_TNK4_NUKI_TUKI")) * CDec(intKakeRateRent)) / 100
+
+                Case FKDef.genmTokskTkaSyurui.UriGenTka
+                    PO_Struct.HIN_TNK_NUKI_RENT = (CDec(.Item("HGEN_TNK_NUKI_RENT")) * CDec(intKakeRateRent)) / 100
+                    PO_Struct.HIN_TNK_NUKI_HI = (CDec(.Item("HGEN_TNK_NUKI_HI")) * CDec(intKakeRateRent)) / 100
+                    PO_Struct.HIN_TNK_NUKI_TUKI = (CDec(.Item("HGEN_TNK_NUKI_TUKI")) * CDec(intKakeRateRent)) / 100
 
                 Case Else
                     PO_Struct.HIN_TNK_NUKI_RENT = 0

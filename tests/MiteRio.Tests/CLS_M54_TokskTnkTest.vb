@@ -12,8 +12,8 @@ Public Class CLS_M54_TokskTnkTest
         Db.Exec("INSERT INTO M32_TOKSK (KAISYA_CD, TOKSK_CD, TOKSK_RM) VALUES (@p0, 'T54', '山田建設')", gstrKaiCd)
         For Each hin In {"H54-1", "H54-2"}
             Db.Exec("INSERT INTO M52_HIN (KAISYA_CD, HIN_CD, HIN_RM, HIN_KM, HIN_BNR_CD1, HGEN_TNK_NUKI, HURI_TNK_NUKI, URI_TNK1_NUKI, " &
-                    "HURI_TNK_NUKI_RENT, URI_TNK1_NUKI_RENT, URI_TNK1_NUKI_HI, URI_TNK1_NUKI_TUKI, HURI_TNK_NUKI_KIHON) " &
-                    "VALUES (@p0, @p1, '単管', 'タンカン', 'B54', 700, 1200, 1001, 500, 450, 55, 3000, 800)", gstrKaiCd, hin)
+                    "HURI_TNK_NUKI_RENT, HGEN_TNK_NUKI_RENT, URI_TNK1_NUKI_RENT, URI_TNK1_NUKI_HI, URI_TNK1_NUKI_TUKI, HURI_TNK_NUKI_KIHON) " &
+                    "VALUES (@p0, @p1, '単管', 'タンカン', 'B54', 700, 1200, 1001, 500, 650, 450, 55, 3000, 800)", gstrKaiCd, hin)
         Next
         Db.Exec("INSERT INTO M54_TOKSK_HIN_TNK (KAISYA_CD, TOKSK_CD, HIN_CD, URI_TNK_NUKI, URI_TNK_NUKI_RENT, TRK_YMD, MNT_YMD, INPMAN, CNTER) " &
                 "VALUES (@p0, 'T54', 'H54-1', 950, 400, '2026/12/01 09:00:00', '2026/12/01 09:00:00', 'U1', 3)", gstrKaiCd)
@@ -171,13 +171,13 @@ Public Class CLS_M54_TokskTnkTest
         c.m_tokTKA_KAKE_RATE = 45                     ' 450.45
         c.m_tokKNG_HSU_FL = FKDef.genmKngHsuFl.Sisyagonyu
         Assert.Equal(450.5D, price(c).HIN_TNK_NUKI)
-        ' price type UriGenTka: 700 for sales, and no rental branch (0)
+        ' price type UriGenTka: 700 for sales, 650 for rental
         c.m_tokTKA_SYURUI = FKDef.genmTokskTkaSyurui.UriGenTka
         c.m_tokTKA_SYURUI_RENT = FKDef.genmTokskTkaSyurui.UriGenTka
         c.m_Joken.UseKakeRate = False
         Dim rec = price(c)
         Assert.Equal(700D, rec.HIN_TNK_NUKI)
-        Assert.Equal(0D, rec.HIN_TNK_NUKI_RENT)
+        Assert.Equal(650D, rec.HIN_TNK_NUKI_RENT)
         Assert.Equal(800D, rec.HIN_TNK_NUKI_KIHON)
     End Sub
 
