@@ -836,6 +836,8 @@ Module MDL_DL10_001
                         If (i = 0 OrElse (CInt(dr("JDATA_NO")) <> CInt(m_dtPrintOn.Rows(i - 1)("JDATA_NO")))) Then
 
                             If i <> 0 Then
+                                ' 前の伝票の総重量
+                                .Cell("**総重量", 0, 0).Value = zuSum
                                 Select Case m_nowDocNm
                                     Case C_DOCUMENT_TITLE_NOUHIN_SEI, C_DOCUMENT_TITLE_NOUHIN_HIKAE, C_DOCUMENT_TITLE_JURYO
                                         ' On slips and the receipt, if the previous order's last

@@ -217,6 +217,10 @@ Public Class FRM_DL10_001Test
                 Assert.Equal({"     1002", "2", "行31"}, {wb.Worksheet(2).Cell("E9").GetFormattedString(), wb.Worksheet(2).Cell("F2").GetFormattedString(), wb.Worksheet(2).Cell("B20").GetFormattedString().Trim})
                 Assert.Equal({"     1001", "1"}, {wb.Worksheet(3).Cell("E9").GetFormattedString(), wb.Worksheet(3).Cell("F2").GetFormattedString()})
             End Using
+            ' 出荷指示書の総重量は受注ごと (1002: 4 × 2.5 + 30 × 2.5、1001: 10 × 2.5)
+            Using wb = Pages("出荷指示書")
+                Assert.Equal({"85", "25"}, {wb.Worksheet(2).Cell("D50").GetFormattedString(), wb.Worksheet(3).Cell("D50").GetFormattedString()})
+            End Using
         End Using
     End Sub
 
