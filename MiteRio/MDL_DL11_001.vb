@@ -513,6 +513,7 @@ Module MDL_DL11_001
             strSQL.AppendLine("  FROM ")
             strSQL.AppendLine("    D11_URI_HD AS H ")
             strSQL.AppendLine("    INNER JOIN D12_URI_BD AS B ON B.DATA_NO = H.DATA_NO AND B.KAISYA_CD = '" & gstrKaiCd & "' ")
+            strSQL.AppendLine("    LEFT JOIN D06_JYU_HD AS JH ON JH.JDATA_NO = H.JDATA_NO AND JH.KAISYA_CD = '" & gstrKaiCd & "' ")
             strSQL.AppendLine("    LEFT JOIN M32_TOKSK AS TK ON TK.TOKSK_CD = H.TOKSK_CD AND TK.KAISYA_CD = '" & gstrKaiCd & "' ")
             strSQL.AppendLine("    LEFT JOIN M29_TANTO AS TN ON TN.TAN_CD = H.TAN_CD AND TN.KAISYA_CD = '" & gstrKaiCd & "' ")
             strSQL.AppendLine("    LEFT JOIN M29_TANTO AS INP ON INP.TAN_CD = H.INPMAN AND INP.KAISYA_CD = '" & gstrKaiCd & "' ")
@@ -1323,6 +1324,7 @@ Module MDL_DL11_001
                                 pageNo += 1
                                 MakeNewPage(pageNo, dsrow)
                                 printLinVal = 0
+                                pageLinVal = pageLinVal + 1
                             Else
                                 printLinVal = printLinVal + 1
                                 pageLinVal = pageLinVal + 1
@@ -1336,6 +1338,7 @@ Module MDL_DL11_001
                                     pageNo += 1
                                     MakeNewPage(pageNo, dsrow)
                                     printLinVal = 0
+                                    pageLinVal = pageLinVal + 1
                                 Else
                                     printLinVal = printLinVal + 1
                                     pageLinVal = pageLinVal + 1

@@ -139,22 +139,33 @@ Public Class FRM_DL11_001Test
         End Using
     End Sub
 
-    ' 30 行 (見出しを含む) で改頁し、次の頁にも頭書を出す
+    ' 30 行 (見出しを含む) で改頁し、次の頁にも頭書を出す。課税区分の内訳も次の頁に続けて並ぶ
     <Fact>
     Public Sub PagesBreakAfter30Rows()
-        For i As Integer = 2 To 30
-            Db.Exec("INSERT INTO D12_URI_BD (KAISYA_CD, DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, HIN_NM1, HIN_SYU_CD, SUR, TANKA, KIN, ZEIOFF) VALUES (@p0, 1102, @p1, @p1, 'H011-2', @p2, '1102', 1, 100, 100, 100)",
-                    gstrKaiCd, i, "行" & i)
-        Next
         Using frm As New FRM_DL11_001
             frm.Show()
-            frm.btnF1.PerformClick()
-            Check(frm, "5001")
             frm.chkPreview.Checked = False
-            frm.btnF10.PerformClick()
+            frm.chkKubunKisai.Checked = True
+            ' 売上 5001 に 行PI_Fr..行PI_To (軽減 8%) を足して発行する
+            Dim print = Sub(PI_Fr As Integer, PI_To As Integer)
+                            For i As Integer = PI_Fr To PI_To
+                                Db.Exec("INSERT INTO D12_URI_BD (KAISYA_CD, DATA_NO, MEI_SEQ, LINE_NO, HIN_CD, HIN_NM1, HIN_SYU_CD, SUR, TANKA, KIN, ZEIOFF, KAZEI_CD, ZEIRIT) VALUES (@p0, 1102, @p1, @p1, 'H011-2', @p2, '1102', 1, 100, 100, 100, '92', 8)",
+                                        gstrKaiCd, i, "行" & i)
+                            Next
+                            frm.btnF1.PerformClick()
+                            Check(frm, "5001")
+                            frm.btnF10.PerformClick()
+                        End Sub
+            ' 明細 28 行: 内訳は 2 頁目の 1 行目から
+            print(2, 28)
+            Assert.Equal(2, MDL_DL11_001.m_XlsxReport1.GetDocument("納品請求書（正）").Pages.Length)
+            Dim ws = Page("納品請求書（正）", 2)
+            Assert.Equal({"売上金額 (課税 10%)", "売上金額 (軽減 8%)"}, {ws.Cell("A20").GetFormattedString().Trim, ws.Cell("A21").GetFormattedString().Trim})
+
+            print(29, 30)
             Assert.Equal(2, MDL_DL11_001.m_XlsxReport1.GetDocument("納品請求書（正）").Pages.Length)
             Assert.Equal("行29", Page("納品請求書（正）", 1).Cell("A49").GetFormattedString().Trim)
-            Dim ws = Page("納品請求書（正）", 2)
+            ws = Page("納品請求書（正）", 2)
             Assert.Equal({"2", "5001", "行30"}, {ws.Cell("H2").GetFormattedString(), ws.Cell("G10").GetFormattedString(), ws.Cell("A20").GetFormattedString().Trim})
             Assert.Equal("5,900", ws.Cell("D50").GetFormattedString())
         End Using
