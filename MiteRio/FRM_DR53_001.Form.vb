@@ -132,7 +132,7 @@ Partial Public Class FRM_DR53_001
 
             'フォント準備
             m_fntBold = New Font(btnMoveFirst.Font, btnMoveFirst.Font.Style Or FontStyle.Bold)
-            m_fntUnBold = New Font(btnMoveFirst.Font, btnMoveFirst.Font.Style Xor FontStyle.Bold)
+            m_fntUnBold = New Font(btnMoveFirst.Font, btnMoveFirst.Font.Style And Not FontStyle.Bold)
 
             '画面の初期化
             m_nDataNo = 0
