@@ -1121,8 +1121,8 @@ after_daijin:
                                 PO_ErrMsg = "引落口座種別 (" & CStr(intCol + 1) & "列目) に " & CStr(2) & "," & CStr(1) & " 以外の値が指定されています"
                                 GoTo exit_function
                             End If
+                            PO_Struct.JIDO_KOZA_SYU = CType(strStr, FKDef.genmKozaSyu)
                         End If
-                        PO_Struct.JIDO_KOZA_SYU = CType(strStr, FKDef.genmKozaSyu)
 
                     Case CInt(MyId.JIDO_KOZA_NO)
                         If strStr.Trim <> "" Then

@@ -70,6 +70,8 @@ Public Class MDL_F01_TokskTest
         Assert.Equal(FKDef.genmSimeType.Tudo, c.SIME_TYPE)
         Assert.Equal(30, c.TEGATA_SITE)                     ' ファイルに無い項目はそのまま
         Assert.Equal(5, c.CNTER)
+        ' 引落口座種別 (46) は空欄でもよい
+        Assert.True(0 = Import({0, 1, 46, 16}, "T15C" & vbTab & "北工業" & vbTab & "" & vbTab & "T15C"), LastErr)
     End Sub
 
     <Fact>
