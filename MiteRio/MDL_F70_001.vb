@@ -2984,7 +2984,7 @@ Module MDL_F70_001
                     strSql += " B.JDATA_NO = H.JDATA_NO AND B.KAISYA_CD = '" & gstrKaiCd & "' "
                     strSql += "WHERE H.KAISYA_CD = '" & gstrKaiCd & "' "
 
-                Case "D22 HTU_BD"
+                Case "D22_HTU_BD"
                     strSql = "SELECT H.CNTER FROM D21_HTU_HD AS H WITH (UPDLOCK) "
                     strSql += "INNER JOIN " & PI_Table & " AS B ON "
                     strSql += " B." & PI_Col & "  = '" & Replace(PI_OldCd, "'", "''") & "' AND "
@@ -2992,12 +2992,12 @@ Module MDL_F70_001
                     strSql += "WHERE "
                     strSql += " H.KAISYA_CD = '" & gstrKaiCd & "' "
 
-                Case "D11_URI_BD", "D32 SIR_BD", "D42_NYUSYU_BD", "D72_NYUKN_BD", "D81_SHA_HD"
+                Case "D12_URI_BD", "D32_SIR_BD", "D42_NYUSYU_BD", "D72_NYUKN_BD", "D82_SHA_BD"
                     Dim strHead As String
                     Select Case PI_Table
-                        Case "D11_URI_BD"
+                        Case "D12_URI_BD"
                             strHead = "D11_URI_HD"
-                        Case "D32 SIR_BD"
+                        Case "D32_SIR_BD"
                             strHead = "D31_SIR_HD"
                         Case "D42_NYUSYU_BD"
                             strHead = "D41_NYUSYU_HD"
@@ -3730,8 +3730,8 @@ Module MDL_F70_001
     ''' <remarks></remarks>
     Public Function ChangeErrCheck(ByVal PI_Taisyo As enmTaisyo,
                                    ByRef PO_ErrMsg As String) As Integer
-        ' Nothing is written here. The check walks m_ChgList and stops at the first pair that
-        ' fails, returning -255 with the reason.
+        ' Nothing is written here. The check walks m_ChgList (m_ChgList_HinBnr for product
+        ' categories) and stops at the first pair that fails, returning -255 with the reason.
         ChangeErrCheck = -255
 
         Dim intKetaMax As Integer       '桁数
@@ -3877,6 +3877,28 @@ Module MDL_F70_001
                 End Select
 
             Next
+
+            '商品分類コードは商品分類用の変更リストをチェックする
+            If PI_Taisyo = enmTaisyo.HinBnrCd1 OrElse PI_Taisyo = enmTaisyo.HinBnrCd2 OrElse PI_Taisyo = enmTaisyo.HinBnrCd3 Then
+                intKetaMax = 4
+                For i As Integer = 0 To m_ChgList_HinBnr.Count - 1
+                    '全角チェック
+                    If Sys_Enc.GetByteCount(m_ChgList_HinBnr(i).NewCd) <> m_ChgList_HinBnr(i).NewCd.Length Then
+                        PO_ErrMsg = "新コード [ " & m_ChgList_HinBnr(i).NewCd & " ] に全角文字が入っています"
+                        Exit Function
+                    End If
+                    'シングルクォーテーションチェック
+                    If (m_ChgList_HinBnr(i).NewCd.IndexOf("'") >= 0) Then
+                        PO_ErrMsg = "新コード [ " & m_ChgList_HinBnr(i).NewCd & " ] に半角の「'(ｼﾝｸﾞﾙｸｫｰﾃｰｼｮﾝ）」が入っています"
+                        Exit Function
+                    End If
+                    'コードの桁数チェック
+                    If m_ChgList_HinBnr(i).NewCd.Length > intKetaMax Then
+                        PO_ErrMsg = "新コード [ " & m_ChgList_HinBnr(i).NewCd & " ] の桁数が" & intKetaMax & "桁を超えています"
+                        Exit Function
+                    End If
+                Next
+            End If
 
             ChangeErrCheck = 0
 

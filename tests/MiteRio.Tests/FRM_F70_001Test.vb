@@ -67,6 +67,9 @@ Public Class FRM_F70_001Test
         Assert.Equal({"新コード [ F70C] は既に登録されているため指定できません"}, Run("F70A" & vbTab & "F70C"))
         Assert.Equal(m_Cols.Select(Function(s) s & "=1/" & If(s.StartsWith("M32_"), "1", "0")), Counts("F70A", "F70C"))
         Assert.Equal(0, CType(Modal.GetMember(frm, "lstRireki"), ListView).Items.Cast(Of ListViewItem).Count(Function(i) i.SubItems(1).Text.Contains("[F70A]")))
+        ' 商品分類コードは 4 桁まで
+        CType(Modal.GetMember(frm, "_cboTaisyo"), Ctl_GcColorCombo).SelectedIndex = MDL_F70_001.enmTaisyo.HinBnrCd1
+        Assert.Equal({"新コード [ B7012 ] の桁数が4桁を超えています"}, Run("B701" & vbTab & "B7012"))
     End Sub
 
 End Class
