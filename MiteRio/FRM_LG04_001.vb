@@ -320,6 +320,7 @@ Public Class FRM_LG04_001
             '件数０件の場合、その旨表示して終了
             If MDL_LG04_001.m_dtJyu.Rows.Count < 1 Then
                 strErrMsg = "集計結果は０件でした。"
+                Call SubChangeMode(MyMode.Init)
                 Exit Sub
             End If
 
@@ -887,6 +888,7 @@ Err_F:
         Try
 
             iBuf = e.Row
+            If e.ColumnHeader Then Exit Try
 
             '操作権限をチェック
             If FK01.FK01_Kengen_CanUse(m_nKyokaKbn_Jyu) = False Then
@@ -964,6 +966,7 @@ Err_F:
                             Exit Do
                         End If
                     Case Else
+                        strErrMsg = ""
                         Exit Try
                 End Select
 

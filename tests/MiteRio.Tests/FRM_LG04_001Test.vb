@@ -147,6 +147,7 @@ Public Class FRM_LG04_001Test
     <Fact>
     Public Sub EmptyPeriodSaysSoAndShowsNoChart()
         Using frm = NewForm()
+            Search(frm, -5, 10)
             Assert.Equal({"集計結果は０件でした。"}, Search(frm, -60, -50))
             Assert.False(Fld(Of Panel)(frm, "pnl2").Visible)
             Assert.False(frm.btnF10.Enabled)
