@@ -1090,6 +1090,7 @@ Public Class FRM_FK26_SEIQ
         Dim WW_PgExeName As String
 
         Try
+            If e.ColumnHeader Then Exit Sub
             ' The form is disabled during the launch and polling. Finally always enables it again
             ' and resets the cursor.
             Me.Enabled = False
@@ -1185,6 +1186,7 @@ Public Class FRM_FK26_SEIQ
                         Continue Do
 
                     Case Else
+                        WW_MsgBuf = ""
                         Exit Sub
 
                 End Select
